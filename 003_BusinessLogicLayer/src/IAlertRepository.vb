@@ -1,0 +1,29 @@
+Imports EntityFramework
+
+''' <summary>
+''' Contract for saving, updating, cancelling and listing alerts.
+''' </summary>
+Public Interface IAlertRepository
+
+    Function SaveAlert(ByVal Alert As Alert) As Integer
+    Function UpdateAlertStatus(ByVal Alert As Alert) As Integer
+    Function ClearDatabase() As Integer
+    ''' <summary>
+    ''' With no As clause, this member and the similar ones below return Object.
+    ''' </summary>
+    Function EmailUnsubscribeInsert(ByVal Contact As Contact)
+    Function DNDNumbersInsert(ByVal Contact As Contact)
+    Function CancelAlerts(ByVal AlertType As Integer) As Integer
+
+#Region "View Alert"
+    Function GetAlertsList(ByVal AlertQueue As AlertQueue) As List(Of Alert)
+    Function GetAlertsListCount(ByVal AlertQueue As AlertQueue) As Integer
+    Function GetAlertTrayDetails() As DataTable
+    Function GetAlertsInQueue(ByVal TrayID As Integer)
+    Function GetAlertsSuccess(ByVal TrayID As Integer)
+    Function GetAlertsFailure(ByVal TrayID As Integer)
+    Function CreateAlertsTempTables(ByVal AlertQueue As AlertQueue)
+    Function UpdateAlertsBatch(ByVal AlertQueue As AlertQueue)
+#End Region
+
+End Interface

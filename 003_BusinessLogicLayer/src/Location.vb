@@ -1,0 +1,7 @@
+''' <summary>
+''' A plain Id and Name pair with no checks. It defaults to 0 and Nothing.
+''' </summary>
+Public Class Location
+    Public Property Id As Integer
+    Public Property Name As String
+End Class

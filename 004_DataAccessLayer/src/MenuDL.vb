@@ -1,0 +1,20 @@
+Imports System.Data
+Public Class MenuDL
+
+    Dim objSqlHelper As New SqlHelper
+    ''' <summary>
+    ''' Get Menu 
+    ''' </summary>
+    Public Function GetMenu(ByVal strvalidFor As String) As System.Data.DataTable
+        Try
+            Dim paramss As New Dictionary(Of String, Object)
+            paramss.Add("@ValidForType", strvalidFor)
+            ' Only the first result set is kept; any further tables the procedure returns are
+            ' dropped.
+            Dim dtable As DataTable = objSqlHelper.GetMultipleResultSets("Sp_Web_GetMenu", paramss).Tables(0)
+            Return dtable
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Function
+End Class
