@@ -18,7 +18,7 @@ Public Class SendAlertService
     Dim objAlertTrayService As AlertTrayService
     Dim ErrorHandler As Infrastructure.IErrorHandler
     Dim objEmailAccount As Infrastructure.EmailAccount
-    Dim SchedulerDL As DataAccessLayer.SchedulerDL
+    Dim SchedulerDL As SchedulerDL
     Dim _objMailMessage As MailMessage
     Dim _EmailAgent As Infrastructure.EmailAgent
     Dim _Exceptioncount As Integer
@@ -55,7 +55,7 @@ Public Class SendAlertService
     ''' <summary>
     ''' Only this overload sets EmailAccountDL, which both send methods use for email alerts.
     ''' </summary>
-    Public Sub New(ByVal objalertRepository As DataAccessLayer.AlertDL, ByVal objAlertQueue As AlertQueue, ByVal objEmailAccount As EmailAcountDL, ByVal objAlertTrayDL As AlertTrayDL, ByVal ObjSchedulerDL As DataAccessLayer.SchedulerDL, ByVal objScheduler As Scheduler)
+    Public Sub New(ByVal objalertRepository As AlertDL, ByVal objAlertQueue As AlertQueue, ByVal objEmailAccount As EmailAcountDL, ByVal objAlertTrayDL As AlertTrayDL, ByVal ObjSchedulerDL As SchedulerDL, ByVal objScheduler As Scheduler)
 
         Me.AlertQueue = objAlertQueue
         'Establish Service Connections for sending Alerts

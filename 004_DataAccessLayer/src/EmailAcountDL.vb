@@ -12,7 +12,7 @@ Public Class EmailAcountDL
     Public Function GetEmailAccountDetail(ByVal EmailAccountID As Integer) As EmailAccount
         ' Reads a single account. If no row comes back, Rows(0) throws.
         Dim dtEmailAccount As DataTable
-        Dim objSQLHelper As New SQLHelper
+        Dim objSQLHelper As New Infrastructure.SQLHelper
         Dim strProcedureName As String
         Dim arrParameters As Dictionary(Of String, Object)
         Dim objEmailAccount As EmailAccount
@@ -48,7 +48,7 @@ Public Class EmailAcountDL
         Dim objDs As New DataSet
         Dim objListEmailAccount As List(Of Object) = New List(Of Object)
         Dim strProcedureName As String = "SP_Web_GetEmailAccounts"
-        Dim objSQLHelper As New SQLHelper
+        Dim objSQLHelper As New Infrastructure.SQLHelper
         Dim objEmailAccount As New EmailAccount()
         Dim arrParameters As New Dictionary(Of String, Object)
 
@@ -83,7 +83,7 @@ Public Class EmailAcountDL
         Return objListEmailAccount
     End Function
     Public Function GetEmailAccountID(ByVal TrayID As Integer) As Integer
-        Dim objSQLHelper As New SQLHelper
+        Dim objSQLHelper As New Infrastructure.SQLHelper
         Dim strProcedureName As String = "SP_Web_GetEmailAccountID"
         Dim arrParameters As New Dictionary(Of String, Object)
         arrParameters.Add("@TrayID", TrayID)
@@ -97,7 +97,7 @@ Public Class EmailAcountDL
     ''' </summary>
     ''' <returns>intStatus</returns>
     Public Function InsertUpdateEmailAccount(ByVal EmailAccount As EmailAccount, ByVal UpdateFor As String, ByVal GUID As Integer) As Integer
-        Dim objSQLHelper As New SQLHelper
+        Dim objSQLHelper As New Infrastructure.SQLHelper
         Dim strProcedureName As String = "SP_Web_EmailAccountMasterInsertUpdate"
         Dim arrParameters As New Dictionary(Of String, Object)
         Dim listOutParameters As New List(Of String)
@@ -132,7 +132,7 @@ Public Class EmailAcountDL
     ''' </summary>
     Public Function GetAllLoginIDs() As DataTable
         ' The procedure is called with an empty parameter dictionary.
-        Dim objSQLHelper As New SQLHelper
+        Dim objSQLHelper As New Infrastructure.SQLHelper
         Dim strProcedureName As String = "SP_Web_GetLoginIDs"
         Dim arrParameters As New Dictionary(Of String, Object)
         Return objSQLHelper.GetSingleTableResultSet(strProcedureName, arrParameters, Nothing)

@@ -45,7 +45,7 @@ Public Class SqlHelper
     ''' <returns> Integer value signifying number of rows effected, -1 can be returned as a value in cases
     ''' where the Stored Procedure contains Select Statements containing single item. Incase the return value is
     ''' -1 then the results should be handled by ExecuteScalar of Command Object used in the Stored Procedure</returns>
-    Public Function ExecuteStoredProcedure(ByVal strSPName As String, ByRef params As Dictionary(Of String, Object), ByVal outParams As List(Of String)) As Integer
+    Public Function ExecuteStoredProcedure(ByVal strSPName As String, ByRef params As Dictionary(Of String, Object), Optional ByVal outParams As List(Of String) = Nothing) As Integer
 
         Try
             If mobjSqlConn.State = ConnectionState.Closed Then
@@ -203,7 +203,7 @@ Public Class SqlHelper
         End Try
     End Function
 
-    Public Function GetMultipleResultSets(ByVal strSqlSPName As String, ByRef params As Dictionary(Of String, Object)) As DataSet
+    Public Function GetMultipleResultSets(ByVal strSqlSPName As String, Optional ByRef params As Dictionary(Of String, Object) = Nothing) As DataSet
 
         Dim ds As DataSet
         Dim adap As SqlDataAdapter

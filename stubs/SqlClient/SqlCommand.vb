@@ -1,0 +1,94 @@
+' Stand-in for System.Data.SqlClient.SqlCommand: runs the stored procedure or text through
+' MySqlConnector on the local MariaDB server. A parameter that the procedure declares and the call
+' leaves out is sent as NULL, as SQL Server does for a parameter with a default.
+Imports System.IO
+Imports System.Text
+Imports System.Xml
+Imports MySqlConnector
+
+Namespace Global.System.Data.SqlClient
+
+    Public Class SqlCommand
+        Friend ReadOnly Inner As MySqlCommand
+        Public ReadOnly Property Parameters As SqlParameterCollection
+
+        Friend Sub New(ByVal connection As SqlConnection)
+            Inner = connection.Inner.CreateCommand()
+            Parameters = New SqlParameterCollection(Inner.Parameters)
+        End Sub
+
+        Public Property CommandType As CommandType
+            Get
+                Return Inner.CommandType
+            End Get
+            Set(ByVal value As CommandType)
+                Inner.CommandType = value
+            End Set
+        End Property
+
+        Public Property CommandText As String
+            Get
+                Return Inner.CommandText
+            End Get
+            Set(ByVal value As String)
+                Inner.CommandText = value
+            End Set
+        End Property
+
+        Public Property CommandTimeout As Integer
+            Get
+                Return Inner.CommandTimeout
+            End Get
+            Set(ByVal value As Integer)
+                Inner.CommandTimeout = value
+            End Set
+        End Property
+
+        Public Function ExecuteNonQuery() As Integer
+            Return SqlException.Translate(Function()
+                                              AddLeftOutParameters()
+                                              Return Inner.ExecuteNonQuery()
+                                          End Function)
+        End Function
+
+        Public Function ExecuteReader() As IDataReader
+            Return SqlException.Translate(Function()
+                                              AddLeftOutParameters()
+                                              Return Inner.ExecuteReader()
+                                          End Function)
+        End Function
+
+        ''' <summary>
+        ''' The procedure returns its XML as text in the first column; rows are joined in order.
+        ''' </summary>
+        Public Function ExecuteXmlReader() As XmlReader
+            Dim xml As New StringBuilder
+            Using reader As IDataReader = ExecuteReader()
+                While reader.Read()
+                    xml.Append(reader.GetValue(0))
+                End While
+            End Using
+            Return XmlReader.Create(New StringReader(xml.ToString()), New XmlReaderSettings With {.ConformanceLevel = ConformanceLevel.Fragment})
+        End Function
+
+        ''' <summary>
+        ''' Adds as NULL every parameter the stored procedure declares and the call does not give.
+        ''' </summary>
+        Friend Sub AddLeftOutParameters()
+            If Inner.CommandType <> CommandType.StoredProcedure Then Return
+            Dim declared As New List(Of String)
+            Using query As New MySqlCommand("SELECT PARAMETER_NAME FROM information_schema.PARAMETERS WHERE SPECIFIC_SCHEMA = DATABASE() AND SPECIFIC_NAME = @name AND PARAMETER_NAME IS NOT NULL", Inner.Connection)
+                query.Parameters.AddWithValue("@name", Inner.CommandText)
+                Using reader As MySqlDataReader = query.ExecuteReader()
+                    While reader.Read()
+                        declared.Add(reader.GetString(0))
+                    End While
+                End Using
+            End Using
+            For Each name As String In declared
+                If Not Inner.Parameters.Contains(name) Then Inner.Parameters.AddWithValue(name, DBNull.Value)
+            Next
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,35 @@
+Imports System.Configuration
+Imports System.Threading
+Imports BusinessLogicLayer
+Imports MySqlConnector
+
+''' <summary>
+''' Points the back end at the local test database, as a front end does at its start, and puts
+''' rows straight into it for what a test needs beside the business call it checks.
+''' </summary>
+Public Module TestDatabase
+    Public ReadOnly ConnectionString As String = ConfigurationManager.ConnectionStrings("HighriseAlertWebConnectionString").ConnectionString
+    Private lastGUID As Integer = Environment.ProcessId Mod 10000 * 1000
+
+    Sub New()
+        DBConnectionBL.SetConnectionString = ConnectionString
+    End Sub
+
+    ''' <summary>A GUID (tenant) of its own for each test, so tests never see each other's rows.</summary>
+    Public Function NewGUID() As Integer
+        Return Interlocked.Increment(lastGUID)
+    End Function
+
+    ''' <summary>Runs sql with values bound to @p0, @p1, ...</summary>
+    Public Sub Execute(ByVal sql As String, ByVal ParamArray values() As Object)
+        Using connection As New MySqlConnection(ConnectionString)
+            connection.Open()
+            Using command As New MySqlCommand(sql, connection)
+                For i As Integer = 0 To values.Length - 1
+                    command.Parameters.AddWithValue("@p" & i, values(i))
+                Next
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+End Module
