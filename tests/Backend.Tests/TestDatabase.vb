@@ -9,7 +9,7 @@ Imports MySqlConnector
 ''' </summary>
 Public Module TestDatabase
     Public ReadOnly ConnectionString As String = ConfigurationManager.ConnectionStrings("HighriseAlertWebConnectionString").ConnectionString
-    Private lastGUID As Integer = Environment.ProcessId Mod 10000 * 1000
+    Private lastGUID As Integer = (Environment.ProcessId Mod 100000) * 1000
 
     Sub New()
         DBConnectionBL.SetConnectionString = ConnectionString
