@@ -3,6 +3,7 @@ Imports BusinessLogicLayer
 Imports Infrastructure
 
 Public Class AlertDL
+    Implements IAlertRepository
 
     Private connectionString As String
 
@@ -13,7 +14,7 @@ Public Class AlertDL
     ''' Alert is untyped, so each member below is resolved at run time; a missing or misspelled
     ''' member fails only when this runs. Calling ToString on From_email requires it to be non-null.
     ''' </summary>
-    Public Function SaveAlert(ByVal Alert) As Integer
+    Public Function SaveAlert(ByVal Alert) As Integer Implements IAlertRepository.SaveAlert
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
@@ -61,7 +62,7 @@ Public Class AlertDL
         Return sqlHelp.ExecuteStoredProcedure(sp, parameterlist, Nothing)
     End Function
 
-    Public Function ClearDatabase() As Integer
+    Public Function ClearDatabase() As Integer Implements IAlertRepository.ClearDatabase
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
@@ -111,7 +112,7 @@ Public Class AlertDL
     ''' Alert is untyped, so Alert_Type is read by late binding and the object must also convert to
     ''' Alert in the chosen branch. An Alert_Type matching no case calls no procedure and returns 0.
     ''' </summary>
-    Public Function UpdateAlertStatus(ByVal Alert) As Integer
+    Public Function UpdateAlertStatus(ByVal Alert) As Integer Implements IAlertRepository.UpdateAlertStatus
         Dim result As Integer
         ' Email, AppPopup and WebCommunication share one status column set, so all three go
         ' through the email update; only SMS writes the separate SMS status and remark.
@@ -127,7 +128,7 @@ Public Class AlertDL
         End Select
         Return result
     End Function
-    Public Function EmailUnsubscribeInsert(ByVal Contact As Contact)
+    Public Function EmailUnsubscribeInsert(ByVal Contact As Contact) Implements IAlertRepository.EmailUnsubscribeInsert
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
@@ -142,7 +143,7 @@ Public Class AlertDL
         Return sqlHelp.ExecuteStoredProcedure(sp, parameterlist, Nothing)
 
     End Function
-    Public Function DNDNumbersInsert(ByVal Contact As Contact)
+    Public Function DNDNumbersInsert(ByVal Contact As Contact) Implements IAlertRepository.DNDNumbersInsert
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
@@ -159,7 +160,7 @@ Public Class AlertDL
 
     End Function
 
-    Public Function GetAlertsList(ByVal AlertQueue) As List(Of Object)
+    Public Function GetAlertsList(ByVal AlertQueue) As List(Of Object) Implements IAlertRepository.GetAlertsList
         Dim IS_SMS As Integer = 0
         Dim IS_EMAIL As Integer = 0
         Dim IS_POPUP As Integer = 0
@@ -238,7 +239,7 @@ Public Class AlertDL
         End If
         Return list
     End Function
-    Public Function GetAlertsListCount(ByVal AlertQueue As AlertQueue, ByVal GUID As Integer) As Integer
+    Public Function GetAlertsListCount(ByVal AlertQueue As AlertQueue, ByVal GUID As Integer) As Integer Implements IAlertRepository.GetAlertsListCount
         Dim IS_SMS As Integer = 0
         Dim IS_EMAIL As Integer = 0
         Dim IS_POPUP As Integer = 0
@@ -277,7 +278,7 @@ Public Class AlertDL
     ''' <summary>
     ''' GUID is an Integer here, the same value passed to sp_Web_GetAlertsCount.
     ''' </summary>
-    Public Function GetAlertTrayDetails(ByVal GUID As Integer) As DataTable
+    Public Function GetAlertTrayDetails(ByVal GUID As Integer) As DataTable Implements IAlertRepository.GetAlertTrayDetails
         Dim objsql As New SQLHelper
         objsql = New SQLHelper()
         Dim sp As String = "SP_Web_GetTrayDetails"
@@ -292,7 +293,7 @@ Public Class AlertDL
     ''' AlertQueue is untyped and its AlertType is passed through as is, with none of the flag
     ''' mapping used by GetAlertsList.
     ''' </summary>
-    Public Function CreateAlertsTempTables(ByVal AlertQueue)
+    Public Function CreateAlertsTempTables(ByVal AlertQueue) Implements IAlertRepository.CreateAlertsTempTables
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
@@ -307,7 +308,7 @@ Public Class AlertDL
     ''' Same untyped AlertQueue and raw AlertType as CreateAlertsTempTables; the two procedures
     ''' receive the same kind of value.
     ''' </summary>
-    Public Function UpdateAlertsBatch(ByVal AlertQueue)
+    Public Function UpdateAlertsBatch(ByVal AlertQueue) Implements IAlertRepository.UpdateAlertsBatch
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
@@ -322,7 +323,7 @@ Public Class AlertDL
     ''' The failure, queue and success counts differ only in procedure name; each takes one tray id
     ''' and returns a single value from GetSingleResult.
     ''' </summary>
-    Public Function GetAlertsFailure(ByVal TrayID As Integer)
+    Public Function GetAlertsFailure(ByVal TrayID As Integer) Implements IAlertRepository.GetAlertsFailure
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
@@ -333,7 +334,7 @@ Public Class AlertDL
         Return sqlHelp.GetSingleResult(sp, parameterlist, Nothing)
     End Function
 
-    Public Function GetAlertsInQueue(ByVal TrayID As Integer)
+    Public Function GetAlertsInQueue(ByVal TrayID As Integer) Implements IAlertRepository.GetAlertsInQueue
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
@@ -344,7 +345,7 @@ Public Class AlertDL
         Return sqlHelp.GetSingleResult(sp, parameterlist, Nothing)
     End Function
 
-    Public Function GetAlertsSuccess(ByVal TrayID As Integer)
+    Public Function GetAlertsSuccess(ByVal TrayID As Integer) Implements IAlertRepository.GetAlertsSuccess
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
@@ -359,7 +360,7 @@ Public Class AlertDL
     ''' AlertType is passed as a plain Integer, so the caller must supply the value the procedure
     ''' expects for the type to cancel.
     ''' </summary>
-    Public Function CancelAlerts(ByVal AlertType As Integer) As Integer
+    Public Function CancelAlerts(ByVal AlertType As Integer) As Integer Implements IAlertRepository.CancelAlerts
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)

@@ -5,11 +5,12 @@ Imports System.IO
 Imports BusinessLogicLayer
 
 Public Class AlertTrayDL
+    Implements IAlertTrayRepository
     ''' <summary>
     ''' Returns the new tray id when TrayId is 0 (insert), otherwise the discard-requested flag for
     ''' the existing tray. AlertTray is late-bound, so a misspelled member fails only at run time.
     ''' </summary>
-    Public Function InsertUpdate(ByVal AlertTray As Object) As Integer
+    Public Function InsertUpdate(ByVal AlertTray As Object) As Integer Implements IAlertTrayRepository.InsertUpdate
         Dim objHelper As New SQLHelper()
         Dim spname As String = "SP_Web_InsertUpdateAlertTray"
         Dim parameter As New Dictionary(Of String, Object)()
@@ -57,7 +58,7 @@ Public Class AlertTrayDL
         Return objHelper.GetSingleResult(spname, parameter, Nothing)
     End Function
 
-    Public Function CheckAlertTrayAvailability() As Boolean
+    Public Function CheckAlertTrayAvailability() As Boolean Implements IAlertTrayRepository.CheckAlertTrayAvailability
         Dim objhelper As New SQLHelper()
         Dim spName As String = "SP_Web_CheckTrayAvailability"
         Dim parameter As New Dictionary(Of String, Object)()
@@ -72,7 +73,7 @@ Public Class AlertTrayDL
     ''' Fills and returns the same object that was passed in. Only the first row is read, and with
     ''' no rows the object comes back unchanged.
     ''' </summary>
-    Public Function GetAlertTrayReport(ByVal AlertTray) As BusinessLogicLayer.AlertTray
+    Public Function GetAlertTrayReport(ByVal AlertTray) As BusinessLogicLayer.AlertTray Implements IAlertTrayRepository.GetAlertTrayReport
         Dim obi As New SQLHelper()
         Dim spname As String = "sp_webGetAlertTrayReport"
         Dim parameter As New Dictionary(Of String, Object)()
@@ -99,7 +100,7 @@ Public Class AlertTrayDL
     ''' Writes through the error-store connection carried by the logger, not the default one.
     ''' Returns the new error id, or 0 when anything inside the Try fails.
     ''' </summary>
-    Public Function SaveTrayException(ByVal ErrorLogger As Infrastructure.ErrorLogger) As Integer
+    Public Function SaveTrayException(ByVal ErrorLogger As Infrastructure.ErrorLogger) As Integer Implements IAlertTrayRepository.SaveTrayException
         Dim Hostname As String
         ' The host lookup sits outside the Try, so a DNS failure reaches the caller instead of
         ' being swallowed.
@@ -162,7 +163,7 @@ Public Class AlertTrayDL
     ''' <summary>
     ''' The procedure's single result is returned as this method's String value.
     ''' </summary>
-    Public Function GetHtmlFilePath1(ByVal TrayId As Integer) As String
+    Public Function GetHtmlFilePath1(ByVal TrayId As Integer) As String Implements IAlertTrayRepository.GetHtmlFilePath
         Dim objhelper As New SQLHelper()
         Dim spname As String = "SP_Web_GetHTMLFilePath"
         Dim paramCust As New Dictionary(Of String, Object)()
@@ -173,7 +174,7 @@ Public Class AlertTrayDL
     End Function
 
 
-    Public Function UpdateAlertTray(ByVal TrayId As Integer, ByVal UpdateFor As Integer, ByVal AlertType As Integer)
+    Public Function UpdateAlertTray(ByVal TrayId As Integer, ByVal UpdateFor As Integer, ByVal AlertType As Integer) Implements IAlertTrayRepository.UpdateAlertTray
         Dim objhelper As New SQLHelper()
         Dim spname As String = "sp_web_UpdateAlertTray"
         Dim paramCust As New Dictionary(Of String, Object)()
@@ -185,7 +186,7 @@ Public Class AlertTrayDL
     ''' <summary>
     ''' Overwrites the pending count for one tray with the given value.
     ''' </summary>
-    Public Function UpdatePendingAlertTray(ByVal TrayId As Integer, ByVal Pending As Integer)
+    Public Function UpdatePendingAlertTray(ByVal TrayId As Integer, ByVal Pending As Integer) Implements IAlertTrayRepository.UpdatePendingAlertTray
         Dim objhelper As New SQLHelper()
         Dim spname As String = "SP_Web_UpdatePendingAlerts"
         Dim paramCust As New Dictionary(Of String, Object)()
@@ -195,7 +196,7 @@ Public Class AlertTrayDL
         Return (isAdded)
     End Function
 
-    Public Function DiscardAlertTray(ByVal TrayId As Integer)
+    Public Function DiscardAlertTray(ByVal TrayId As Integer) Implements IAlertTrayRepository.DiscardAlertTray
         Dim objhelper As New SQLHelper()
         Dim spname As String = "SP_Web_DiscardAlertTray"
         Dim paramCust As New Dictionary(Of String, Object)()
@@ -204,7 +205,7 @@ Public Class AlertTrayDL
         Return (isAdded)
     End Function
 
-    Public Function AddEmbededImageToTray(ByVal Image) As Integer
+    Public Function AddEmbededImageToTray(ByVal Image) As Integer Implements IAlertTrayRepository.AddEmbededImageToTray
         Dim objhelper As New SQLHelper()
         Dim spname As String = "Sp_Web_InsertEmbeddeImage"
         Dim paramCust As New Dictionary(Of String, Object)()
@@ -226,7 +227,7 @@ Public Class AlertTrayDL
     ''' Reads only the first image row for the tray. With no rows it returns an EmbeddeImage with
     ''' default members, never Nothing.
     ''' </summary>
-    Public Function GetEmbededImageForTray(ByVal TrayID As Integer)
+    Public Function GetEmbededImageForTray(ByVal TrayID As Integer) Implements IAlertTrayRepository.GetEmbededImageForTray
         Dim objhelper As New SQLHelper()
         Dim spname As String = "Sp_Web_GetEmbeddeImage"
         Dim paramCusts As New Dictionary(Of String, Object)()

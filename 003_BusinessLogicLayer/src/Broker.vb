@@ -135,6 +135,27 @@ Public Class Broker
         End Set
     End Property
 
+    ''' <summary>
+    ''' Id and Name are Broker_id and Broker_Name under the names the lists of the front end bind to.
+    ''' </summary>
+    Public Property Id() As Integer
+        Get
+            Return brokerId
+        End Get
+        Set(ByVal value As Integer)
+            brokerId = value
+        End Set
+    End Property
+
+    Public Property Name() As String
+        Get
+            Return brokerName
+        End Get
+        Set(ByVal value As String)
+            brokerName = value
+        End Set
+    End Property
+
     Public Property Broker_PH() As String
         Get
             Return brokerPH

@@ -5,8 +5,8 @@ Imports EntityFramework
 ''' </summary>
 Public Interface IAlertRepository
 
-    Function SaveAlert(ByVal Alert As Alert) As Integer
-    Function UpdateAlertStatus(ByVal Alert As Alert) As Integer
+    Function SaveAlert(ByVal Alert) As Integer
+    Function UpdateAlertStatus(ByVal Alert) As Integer
     Function ClearDatabase() As Integer
     ''' <summary>
     ''' With no As clause, this member and the similar ones below return Object.
@@ -16,14 +16,14 @@ Public Interface IAlertRepository
     Function CancelAlerts(ByVal AlertType As Integer) As Integer
 
 #Region "View Alert"
-    Function GetAlertsList(ByVal AlertQueue As AlertQueue) As List(Of Alert)
-    Function GetAlertsListCount(ByVal AlertQueue As AlertQueue) As Integer
-    Function GetAlertTrayDetails() As DataTable
+    Function GetAlertsList(ByVal AlertQueue) As List(Of Object)
+    Function GetAlertsListCount(ByVal AlertQueue As AlertQueue, ByVal GUID As Integer) As Integer
+    Function GetAlertTrayDetails(ByVal GUID As Integer) As DataTable
     Function GetAlertsInQueue(ByVal TrayID As Integer)
     Function GetAlertsSuccess(ByVal TrayID As Integer)
     Function GetAlertsFailure(ByVal TrayID As Integer)
-    Function CreateAlertsTempTables(ByVal AlertQueue As AlertQueue)
-    Function UpdateAlertsBatch(ByVal AlertQueue As AlertQueue)
+    Function CreateAlertsTempTables(ByVal AlertQueue)
+    Function UpdateAlertsBatch(ByVal AlertQueue)
 #End Region
 
 End Interface

@@ -3,9 +3,9 @@ Imports EntityFramework
 ''' Repository contract for alert trays, their logged exceptions and embedded images.
 ''' </summary>
 Public Interface IAlertTrayRepository
-    Function InsertUpdate(ByVal AlertTray As AlertTray) As Integer
+    Function InsertUpdate(ByVal AlertTray As Object) As Integer
     Function CheckAlertTrayAvailability() As Boolean
-    Function GetAlertTrayReport(ByVal AlertTray As AlertTray) As AlertTray
+    Function GetAlertTrayReport(ByVal AlertTray) As AlertTray
     Function SaveTrayException(ByVal ErrorLogger As Infrastructure.ErrorLogger) As Integer
     Function GetHtmlFilePath(ByVal TrayId As Integer) As String
     ''' <summary>
@@ -14,6 +14,6 @@ Public Interface IAlertTrayRepository
     Function UpdateAlertTray(ByVal TrayId As Integer, ByVal UpdateFor As Integer, ByVal AlertType As Integer)
     Function UpdatePendingAlertTray(ByVal TrayId As Integer, ByVal Pending As Integer)
     Function DiscardAlertTray(ByVal TrayId As Integer)
-    Function AddEmbededImageToTray(ByVal Image As EmbeddeImage) As Integer
-    Function GetEmbededImageForTray(ByVal TrayID As Integer) As EmbeddeImage
+    Function AddEmbededImageToTray(ByVal Image) As Integer
+    Function GetEmbededImageForTray(ByVal TrayID As Integer)
 End Interface

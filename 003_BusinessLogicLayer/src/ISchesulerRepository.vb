@@ -3,8 +3,8 @@ Imports EntityFramework
 ''' Implementers must use this type name exactly as spelled.
 ''' </summary>
 Public Interface ISchesulerRepository
-    Function InsertUpdate(ByVal Scheduler As Scheduler) As Integer
-    Function GetSchedulerReport(ByVal Scheduler As Scheduler, ByVal FromDate As Date, ByVal ToDate As Date, ByVal pageIndex As Integer, ByVal pageSize As Integer) As List(Of Object)
+    Function InsertUpdate(ByVal Scheduler) As Integer
+    Function GetSchedulerReport(ByVal Scheduler As Scheduler, ByVal FromDate As Date, ByVal ToDate As Date, ByVal pageIndex As Integer, ByVal pageSize As Integer, ByVal GUID As Integer) As List(Of Object)
     ''' <summary>
     ''' With no As clause, this member returns Object.
     ''' </summary>

@@ -4,6 +4,7 @@ Imports Infrastructure
 ''' Writes scheduler run records and pages through them using stored procedures.
 ''' </summary>
 Public Class SchedulerDL
+    Implements ISchesulerRepository
 
     Dim connectionString As String
     Public Sub New()
@@ -14,7 +15,7 @@ Public Class SchedulerDL
     ''' The parameter has no declared type, so it is Object and its members are bound at run time. A
     ''' missing member fails only when this runs, not at compile time.
     ''' </summary>
-    Public Function InsertUpdate(Scheduler) As Integer
+    Public Function InsertUpdate(Scheduler) As Integer Implements ISchesulerRepository.InsertUpdate
         Dim objSqlHelper As New SQLHelper()
         Dim strSPName As String = "SP_Web_InsertUpdateSchedulerLog"
         Dim dictParam As New Dictionary(Of String, Object)()
@@ -33,14 +34,14 @@ Public Class SchedulerDL
 
     End Function
 
-    Public Function UpdateSchedulerStatus(ByVal Scheduler As Scheduler)
+    Public Function UpdateSchedulerStatus(ByVal Scheduler As Scheduler) Implements ISchesulerRepository.UpdateSchedulerStatus
     End Function
 
     ''' <summary>
     ''' Returns a two-item list. Item 0 is the List(Of Scheduler) for the requested page, and item 1
     ''' is the total count as an Integer.
     ''' </summary>
-    Public Function GetSchedulerReport(ByVal Scheduler As Scheduler, ByVal FromDate As Date, ByVal ToDate As Date, ByVal pageIndex As Integer, ByVal pageSize As Integer, ByVal GUID As Integer) As List(Of Object)
+    Public Function GetSchedulerReport(ByVal Scheduler As Scheduler, ByVal FromDate As Date, ByVal ToDate As Date, ByVal pageIndex As Integer, ByVal pageSize As Integer, ByVal GUID As Integer) As List(Of Object) Implements ISchesulerRepository.GetSchedulerReport
         Dim ds As New DataSet()
         Dim scheduleList As New List(Of Scheduler)
         Dim dictObj As New List(Of Object)()

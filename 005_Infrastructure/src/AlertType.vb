@@ -6,5 +6,7 @@ Public Enum AlertType
     Email = 2
     HTMLEmail = 3
     EmbeddedEmail = 4
+    AppPopup = 5
+    WebCommunication = 6
 
 End Enum

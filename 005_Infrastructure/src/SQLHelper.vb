@@ -44,7 +44,7 @@ Public Class SQLHelper
     ''' Returns the ExecuteNonQuery count, which is -1 when the procedure reports no row counts.
     ''' Every name in outParams must exactly equal a key in params, or the copy-back below fails.
     ''' </summary>
-    Public Function ExecuteStoredProcedure(ByVal strSPName As String, ByRef params As Dictionary(Of String, Object), ByVal outParams As List(Of String)) As Integer
+    Public Function ExecuteStoredProcedure(ByVal strSPName As String, ByRef params As Dictionary(Of String, Object), Optional ByVal outParams As List(Of String) = Nothing) As Integer
         Try
             If mobjSQLConn.State = ConnectionState.Closed Then mobjSQLConn.Open()
             Dim command As SqlCommand = mobjSQLConn.CreateCommand
@@ -94,7 +94,7 @@ Public Class SQLHelper
     ''' <summary>
     ''' Same contract as ExecuteStoredProcedure, but it times out after 60 seconds.
     ''' </summary>
-    Public Function ExecuteXMLStoredProcedure(ByVal strSPName As String, ByRef params As Dictionary(Of String, Object), ByVal outParams As List(Of String)) As Integer
+    Public Function ExecuteXMLStoredProcedure(ByVal strSPName As String, ByRef params As Dictionary(Of String, Object), Optional ByVal outParams As List(Of String) = Nothing) As Integer
         Try
             If mobjSQLConn.State = ConnectionState.Closed Then mobjSQLConn.Open()
             Dim command As SqlCommand = mobjSQLConn.CreateCommand
@@ -244,7 +244,7 @@ Public Class SQLHelper
     ''' <summary>
     ''' Used to return all result sets from SP
     ''' </summary>
-    Public Function GetMultipleResultSets(ByVal strSQlSPName As String, ByRef params As Dictionary(Of String, Object), Optional ByVal outParams As List(Of String) = Nothing) As DataSet
+    Public Function GetMultipleResultSets(ByVal strSQlSPName As String, Optional ByRef params As Dictionary(Of String, Object) = Nothing, Optional ByVal outParams As List(Of String) = Nothing) As DataSet
         ' Each result set becomes one table, in order (Table, Table1, ...). Fill leaves the
         ' already open connection open, and Finally closes it.
         Try

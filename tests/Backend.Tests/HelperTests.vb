@@ -1,0 +1,59 @@
+Imports System.Configuration
+Imports BusinessLogicLayer
+Imports Infrastructure
+Imports Xunit
+
+Public Class EncryptionTests
+    <Fact>
+    Public Sub EncryptedIdDecryptsToTheSameText()
+        Dim encryption As New EncryptionBLL()
+        Dim encrypted As String = encryption.Encryptdata("Enquiry 42/Pune")
+        Assert.NotEqual("Enquiry 42/Pune", encrypted)
+        Assert.Equal("Enquiry 42/Pune", encryption.Decryptdata(encrypted))
+    End Sub
+End Class
+
+Public Class WebMessageBoxTests
+    <Fact>
+    Public Sub EachMethodReturnsItsScript()
+        Assert.Equal("<script>window.alert('Saved ""A"" to C  temp')</script>", WebMessageBox.ShowMessageBox("Saved 'A' to C:\temp"))
+        Assert.Equal("<script language=""vbscript"" type=""text/vbscript"" >MsgBox ""Say 'hi'  now""," & CInt(MsgBoxStyle.Information) & ", ""Title""</script>",
+                     WebMessageBox.ShowMessageBox("Say ""hi"": now", True, MsgBoxStyle.Information, "Title"))
+        Assert.Equal("<script>  var strResult = window.confirm('Delete ""Pune""?');  document.forms[0].action = 'City.aspx?Response='+ strResult + ''; " &
+                     "  document.forms[0].submit(); </script>", WebMessageBox.ShowConfirmation("Delete: 'Pune'?", "City.aspx"))
+        Assert.Equal("<script>  var strResult = window.confirm('Follow up?');  document.forms[0].action = 'Followup.aspx?Response='+ strResult + '&ProspectOwnerID=7'; " &
+                     "  document.forms[0].submit(); </script>", WebMessageBox.ShowFollowupConfirmation("Follow up?", "Followup.aspx", "7"))
+    End Sub
+End Class
+
+Public Class SMSConstraintTests
+    Private Shared Sub SetBlockedHours(ByVal fromHour As Integer, ByVal toHour As Integer)
+        Dim config As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
+        config.AppSettings.Settings.Remove("SMSBlockFromTime")
+        config.AppSettings.Settings.Remove("SMSBlockToTime")
+        config.AppSettings.Settings.Add("SMSBlockFromTime", fromHour.ToString())
+        config.AppSettings.Settings.Add("SMSBlockToTime", toHour.ToString())
+        config.Save()
+        ConfigurationManager.RefreshSection("appSettings")
+    End Sub
+
+    <Fact>
+    Public Sub BlocksOnlyHoursStrictlyBetweenTheBounds()
+        Dim hour As Integer = Date.Now.Hour
+        SetBlockedHours(hour - 1, hour + 1)
+        Assert.False(New SMSConstraint().IsSMSAllowed())
+        SetBlockedHours(hour, hour + 2)
+        Assert.True(New SMSConstraint().IsSMSAllowed())
+        SetBlockedHours(hour - 2, hour)
+        Assert.True(New SMSConstraint().IsSMSAllowed())
+    End Sub
+End Class
+
+Public Class HTMLEmailBodyComposerTests
+    <Fact>
+    Public Sub WrapsTheMessageInHtmlWithLineBreaks()
+        Dim composer As IEmailBodyComposer = New HTMLEmailBodyComposer()
+        Assert.Equal("<html><body><p>Dear Ann,<br/>Your site visit is on Monday.</p></body></html>",
+                     composer.PrepareEmailBody("Dear Ann," & vbCrLf & "Your site visit is on Monday."))
+    End Sub
+End Class
