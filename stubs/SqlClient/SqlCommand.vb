@@ -73,9 +73,11 @@ Namespace Global.System.Data.SqlClient
 
         ''' <summary>
         ''' Adds as NULL every parameter the stored procedure declares and the call does not give.
+        ''' A name written in brackets, as SQL Server allows ("[SP_Name]"), is called without them.
         ''' </summary>
         Friend Sub AddLeftOutParameters()
             If Inner.CommandType <> CommandType.StoredProcedure Then Return
+            Inner.CommandText = Inner.CommandText.Trim("["c, "]"c)
             Dim declared As New List(Of String)
             Using query As New MySqlCommand("SELECT PARAMETER_NAME FROM information_schema.PARAMETERS WHERE SPECIFIC_SCHEMA = DATABASE() AND SPECIFIC_NAME = @name AND PARAMETER_NAME IS NOT NULL", Inner.Connection)
                 query.Parameters.AddWithValue("@name", Inner.CommandText)
