@@ -32,4 +32,21 @@ Public Module TestDatabase
             End Using
         End Using
     End Sub
+
+    ''' <summary>Reads back the rows of sql, with values bound to @p0, @p1, ...</summary>
+    Public Function Query(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
+        Using connection As New MySqlConnection(ConnectionString)
+            connection.Open()
+            Using command As New MySqlCommand(sql, connection)
+                For i As Integer = 0 To values.Length - 1
+                    command.Parameters.AddWithValue("@p" & i, values(i))
+                Next
+                Dim table As New DataTable
+                Using reader As MySqlDataReader = command.ExecuteReader()
+                    table.Load(reader)
+                End Using
+                Return table
+            End Using
+        End Using
+    End Function
 End Module
