@@ -101,12 +101,6 @@ CREATE TABLE FollowupMode (
 
 DELIMITER //
 
--- The cities of the tenant (MasterotherinfoDL.GetAllCity).
-CREATE PROCEDURE SP_Web_GetCity(IN GUID INT)
-BEGIN
-  SELECT c.City_Id, c.City FROM City c WHERE c.GUID = GUID ORDER BY c.City;
-END //
-
 -- Adds the record when Id1 is 0, else renames it, in the master that tag picks.
 CREATE PROCEDURE Sp_Master_InsertUpdate(IN Id1 INT, IN Id2 INT, IN Desc1 VARCHAR(200), IN Desc2 VARCHAR(500),
   IN Desc3 VARCHAR(500), IN Desc4 VARCHAR(500), IN Desc5 VARCHAR(500), IN Desc6 VARCHAR(500),

@@ -18,3 +18,14 @@ CREATE TABLE IF NOT EXISTS Followup (
   FollowupMode_Id INT NOT NULL DEFAULT 0,
   GUID INT NOT NULL DEFAULT 0
 );
+
+DELIMITER //
+
+-- The cities of the tenant (MasterotherinfoDL.GetAllCity). Also called by FinanceDL and
+-- MediaTransactionDL; its home is city.sql (issue 4), so it is made here only when missing.
+CREATE PROCEDURE IF NOT EXISTS SP_Web_GetCity(IN GUID INT)
+BEGIN
+  SELECT c.City_Id, c.City FROM City c WHERE c.GUID = GUID ORDER BY c.City;
+END //
+
+DELIMITER ;

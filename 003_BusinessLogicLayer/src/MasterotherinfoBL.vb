@@ -40,7 +40,7 @@ Public Class MasterotherinfoBL
                                              ByVal intCityId As Integer, ByVal intGUID As Integer) As Integer
 
 
-        objMasterinfoDL.InsertUpdateRecord(intId, intId2, strDec1, strDec2, strDec3, strDec4, strDec5, strDec6, strCreatedBy, dtCreatedDate, inttag, intCityId, intGUID)
+        Return objMasterinfoDL.InsertUpdateRecord(intId, intId2, strDec1, strDec2, strDec3, strDec4, strDec5, strDec6, strCreatedBy, dtCreatedDate, inttag, intCityId, intGUID)
 
     End Function
 
