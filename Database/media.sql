@@ -204,10 +204,12 @@ BEGIN
   SELECT l.Location_Id, l.Location, l.City_Id FROM Location l WHERE l.GUID = GUID ORDER BY l.Location;
 END //
 
+-- Parent_id 0: the brokers placed straight under the category; else the brokers under that broker.
 CREATE PROCEDURE SP_web_GetBrokersList(IN Broker_Category_id INT, IN Parent_id INT, IN GUID INT)
 BEGIN
   SELECT b.Broker_Id, b.Broker_Name, b.Tree_Id, b.Parent_Id FROM Broker b
-    WHERE b.Broker_Category_Id = Broker_Category_id AND b.Parent_Id = Parent_id AND b.GUID = GUID
+    WHERE b.Broker_Category_Id = Broker_Category_id AND b.GUID = GUID
+      AND IF(Parent_id = 0, b.Parent_is_Category = 1, b.Parent_is_Category = 0 AND b.Parent_Id = Parent_id)
     ORDER BY b.Broker_Name;
 END //
 
