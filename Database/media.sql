@@ -688,7 +688,7 @@ END //
 -- The projects a source can be given to.
 CREATE PROCEDURE SP_GetMasterForAdvertisment()
 BEGIN
-  SELECT p.Project_Id, p.ProjectName FROM Project p ORDER BY p.ProjectName;
+  SELECT p.Project_Id, p.Project FROM Project p ORDER BY p.Project;
 END //
 
 CREATE PROCEDURE SP_Sourceproject_Insert(IN sourceId INT, IN projectId INT)
@@ -706,7 +706,7 @@ END //
 CREATE PROCEDURE Sp_GetSource(IN sourceId INT)
 BEGIN
   SELECT s.Source_Id, s.Source, s.Date, s.Is_Active, s.Remark FROM Source s WHERE s.Source_Id = sourceId;
-  SELECT sp.Project_Id, p.ProjectName FROM SourceProject sp LEFT JOIN Project p ON p.Project_Id = sp.Project_Id
+  SELECT sp.Project_Id, p.Project FROM SourceProject sp LEFT JOIN Project p ON p.Project_Id = sp.Project_Id
     WHERE sp.Source_Id = sourceId ORDER BY sp.Project_Id;
 END //
 
