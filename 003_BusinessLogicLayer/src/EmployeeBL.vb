@@ -106,7 +106,7 @@ Public Class EmployeeBL
     Public Function GetEmployeeForEdit(ByVal intEmployeeId As Integer, ByVal intGUID As Integer) As DataTable
         Dim objDataTable As DataTable
         Dim mDictParameters As New Dictionary(Of String, Object)
-        mDictParameters.Add("@employee_id", intEmployeeId)
+        mDictParameters.Add("@EmployeeID", intEmployeeId)
         mDictParameters.Add("@GUID", intGUID)
 
         objDataTable = mobjEmployeeDL.GetEmployeeForEdit(mDictParameters)

@@ -27,7 +27,7 @@ Public Class EmployeeDL
         Return mobjSQlHelper.GetMultipleResultSets("Sp_Web_GetAllemployee", params).Tables(0)
     End Function
     Public Function GetEmployeeForEdit(ByVal params As Dictionary(Of String, Object)) As DataTable
-        Return mobjSQlHelper.GetMultipleResultSets("SP_Web_Get_Employees", Nothing).Tables(0)
+        Return mobjSQlHelper.GetMultipleResultSets("SP_Web_Get_Employees", params).Tables(0)
     End Function
     Public Function GetAllEmployees(ByVal intGUID As Integer) As DataSet
 

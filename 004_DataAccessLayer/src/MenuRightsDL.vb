@@ -90,6 +90,6 @@ Public Class MenuRightsDL
     Public Function LoginInsert(ByVal params As Dictionary(Of String, Object)) As Integer
         Dim StoredProcName As String
         StoredProcName = "Sp_Login_InsertUpdate"
-        objSqlHelper.ExecuteStoredProcedure(StoredProcName, params, Nothing)
+        Return objSqlHelper.ExecuteStoredProcedure(StoredProcName, params, Nothing)
     End Function
 End Class
