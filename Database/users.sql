@@ -57,7 +57,7 @@ CREATE TABLE EmployeeGroup (
   GUID INT NOT NULL DEFAULT 0
 );
 
--- Login_Id is the employee's web login (read back as LoginWeb_Id); Parent_Id the employee above
+-- Login_Id is the employee's web login (handed over and read back as LoginWeb_Id, '' for none); Parent_Id the employee above
 -- in the sales tree, Tree_Id the employee's place in it.
 CREATE TABLE Employee (
   Employee_Id INT AUTO_INCREMENT PRIMARY KEY,
@@ -243,18 +243,18 @@ END //
 
 CREATE PROCEDURE SP_WEB_Employee_Insert(IN Emp_id INT, IN EmpNm VARCHAR(100), IN EmpPH VARCHAR(50),
   IN EmpAdd VARCHAR(255), IN Desi VARCHAR(100), IN Employee_Mobile VARCHAR(50), IN CTC DECIMAL(18,2),
-  IN LoginWeb_Id INT, IN Parent_Id INT, IN Created_By VARCHAR(100), IN Created_Date DATETIME,
+  IN LoginWeb_Id VARCHAR(100), IN Parent_Id INT, IN Created_By VARCHAR(100), IN Created_Date DATETIME,
   IN Group_Id INT, IN Tree_Id VARCHAR(100), IN GUID INT)
 BEGIN
   IF Emp_id = 0 THEN
     INSERT INTO Employee (Employee_Name, Employee_Ph, Employee_Address, Designation, Employee_Mobile, CTC,
       Login_Id, Parent_Id, Created_By, Created_Date, Group_Id, Tree_Id, GUID)
-    VALUES (EmpNm, EmpPH, EmpAdd, Desi, Employee_Mobile, COALESCE(CTC, 0), LoginWeb_Id, Parent_Id,
+    VALUES (EmpNm, EmpPH, EmpAdd, Desi, Employee_Mobile, COALESCE(CTC, 0), NULLIF(LoginWeb_Id, ''), Parent_Id,
       COALESCE(Created_By, ''), COALESCE(Created_Date, NOW()), COALESCE(Group_Id, 0), Tree_Id, GUID);
   ELSE
     UPDATE Employee e SET e.Employee_Name = EmpNm, e.Employee_Ph = EmpPH, e.Employee_Address = EmpAdd,
       e.Designation = Desi, e.Employee_Mobile = Employee_Mobile, e.CTC = COALESCE(CTC, 0),
-      e.Login_Id = LoginWeb_Id, e.Parent_Id = Parent_Id, e.Group_Id = COALESCE(Group_Id, 0), e.Tree_Id = Tree_Id
+      e.Login_Id = NULLIF(LoginWeb_Id, ''), e.Parent_Id = Parent_Id, e.Group_Id = COALESCE(Group_Id, 0), e.Tree_Id = Tree_Id
     WHERE e.Employee_Id = Emp_id;
   END IF;
 END //
@@ -298,12 +298,12 @@ END //
 -- AddEmployee's procedure: adds an employee and hands its new id back in Emp_id.
 CREATE PROCEDURE SP_Employee_Insert(INOUT Emp_id INT, IN EmpNm VARCHAR(100), IN EmpPH VARCHAR(50),
   IN EmpAdd VARCHAR(255), IN Desi VARCHAR(100), IN Employee_Mobile VARCHAR(50), IN CTC DECIMAL(18,2),
-  IN LoginWeb_Id INT, IN Parent_Id INT, IN Created_By VARCHAR(100), IN Created_Date DATETIME,
+  IN LoginWeb_Id VARCHAR(100), IN Parent_Id INT, IN Created_By VARCHAR(100), IN Created_Date DATETIME,
   IN Group_Id INT, IN Tree_Id VARCHAR(100), IN GUID INT)
 BEGIN
   INSERT INTO Employee (Employee_Name, Employee_Ph, Employee_Address, Designation, Employee_Mobile, CTC,
     Login_Id, Parent_Id, Created_By, Created_Date, Group_Id, Tree_Id, GUID)
-  VALUES (EmpNm, EmpPH, EmpAdd, Desi, Employee_Mobile, COALESCE(CTC, 0), LoginWeb_Id, Parent_Id,
+  VALUES (EmpNm, EmpPH, EmpAdd, Desi, Employee_Mobile, COALESCE(CTC, 0), NULLIF(LoginWeb_Id, ''), Parent_Id,
     COALESCE(Created_By, ''), COALESCE(Created_Date, NOW()), COALESCE(Group_Id, 0), Tree_Id, COALESCE(GUID, 0));
   SET Emp_id = LAST_INSERT_ID();
 END //
