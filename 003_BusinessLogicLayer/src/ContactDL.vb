@@ -262,10 +262,10 @@ Public Class ContactDL
         Dim delete As Boolean = False
         Dim ds As New DataSet
         Dim parameter As Dictionary(Of String, Object)
-        Dim spName As String = ""
+        Dim spName As String = "SP_Web_ContactTypeIsUsed"
         Dim helper As New SQLHelper()
         parameter = New Dictionary(Of String, Object)()
-        parameter.Add("@", contactTypeId)
+        parameter.Add("@id", contactTypeId)
         ds = helper.GetMultipleResultSets(spName, parameter)
         If Not IsNothing(ds) Then
             If ds.Tables(0).Rows.Count > 0 Then

@@ -1,0 +1,236 @@
+Imports BusinessLogicLayer
+Imports DataAccessLayer
+Imports Infrastructure
+Imports Xunit
+
+Public Class AlertsTests
+    Private ReadOnly guid As Integer = TestDatabase.NewGUID()
+    Private ReadOnly tag As String = "t" & guid
+
+    Private Function NewId(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
+        Return CInt(TestDatabase.Query(sql & "; SELECT LAST_INSERT_ID()", values).Rows(0)(0))
+    End Function
+
+    Private Function NewCategory(ByVal name As String) As Integer
+        Return NewId("INSERT INTO ContactCategory (Name, GUID) VALUES (@p0, @p1)", name, guid)
+    End Function
+
+    Private Function TypeId(ByVal name As String) As Integer
+        Return CInt(TestDatabase.Query("SELECT Type_Id FROM ContactType WHERE Type_Name = @p0 AND GUID = @p1", name, guid).Rows(0)(0))
+    End Function
+
+    Private Function ImportContact(ByVal name As String, ByVal mobile As String, ByVal email As String, Optional ByVal category1 As Integer = 0) As Integer
+        Dim contact As New Contact With {.Name = name, .MobileNo = mobile, .EmailId = email, .Category1 = category1, .Birth_Date = "1990-12-25"}
+        Return New ContactService(New ContactDL()).ImportExcelRowWise(contact, guid)
+    End Function
+
+    Private Function NewEmailAccount(ByVal address As String) As Integer
+        Dim account As New EmailAccount With {.EMailID = address, .EmailPassword = "secret", .DisplayName = "Sales", .Subject = "News",
+            .MyMailServer = "127.0.0.1", .MyMailServerPort = "2525", .SSLEnable = "False", .DefaultCredinatial = "False",
+            .SMTPDeliveryMethod = "Network", .LoginId = tag, .AccessTo = 0}
+        Return New EmailAccountService(New EmailAcountDL(), account).RegisterEmailAccount("All", guid)
+    End Function
+
+    Private Function NewAlert() As Alert
+        Return New Alert With {.From_email = "sales@example.test", .Name = "", .To_email = "", .To_Mobile = "", .Alert_Type = 2, .Is_Mail = 1,
+            .emailsubject = "Launch", .email_msg = "Hello", .Module_Name = "Marketing", .Submittedby = tag,
+            .Submit_date = Now, .schedule_date = Now, .Sent_Date = Now, .Close_Date = Now}
+    End Function
+
+    Private Function BookTray(ByVal total As Integer) As AlertTray
+        Dim tray As New AlertTray With {.Type = 2, .TotalRecordsForTray = total, .EmailAccountID = NewEmailAccount(tag & "-" & total & "@example.test"), .ProcessedBy = tag}
+        tray.BookAlertTray(New AlertTrayDL())
+        Return tray
+    End Function
+
+    <Fact>
+    Public Sub KeepsContactTypesByCategory()
+        Dim service As New ContactService(New ContactDL())
+        Dim buyers As Integer = NewCategory("Buyers")
+        Dim trade As Integer = NewCategory("Trade")
+        service.InsertContactType(New ContactType With {.TypeName = "Investor", .CategoryId = buyers})
+        service.InsertContactType(New ContactType With {.TypeName = "Family", .CategoryId = buyers})
+        service.InsertContactType(New ContactType With {.TypeName = "Vendor", .CategoryId = trade})
+        service.UpdateContactType(New ContactType With {.ContactTypeId = TypeId("Vendor"), .TypeName = "Supplier", .CategoryId = trade})
+        service.DeleteContactType(TypeId("Family"))
+
+        Dim page As List(Of Object) = service.GetContactTypeMaster(0, 1, guid)
+        Assert.Equal("Investor", CType(page(0), List(Of ContactType)).Single().TypeName)
+        Assert.Equal(2, CInt(page(1)))
+        Assert.Equal({"Buyers", "Trade"}, CType(service.GetCategoryMaster(guid)(0), List(Of ContactCategory)).Select(Function(c) c.CategoryName))
+        Dim byCategory As List(Of Object) = service.GetContactTypeCategoryWise(guid)
+        Assert.Equal({"Investor", "Supplier"}, byCategory.Select(Function(l) CType(l, List(Of ContactType)).Single().TypeName))
+        Assert.Equal({"Not Assigned", "Supplier"}, CType(service.GetcontactTypeFromCategory(trade)(0), List(Of ContactType)).Select(Function(t) t.TypeName))
+    End Sub
+
+    <Fact>
+    Public Sub ImportsAndPicksContacts()
+        Dim service As New ContactService(New ContactDL())
+        Dim investor As Integer = NewId("INSERT INTO ContactType (Type_Name, Category_Id, GUID) VALUES ('Investor', 0, @p0)", guid)
+        ImportContact("Asha", "9800000001", "asha@example.test", investor)
+        ImportContact("Ravi", "9800000002", "ravi@example.test", investor)
+        ImportContact("Meena", "9800000003", "meena@example.test")
+        Assert.Contains("Mobile", service.GetContactsTableMap().AsEnumerable().Select(Function(r) r.Field(Of String)("ColumnName")))
+        Assert.Equal("1990-12-25", CDate(TestDatabase.Query("SELECT Birth_Date FROM Contact WHERE Name = 'Asha' AND GUID = @p0", guid).Rows(0)(0)).ToString("yyyy-MM-dd"))
+
+        Dim alerts As New AlertService()
+        Dim byType As List(Of Object) = alerts.GetContactListForDatabase(New ContactDL(), New Contactchecklist With {.ISDatabase = 1, .CategoryList1 = CStr(investor)}, 0, 10, 2, guid)
+        Assert.Equal({"asha@example.test", "ravi@example.test"}, CType(byType(0), List(Of Contact)).Select(Function(c) c.EmailId))
+        Assert.Equal(2, CInt(byType(1)))
+
+        Dim broker1 As Integer = NewId("INSERT INTO Broker (Broker_Name, Ph, Email, GUID) VALUES ('Kiran', '9811111111', 'kiran@example.test', @p0)", guid)
+        Dim broker2 As Integer = NewId("INSERT INTO Broker (Broker_Name, Ph, Email, GUID) VALUES ('Sunil', '9822222222', 'sunil@example.test', @p0)", guid)
+        Dim brokers As List(Of Object) = alerts.GetContactList(New ContactDL(), New Contactchecklist With {.ISBroker = 1, .Broker = broker1 & "," & broker2}, 1, 1, 1)
+        Assert.Equal("9822222222", CType(brokers(0), List(Of Contact)).Single().MobileNo)
+        Assert.Equal(2, CInt(brokers(1)))
+    End Sub
+
+    <Fact>
+    Public Sub RegistersEmailAccounts()
+        Dim employee As Integer = NewId("INSERT INTO Employee (Employee_Name, LoginWeb_Id, GUID) VALUES ('Neha', @p0, @p1)", tag, guid)
+        Dim firstId As Integer = NewEmailAccount("first@example.test")
+        Dim second As New EmailAccount With {.EMailID = "second@example.test", .EmailPassword = "pw", .DisplayName = "Desk", .Subject = "",
+            .MyMailServer = "127.0.0.1", .MyMailServerPort = "2525", .SSLEnable = "False", .DefaultCredinatial = "False",
+            .SMTPDeliveryMethod = "Network", .LoginId = tag, .AccessTo = employee}
+        second.EmailAccountID = New EmailAccountService(New EmailAcountDL(), second).RegisterEmailAccount("All", guid)
+        second.DisplayName = "Front desk"
+        Assert.Equal(second.EmailAccountID, New EmailAccountService(New EmailAcountDL(), second).RegisterEmailAccount("All", guid))
+
+        Dim service As New EmailAccountService(New EmailAcountDL(), New EmailAccount With {.EmailAccountID = firstId})
+        Dim accounts = service.GetAllEmailAccounts(tag, guid).Cast(Of EmailAccount)().ToList()
+        Assert.Equal({"first@example.test", "second@example.test"}, accounts.Select(Function(a) a.EMailID))
+        Assert.Equal("Neha", accounts(1).AccessToName)
+        Assert.Equal("Front desk", accounts(1).DisplayName)
+        Dim detail As EmailAccount = service.GetEmailAccountDetail()
+        Assert.Equal("127.0.0.1", detail.MyMailServer)
+        Assert.Equal("first@example.test", detail.EMailID)
+        Assert.Contains(tag, service.GetAllLoginIds().AsEnumerable().Select(Function(r) r.Field(Of String)("LoginWeb_Id")))
+    End Sub
+
+    <Fact>
+    Public Sub OffersLookupsWhileComposing()
+        NewId("INSERT INTO Project (Projnm, GUID) VALUES ('Skyline', @p0)", guid)
+        NewId("INSERT INTO Project (Projnm, GUID) VALUES ('Harbour', @p0)", guid)
+        Dim eventId As Integer = NewId("INSERT INTO Event (Event, GUID) VALUES (@p0, @p1)", tag & " expo", guid)
+        Dim brokerId As Integer = NewId("INSERT INTO Broker (Broker_Name, GUID) VALUES (@p0, @p1)", tag & " broker", guid)
+        Dim sourceId As Integer = NewId("INSERT INTO EnquirySource (SourceEnquiry, GUID) VALUES (@p0, @p1)", tag & " hoarding", guid)
+        Dim locationId As Integer = NewId("INSERT INTO Location (Location, City_Id, GUID) VALUES (@p0, 0, @p1)", tag & " Baner", guid)
+
+        Dim service As New AlertService()
+        Assert.Equal({"Harbour", "Skyline"}, CType(service.GetProjects(New Project1DL(), tag, guid)(0), List(Of Project)).Select(Function(p) p.Name))
+        Assert.Equal(tag & " expo", service.GetEvents(New EventDL()).Single(Function(e) e.Id = eventId).Name)
+        Assert.Equal(tag & " broker", CType(service.GetBrokers(New Broker1DL())(0), List(Of Broker)).Single(Function(b) b.Id = brokerId).Name)
+        Assert.Equal(tag & " hoarding", service.GetSourceOfEnquieries(New EnquirySource1DL()).Single(Function(s) s.Id = sourceId).Name)
+        Assert.Equal(tag & " Baner", service.GetLocationList(New Location1DL()).Single(Function(l) l.Id = locationId).Name)
+    End Sub
+
+    <Fact>
+    Public Sub ComposesAlertsIntoTrays()
+        Dim trayDL As New AlertTrayDL()
+        trayDL.ClearAlertTray(New AlertTray With {.TrayStatus = 4, .CompletedOn = Now, .Remark = "Cleared"})
+        Dim tray As AlertTray = BookTray(2)
+        Assert.False(tray.CheckTrayAvailability(trayDL))
+
+        Dim contacts As New List(Of Object) From {New List(Of Contact) From {
+            New Contact With {.ContactId = 1, .Name = "Asha", .EmailId = "asha@example.test"},
+            New Contact With {.ContactId = 2, .Name = "Ravi", .EmailId = "ravi@example.test"}}}
+        Dim alert As Alert = NewAlert()
+        Call New AlertService(alert, New AlertDL(), tray, trayDL, New ContactDL(), Nothing, contacts).SendAlert(False, 0)
+
+        Dim report As AlertTray = trayDL.GetAlertTrayReport(New AlertTray With {.TrayId = tray.TrayId})
+        Assert.Equal(2, report.TrayStatus)
+        Assert.Equal("Processed Successfully", report.Remark)
+        Assert.Equal(2, report.TotalRecordsForTray)
+        Assert.True(tray.CheckTrayAvailability(trayDL))
+        Dim saved As DataTable = TestDatabase.Query("SELECT To_email, GUID FROM Alert WHERE TrayId = @p0 ORDER BY SE_id", tray.TrayId)
+        Assert.Equal({"asha@example.test", "ravi@example.test"}, saved.AsEnumerable().Select(Function(r) r.Field(Of String)("To_email")))
+        Assert.Equal(guid, CInt(saved.Rows(0)("GUID")))
+
+        ' All the contacts a checklist picks from the contact database, and one scheduled alert.
+        Dim investor As Integer = NewId("INSERT INTO ContactType (Type_Name, Category_Id, GUID) VALUES ('Investor', 0, @p0)", guid)
+        ImportContact("Meena", "9800000003", "meena@example.test", investor)
+        Dim picked As AlertTray = BookTray(1)
+        Dim toAll As Alert = NewAlert()
+        toAll.TrayUsed = picked.TrayId
+        Call New AlertService(toAll, New AlertDL(), picked, trayDL, New ContactDL(), Nothing, New Contactchecklist With {.ISDatabase = 1, .CategoryList1 = CStr(investor)}).SendAlert(True, 1)
+        Call New AlertService(toAll, New AlertDL(), picked, trayDL, New ContactDL(), Nothing, contacts).ScheduleAlert()
+        Assert.Equal(2, CInt(TestDatabase.Query("SELECT COUNT(*) FROM Alert WHERE TrayId = @p0", picked.TrayId).Rows(0)(0)))
+        Assert.Equal("meena@example.test", CStr(TestDatabase.Query("SELECT To_email FROM Alert WHERE TrayId = @p0 ORDER BY SE_id", picked.TrayId).Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub BrowsesTheOutbox()
+        For Each row In {({"Marketing", "a@example.test", 1, 0}), ({"Marketing", "b@example.test", 0, 0}), ({"Followup", "", 0, 1})}
+            TestDatabase.Execute("INSERT INTO Alert (Module_Name, Submittedby, To_email, Status, Is_Mail, Is_SMS, To_Mobile, Submit_date, GUID) " &
+                                 "VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, NOW(), @p7)",
+                                 row(0), tag, row(1), row(2), If(row(3) = 0, 1, 0), row(3), If(row(3) = 1, tag, ""), guid)
+        Next
+        Dim outbox As New OutboxService()
+        Dim dl As New OutboxDL()
+        Assert.Contains("Followup", CType(outbox.GetModuleNameList(dl)(0), List(Of Outbox)).Select(Function(o) o.Name))
+        Assert.Contains(tag, CType(outbox.GetSubmittedByList(dl)(0), List(Of Outbox)).Select(Function(o) o.Name))
+        Assert.Equal("Sent", CType(outbox.GetEmailStatusList(dl)(0), List(Of Outbox)).Single(Function(o) o.Id = 1).Name)
+        Assert.Equal("Cancelled", CType(outbox.GetSMSStatusList(dl)(0), List(Of Outbox)).Single(Function(o) o.Id = 99).Name)
+
+        Dim filters As New List(Of String)(Enumerable.Repeat("", 14))
+        filters(6) = "Marketing"
+        Dim page As List(Of Object) = outbox.GetAlertBrowseDetails(dl, filters, 0, 1, guid)
+        Assert.Single(CType(page(0), List(Of Alert)))
+        Assert.Equal(2, CInt(page(1)))
+        filters(6) = ""
+        filters(8) = "1"
+        filters(13) = "example.test"
+        Dim sent As Alert = CType(outbox.GetAlertBrowseDetails(dl, filters, 0, 10, guid)(0), List(Of Alert)).Single()
+        Assert.Equal("a@example.test", sent.To_email)
+        Assert.Equal("Sent", sent.GroupOf)
+        filters(8) = ""
+        filters(12) = tag
+        filters(13) = ""
+        Dim export As DataTable = outbox.GetAlertBrowseDetailsforExport(dl, filters, 0, 10)
+        Assert.Equal("Followup", CStr(export.Rows.Cast(Of DataRow)().Single()("event")))
+    End Sub
+
+    <Fact>
+    Public Sub RecordsSchedulerRuns()
+        Dim service As New SchedulerService(New SchedulerDL())
+        Dim run As New Scheduler With {.ScheduleFor = ScheduleType.Email, .Status = SchedulerStatus.Busy}
+        run.Id = service.InsertUpdate(run)
+        TestDatabase.Execute("INSERT INTO Alert (Is_Mail, Status, Sent_Date, GUID) VALUES (1, 1, NOW(), @p0), (1, 2, NOW(), @p0)", guid)
+        run.Status = SchedulerStatus.Ideal
+        Assert.Equal(run.Id, service.InsertUpdate(run))
+
+        Dim report As List(Of Object) = service.GetSchedulerReport(New Scheduler With {.ScheduleFor = ScheduleType.Email, .Status = 0}, Today, Today, 0, 100, guid)
+        Dim listed As Scheduler = CType(report(0), List(Of Scheduler)).Single(Function(s) s.Id = run.Id)
+        Assert.Equal(2, listed.TotalAlerts)
+        Assert.Equal(1, listed.SuccessfullAlerts)
+        Assert.True(CInt(report(1)) >= 1)
+    End Sub
+
+    <Fact>
+    Public Sub CatchesHarmlessMistakes()
+        ' A contact type still carried by a contact is in use.
+        Dim service As New ContactService(New ContactDL())
+        Dim used As Integer = NewId("INSERT INTO ContactType (Type_Name, Category_Id, GUID) VALUES ('Investor', 0, @p0)", guid)
+        Dim unused As Integer = NewId("INSERT INTO ContactType (Type_Name, Category_Id, GUID) VALUES ('Tenant', 0, @p0)", guid)
+        ImportContact("Asha", "9800000001", "", used)
+        ImportContact("Asha again", "9800000001", "asha@example.test", used)
+        Assert.True(service.CheckBeforeDelete(used))
+        Assert.False(service.CheckBeforeDelete(unused))
+
+        ' A contact without an e-mail address is left out of an e-mail alert.
+        Dim picked As List(Of Object) = New AlertService().GetContactListForDatabase(New ContactDL(), New Contactchecklist With {.CategoryList1 = CStr(used)}, 0, 10, 2, guid)
+        Assert.Equal("Asha again", CType(picked(0), List(Of Contact)).Single().Name)
+
+        ' The same mobile number twice keeps the first contact only.
+        service.DeleteDuplicateMobileNo(guid)
+        Assert.Equal("Asha", CStr(TestDatabase.Query("SELECT Name FROM Contact WHERE GUID = @p0", guid).Rows.Cast(Of DataRow)().Single()(0)))
+
+        ' The same e-mail address twice is not saved again.
+        Assert.NotEqual(0, NewEmailAccount("desk@example.test"))
+        Assert.Equal(0, NewEmailAccount("desk@example.test"))
+
+        ' A failure is logged for the tray.
+        Dim errorId As Integer = New AlertTrayDL().SaveTrayException(New ErrorLogger With {.ErrorMessageDescription = tag})
+        Assert.Equal(tag, CStr(TestDatabase.Query("SELECT ErrorMessageDescription FROM ErrorMessage WHERE ErrorMessageID = @p0", errorId).Rows(0)(0)))
+    End Sub
+End Class
