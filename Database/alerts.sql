@@ -258,7 +258,7 @@ BEGIN
   CREATE TEMPORARY TABLE PickedContact (Row_num INT, Source_Id INT, Name VARCHAR(200), Mobile VARCHAR(50), Email VARCHAR(200));
   INSERT INTO PickedContact
   SELECT ROW_NUMBER() OVER (ORDER BY p.Kind, p.Source_Id), p.Source_Id, p.Name, p.Mobile, p.Email FROM (
-    SELECT 1 AS Kind, b.Broker_Id AS Source_Id, b.Broker_Name AS Name, COALESCE(b.Ph, '') AS Mobile, COALESCE(b.Email, '') AS Email
+    SELECT 1 AS Kind, b.Broker_Id AS Source_Id, b.Broker_Name AS Name, COALESCE(b.Broker_PH, '') AS Mobile, COALESCE(b.Email, '') AS Email
       FROM Broker b WHERE IsBroker = 1 AND AlertListHas(Broker_id, b.Broker_Id) AND (TenantGUID IS NULL OR b.GUID = TenantGUID)
     UNION ALL
     SELECT 2, e.Employee_Id, e.Employee_Name, COALESCE(e.Employee_Mobile, ''), ''
@@ -385,12 +385,14 @@ END //
 -- The projects of the tenant.
 CREATE PROCEDURE SP_Web_GetProjectListUserwise(IN UserNM VARCHAR(100), IN GUID INT)
 BEGIN
-  SELECT p.Projno, p.Projnm AS ProjNm FROM Project p WHERE p.GUID = GUID ORDER BY p.Projnm;
+  SELECT p.Project_Id AS Projno, p.Project AS ProjNm FROM Project p WHERE p.GUID = GUID ORDER BY p.Project;
 END //
 
-CREATE PROCEDURE SP_Web_GetEventList()
+-- Issue 9 (media.sql) writes the same procedure for MediaTransactionDL, which passes GUID; EventDL
+-- passes none: then every event. Kept identical so either copy serves both.
+CREATE OR REPLACE PROCEDURE SP_Web_GetEventList(IN GUID INT)
 BEGIN
-  SELECT e.Event_Id, e.Event FROM Event e ORDER BY e.Event;
+  SELECT e.Event_Id, e.Event FROM Event e WHERE GUID IS NULL OR e.GUID = GUID ORDER BY e.Event;
 END //
 
 CREATE PROCEDURE SP_Web_GetBrokerList()
@@ -463,8 +465,7 @@ END //
 -- The logins an account can be given to.
 CREATE PROCEDURE SP_Web_GetLoginIDs()
 BEGIN
-  SELECT e.Employee_Id, e.LoginWeb_Id FROM Employee e
-   WHERE e.LoginWeb_Id IS NOT NULL AND e.LoginWeb_Id <> '' ORDER BY e.LoginWeb_Id;
+  SELECT l.Login_Id, l.LoginName FROM Login l ORDER BY l.LoginName;
 END //
 
 -- ---------------------------------------------------------------- alert trays

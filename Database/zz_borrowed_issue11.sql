@@ -1,22 +1,22 @@
--- Tables of other issues that the alert procedures read (issue 11). Only the columns used here;
--- the owner's own table (loaded earlier) wins when it exists.
+-- Tables of other issues that the alert procedures read (issue 11), named as their owners name
+-- them; only the columns used here. The owner's own table (loaded earlier) wins when it exists.
 CREATE TABLE IF NOT EXISTS Project (
-  Projno INT AUTO_INCREMENT PRIMARY KEY,
-  Projnm VARCHAR(200) NOT NULL,
+  Project_Id INT AUTO_INCREMENT PRIMARY KEY,
+  Project VARCHAR(100) NOT NULL,
   GUID INT NOT NULL DEFAULT 0
 );
 
 CREATE TABLE IF NOT EXISTS Event (
   Event_Id INT AUTO_INCREMENT PRIMARY KEY,
-  Event VARCHAR(200),
+  Event VARCHAR(200) NOT NULL,
   GUID INT NOT NULL DEFAULT 0
 );
 
 CREATE TABLE IF NOT EXISTS Broker (
   Broker_Id INT AUTO_INCREMENT PRIMARY KEY,
-  Broker_Name VARCHAR(200) NOT NULL,
-  Ph VARCHAR(50),
-  Email VARCHAR(200),
+  Broker_Name VARCHAR(100) NOT NULL,
+  Broker_PH VARCHAR(50),
+  Email VARCHAR(100),
   GUID INT NOT NULL DEFAULT 0
 );
 
@@ -28,8 +28,14 @@ CREATE TABLE IF NOT EXISTS EnquirySource (
 
 CREATE TABLE IF NOT EXISTS Employee (
   Employee_Id INT AUTO_INCREMENT PRIMARY KEY,
-  Employee_Name VARCHAR(200) NOT NULL,
+  Employee_Name VARCHAR(100) NOT NULL,
   Employee_Mobile VARCHAR(50),
-  LoginWeb_Id VARCHAR(100),
+  Created_Date DATETIME NOT NULL,
+  GUID INT NOT NULL DEFAULT 0
+);
+
+CREATE TABLE IF NOT EXISTS Login (
+  Login_Id INT AUTO_INCREMENT PRIMARY KEY,
+  LoginName VARCHAR(100) NOT NULL,
   GUID INT NOT NULL DEFAULT 0
 );

@@ -78,8 +78,8 @@ Public Class AlertsTests
         Assert.Equal({"asha@example.test", "ravi@example.test"}, CType(byType(0), List(Of Contact)).Select(Function(c) c.EmailId))
         Assert.Equal(2, CInt(byType(1)))
 
-        Dim broker1 As Integer = NewId("INSERT INTO Broker (Broker_Name, Ph, Email, GUID) VALUES ('Kiran', '9811111111', 'kiran@example.test', @p0)", guid)
-        Dim broker2 As Integer = NewId("INSERT INTO Broker (Broker_Name, Ph, Email, GUID) VALUES ('Sunil', '9822222222', 'sunil@example.test', @p0)", guid)
+        Dim broker1 As Integer = NewId("INSERT INTO Broker (Broker_Name, Broker_PH, Email, GUID) VALUES ('Kiran', '9811111111', 'kiran@example.test', @p0)", guid)
+        Dim broker2 As Integer = NewId("INSERT INTO Broker (Broker_Name, Broker_PH, Email, GUID) VALUES ('Sunil', '9822222222', 'sunil@example.test', @p0)", guid)
         Dim brokers As List(Of Object) = alerts.GetContactList(New ContactDL(), New Contactchecklist With {.ISBroker = 1, .Broker = broker1 & "," & broker2}, 1, 1, 1)
         Assert.Equal("9822222222", CType(brokers(0), List(Of Contact)).Single().MobileNo)
         Assert.Equal(2, CInt(brokers(1)))
@@ -87,7 +87,8 @@ Public Class AlertsTests
 
     <Fact>
     Public Sub RegistersEmailAccounts()
-        Dim employee As Integer = NewId("INSERT INTO Employee (Employee_Name, LoginWeb_Id, GUID) VALUES ('Neha', @p0, @p1)", tag, guid)
+        Dim employee As Integer = NewId("INSERT INTO Employee (Employee_Name, Created_Date, GUID) VALUES ('Neha', NOW(), @p0)", guid)
+        TestDatabase.Execute("INSERT INTO Login (LoginName, GUID) VALUES (@p0, @p1)", tag, guid)
         Dim firstId As Integer = NewEmailAccount("first@example.test")
         Dim second As New EmailAccount With {.EMailID = "second@example.test", .EmailPassword = "pw", .DisplayName = "Desk", .Subject = "",
             .MyMailServer = "127.0.0.1", .MyMailServerPort = "2525", .SSLEnable = "False", .DefaultCredinatial = "False",
@@ -104,13 +105,13 @@ Public Class AlertsTests
         Dim detail As EmailAccount = service.GetEmailAccountDetail()
         Assert.Equal("127.0.0.1", detail.MyMailServer)
         Assert.Equal("first@example.test", detail.EMailID)
-        Assert.Contains(tag, service.GetAllLoginIds().AsEnumerable().Select(Function(r) r.Field(Of String)("LoginWeb_Id")))
+        Assert.Contains(tag, service.GetAllLoginIds().AsEnumerable().Select(Function(r) r.Field(Of String)("LoginName")))
     End Sub
 
     <Fact>
     Public Sub OffersLookupsWhileComposing()
-        NewId("INSERT INTO Project (Projnm, GUID) VALUES ('Skyline', @p0)", guid)
-        NewId("INSERT INTO Project (Projnm, GUID) VALUES ('Harbour', @p0)", guid)
+        NewId("INSERT INTO Project (Project, GUID) VALUES ('Skyline', @p0)", guid)
+        NewId("INSERT INTO Project (Project, GUID) VALUES ('Harbour', @p0)", guid)
         Dim eventId As Integer = NewId("INSERT INTO Event (Event, GUID) VALUES (@p0, @p1)", tag & " expo", guid)
         Dim brokerId As Integer = NewId("INSERT INTO Broker (Broker_Name, GUID) VALUES (@p0, @p1)", tag & " broker", guid)
         Dim sourceId As Integer = NewId("INSERT INTO EnquirySource (SourceEnquiry, GUID) VALUES (@p0, @p1)", tag & " hoarding", guid)
