@@ -1,4 +1,4 @@
--- City master (CityDL) and the locations that use a city.
+-- City master (CityDL) and the locations that use a city (LocationDL).
 CREATE TABLE City (
   City_Id INT AUTO_INCREMENT PRIMARY KEY,
   City VARCHAR(100) NOT NULL,
@@ -46,6 +46,49 @@ END //
 CREATE PROCEDURE SP_City_Delete(IN id INT)
 BEGIN
   DELETE FROM City WHERE City_Id = id;
+END //
+
+-- The cities of a tenant, for the finance company's city list (FinanceDL.FillDropdown).
+CREATE PROCEDURE SP_Web_GetCity(IN GUID INT)
+BEGIN
+  SELECT c.City_Id, c.City FROM City c WHERE c.GUID = GUID ORDER BY c.City;
+END //
+
+-- Locations (LocationDL). Each belongs to a city.
+CREATE PROCEDURE SP_Location_Insert(IN Location VARCHAR(100), IN City_ID INT, IN GUID INT)
+BEGIN
+  INSERT INTO Location (Location, City_Id, GUID) VALUES (Location, City_ID, GUID);
+END //
+
+CREATE PROCEDURE SP_location_Update(IN id INT, IN Location VARCHAR(100), IN City_ID INT, IN GUID INT)
+BEGIN
+  UPDATE Location l SET l.Location = Location, l.City_Id = City_ID WHERE l.Location_Id = id;
+END //
+
+CREATE PROCEDURE SP_location_Delete(IN id INT)
+BEGIN
+  DELETE FROM Location WHERE Location_Id = id;
+END //
+
+CREATE PROCEDURE SP_Web_GetLocation(IN PageIndex INT, IN PageSize INT, IN GUID INT)
+BEGIN
+  DECLARE skipped INT DEFAULT PageIndex * PageSize;
+  SELECT l.Location_Id, l.Location, l.City_Id FROM Location l WHERE l.GUID = GUID ORDER BY l.Location LIMIT skipped, PageSize;
+  SELECT COUNT(*) AS RecordCount FROM Location l WHERE l.GUID = GUID;
+END //
+
+-- The enquiries that prefer the location in any of their three choices.
+CREATE PROCEDURE SP_Web_PrefferedLocationIsUsed(IN Preffered_Location INT, IN GUID INT)
+BEGIN
+  SELECT e.Enquiry_Id FROM Enquiry e
+  WHERE Preffered_Location IN (e.Preffered_Location, e.Preffered_Location2, e.Preffered_Location3) AND e.GUID = GUID;
+END //
+
+-- How many other locations of the same city already carry the name.
+CREATE PROCEDURE SP_Web_Location_Count(IN Location VARCHAR(100), IN Location_id INT, IN City_Id INT, IN GUID INT)
+BEGIN
+  SELECT COUNT(*) FROM Location l
+  WHERE l.Location = Location AND l.Location_Id <> Location_id AND l.City_Id = City_Id AND l.GUID = GUID;
 END //
 
 DELIMITER ;

@@ -32,6 +32,7 @@ Public Class FinanceBL
 
     Public Function GetAllFinanceForEdit(ByVal intFinanceId As Integer) As DataTable
         Dim finance As New Dictionary(Of String, Object)
+        finance.Add("@Finance_id", intFinanceId)
         Return objFinanceDl.GetAllFinanceForEdit(finance)
     End Function
 

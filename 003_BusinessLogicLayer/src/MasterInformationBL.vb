@@ -46,7 +46,7 @@ Public Class MasterInformationBL
     End Function
 
     Public Function InsertUpdateNationality(ByVal intId As Integer, ByVal strNation As String, ByVal intGUID As Integer)
-        Return objMasterInformationDL.InsertUpdateFloor(intId, strNation)
+        Return objMasterInformationDL.InsertUpdateNationality(intId, strNation, intGUID)
     End Function
     Public Function InsertPosition(ByVal strPosition As String)
         Return objMasterInformationDL.InsertPosition(strPosition)

@@ -62,7 +62,7 @@ Public Class FinanceDL
         objds = New DataSet
         arParams = New Dictionary(Of String, Object)
         arParams.Add("@GUID", intGUID)
-        objds = objSqlhelper.GetMultipleResultSets("SP_Web_GetCity", Nothing)
+        objds = objSqlhelper.GetMultipleResultSets("SP_Web_GetCity", arParams)
 
         Return objds
     End Function
