@@ -2,8 +2,8 @@
 -- FinanceDL, FirstQuestionDL, FloorDL, NationalityDL, OccupationDL, OrganizationDL, PositionDL,
 -- PublicationDL, RoomsDL, SalesPointDL) and the procedures MasterInformationDL calls for its
 -- one-screen view of them. City and Location live in city.sql.
--- Enquiry (issue 8) and Source (issue 9) are the tables that use a master: an "IsUsed" procedure
--- returns the rows that still point at it.
+-- Enquiry (issue 8), Unit (issue 7) and Source (issue 9) are the tables that use a master: an
+-- "IsUsed" procedure returns the rows that still point at it.
 -- Procedures that MasterInformationDL calls without GUID, where another caller passes one, treat a
 -- NULL GUID as "every tenant" when reading and as tenant 0 when inserting.
 
@@ -19,9 +19,8 @@ CREATE TABLE Budget (
   GUID INT NOT NULL DEFAULT 0
 );
 
--- The code names the customer type's id CustType_Id (CustomerTypeDL, SaleUnitDefinationDL).
 CREATE TABLE CustomerType (
-  CustType_Id INT AUTO_INCREMENT PRIMARY KEY,
+  CustomerType_Id INT AUTO_INCREMENT PRIMARY KEY,
   CustomerType VARCHAR(100) NOT NULL,
   GUID INT NOT NULL DEFAULT 0
 );
@@ -263,50 +262,50 @@ BEGIN
   IF CustType_Id = 0 THEN
     INSERT INTO CustomerType (CustomerType, GUID) VALUES (CustomerType, IFNULL(GUID, 0));
   ELSE
-    UPDATE CustomerType c SET c.CustomerType = CustomerType WHERE c.CustType_Id = CustType_Id;
+    UPDATE CustomerType c SET c.CustomerType = CustomerType WHERE c.CustomerType_Id = CustType_Id;
   END IF;
 END //
 
 CREATE PROCEDURE Sp_Web_CustomerType_Delete(IN CustType_Id INT)
 BEGIN
-  DELETE FROM CustomerType WHERE CustomerType.CustType_Id = CustType_Id;
+  DELETE FROM CustomerType WHERE CustomerType_Id = CustType_Id;
 END //
 
 CREATE PROCEDURE SP_Web_GetCustomerType(IN PageIndex INT, IN PageSize INT, IN GUID INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT c.CustType_Id, c.CustomerType FROM CustomerType c WHERE c.GUID = GUID ORDER BY c.CustomerType LIMIT skipped, PageSize;
+  SELECT c.CustomerType_Id, c.CustomerType FROM CustomerType c WHERE c.GUID = GUID ORDER BY c.CustomerType LIMIT skipped, PageSize;
   SELECT COUNT(*) AS RecordCount FROM CustomerType c WHERE c.GUID = GUID;
 END //
 
 CREATE PROCEDURE SP_GetCustomerType(IN PageIndex INT, IN PageSize INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT c.CustType_Id, c.CustomerType FROM CustomerType c ORDER BY c.CustomerType LIMIT skipped, PageSize;
+  SELECT c.CustomerType_Id, c.CustomerType FROM CustomerType c ORDER BY c.CustomerType LIMIT skipped, PageSize;
   SELECT COUNT(*) AS RecordCount FROM CustomerType c;
 END //
 
 CREATE PROCEDURE Sp_Web_CustomerTypeIsUsed(IN CustType_Id INT, IN GUID INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.CustType_Id = CustType_Id AND e.GUID = GUID;
+  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.CustomerType_Id = CustType_Id AND e.GUID = GUID;
 END //
 
 CREATE PROCEDURE Sp_CustomerTypeIsUsed(IN CustType_Id INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.CustType_Id = CustType_Id;
+  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.CustomerType_Id = CustType_Id;
 END //
 
 CREATE PROCEDURE SP_Web_Customer_Count(IN CustomerType VARCHAR(100), IN CustType_Id INT, IN GUID INT)
 BEGIN
-  SELECT COUNT(*) FROM CustomerType c WHERE c.CustomerType = CustomerType AND c.CustType_Id <> CustType_Id AND c.GUID = GUID;
+  SELECT COUNT(*) FROM CustomerType c WHERE c.CustomerType = CustomerType AND c.CustomerType_Id <> CustType_Id AND c.GUID = GUID;
 END //
 
 CREATE PROCEDURE Sp_CustomerType_InsertUpdateDelete(IN vXML TEXT)
 BEGIN
   CALL Masters_ReadXML(vXML);
   INSERT INTO CustomerType (CustomerType) SELECT x.Name FROM MastersXML x WHERE x.Flag = 'I' ORDER BY x.Seq;
-  UPDATE CustomerType c JOIN MastersXML x ON x.ID = c.CustType_Id AND x.Flag = 'U' SET c.CustomerType = x.Name;
-  DELETE c FROM CustomerType c JOIN MastersXML x ON x.ID = c.CustType_Id AND x.Flag = 'D';
+  UPDATE CustomerType c JOIN MastersXML x ON x.ID = c.CustomerType_Id AND x.Flag = 'U' SET c.CustomerType = x.Name;
+  DELETE c FROM CustomerType c JOIN MastersXML x ON x.ID = c.CustomerType_Id AND x.Flag = 'D';
 END //
 
 -- ---------------------------------------------------------------------------------------------
@@ -396,7 +395,7 @@ END //
 
 CREATE PROCEDURE SP_Web_FinalResultIsUsed(IN Final_Result INT, IN GUID INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.FinalResult_Id = Final_Result AND e.GUID = GUID;
+  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.Final_Result = Final_Result AND e.GUID = GUID;
 END //
 
 CREATE PROCEDURE SP_Web_Final_Result_Count(IN Result VARCHAR(100), IN Result_id INT, IN GUID INT)
@@ -534,12 +533,14 @@ END //
 
 CREATE PROCEDURE Sp_Web_FloorIsUsed(IN floorId INT, IN GUID INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.Floor_Id = floorId AND e.GUID = GUID;
+  SELECT 'Enquiry' AS UsedBy, e.Enquiry_Id AS Id FROM Enquiry e WHERE e.Floor_Id = floorId AND e.GUID = GUID
+  UNION ALL SELECT 'Unit', u.Unit_Id FROM Unit u WHERE u.Floor_Id = floorId;
 END //
 
 CREATE PROCEDURE Sp_FloorIsUsed(IN floorId INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.Floor_Id = floorId;
+  SELECT 'Enquiry' AS UsedBy, e.Enquiry_Id AS Id FROM Enquiry e WHERE e.Floor_Id = floorId
+  UNION ALL SELECT 'Unit', u.Unit_Id FROM Unit u WHERE u.Floor_Id = floorId;
 END //
 
 CREATE PROCEDURE SP_Web_Floor_Count(IN Floor VARCHAR(100), IN Floor_Id INT, IN GUID INT)
@@ -807,7 +808,8 @@ END //
 
 CREATE PROCEDURE Sp_RoomsIsUsed(IN roomsId INT, IN GUID INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.Rooms_Id = roomsId AND (GUID IS NULL OR e.GUID = GUID);
+  SELECT 'Enquiry' AS UsedBy, e.Enquiry_Id AS Id FROM Enquiry e WHERE e.Rooms_Id = roomsId AND (GUID IS NULL OR e.GUID = GUID)
+  UNION ALL SELECT 'Unit', u.Unit_Id FROM Unit u WHERE u.Rooms_Id = roomsId;
 END //
 
 CREATE PROCEDURE SP_Web_Rooms_Count(IN Rooms VARCHAR(100), IN Rooms_Id INT, IN GUID INT)

@@ -8,7 +8,12 @@ Imports Xunit
 ''' </summary>
 Public Class MastersTests
     Private ReadOnly guid As Integer = TestDatabase.NewGUID()
-    Private ReadOnly cityId As Integer = 7
+    Private ReadOnly cityId As Integer
+
+    Public Sub New()
+        TestDatabase.Execute("INSERT INTO City (City, GUID) VALUES ('Pune', @p0)", guid)
+        cityId = CInt(TestDatabase.Query("SELECT City_Id FROM City WHERE GUID = @p0", guid).Rows(0)(0))
+    End Sub
 
     ' The first column of a master's list is its id, the second its name.
     Private Shared Function Names(ByVal list As DataSet) As String()
@@ -63,6 +68,11 @@ Public Class MastersTests
         Walk(Sub(n) salesPoints.InsertUpdateSalesPoint(0, n, guid), Sub(id, n) salesPoints.InsertUpdateSalesPoint(id, n, guid), Sub(id) salesPoints.DeleteSalesPoint(id), Function(i, s) salesPoints.GetAllRecord(i, s, guid))
     End Sub
 
+    ''' <summary>Lets one enquiry (or media transaction, in Source) point at the master record id.</summary>
+    Private Sub UseIn(ByVal table As String, ByVal column As String, ByVal id As Integer)
+        TestDatabase.Execute("INSERT INTO " & table & " (" & If(table = "Enquiry", "Name", "Source") & ", " & column & ", GUID) VALUES ('Rao', @p0, @p1)", id, guid)
+    End Sub
+
     ''' <summary>
     ''' Adds "Used" and "Free", counts the name "Used" as a new record and as itself, lets one row of
     ''' table use "Used", and checks which of the two is in use.
@@ -73,7 +83,7 @@ Public Class MastersTests
         Dim usedId As Integer = IdOf(list(), "Used")
         Assert.Equal(1, count("Used", 0))
         Assert.Equal(0, count("Used", usedId))
-        TestDatabase.Execute("INSERT INTO " & table & " (" & column & ", GUID) VALUES (@p0, @p1)", usedId, guid)
+        UseIn(table, column, usedId)
         Assert.Single(isUsed(usedId).Rows)
         Assert.Empty(isUsed(IdOf(list(), "Free")).Rows)
     End Sub
@@ -85,11 +95,11 @@ Public Class MastersTests
         Dim budgets As New BudgetBL()
         TryMistakes(Sub(n) budgets.InsertUpdateBudget(0, n, guid), Function() budgets.GetAllRecord(0, 10, guid), Function(n, id) budgets.Get_Budget_Count(n, id, guid), Function(id) budgets.CheckBeforeDelete(id, guid), "Enquiry", "Budget_Id")
         Dim customerTypes As New CustomerTypeBL()
-        TryMistakes(Sub(n) customerTypes.InsertUpdateCustomerType(0, n, guid), Function() customerTypes.GetAllRecord(0, 10, guid), Function(n, id) customerTypes.Get_Customer_Count(n, id, guid), Function(id) customerTypes.CheckBeforeDelete(id, guid), "Enquiry", "CustType_Id")
+        TryMistakes(Sub(n) customerTypes.InsertUpdateCustomerType(0, n, guid), Function() customerTypes.GetAllRecord(0, 10, guid), Function(n, id) customerTypes.Get_Customer_Count(n, id, guid), Function(id) customerTypes.CheckBeforeDelete(id, guid), "Enquiry", "CustomerType_Id")
         Dim enquiryTypes As New EnquiryTypeBL()
         TryMistakes(Sub(n) enquiryTypes.InsertEnquiryType(n, guid), Function() enquiryTypes.GetAllRecord(0, 10, guid), Function(n, id) enquiryTypes.Get_Enquiry_Type_Count(n, id, guid), Function(id) enquiryTypes.CheckBeforeDelete(id, guid), "Enquiry", "EnquiryType_Id")
         Dim finalResults As New FinalResultBL()
-        TryMistakes(Sub(n) finalResults.InsertFinalResult(n, guid), Function() finalResults.GetAllMaster(0, 10, guid), Function(n, id) finalResults.Get_Final_Result_Count(n, id, guid), Function(id) finalResults.CheckBeforeDelete(id, guid), "Enquiry", "FinalResult_Id")
+        TryMistakes(Sub(n) finalResults.InsertFinalResult(n, guid), Function() finalResults.GetAllMaster(0, 10, guid), Function(n, id) finalResults.Get_Final_Result_Count(n, id, guid), Function(id) finalResults.CheckBeforeDelete(id, guid), "Enquiry", "Final_Result")
         Dim questions As New FirstQuestionBL()
         TryMistakes(Sub(n) questions.InsertUpdateFirstQuestion(0, n, guid), Function() questions.GetAllRecord(0, 10, guid), Function(n, id) questions.Get_First_Question_Count(n, id, guid), Function(id) questions.CheckBeforeDelete(id, guid), "Enquiry", "FirstQuestion_Id")
         Dim floors As New FloorBL()
@@ -113,8 +123,8 @@ Public Class MastersTests
     Public Sub KeepsFinanceCompanies()
         Dim finance As New FinanceBL()
         Dim name As String = "Bank " & guid
-        TestDatabase.Execute("INSERT INTO City (City, GUID) VALUES ('Pune', @p0)", guid)
-        Dim puneId As Integer = CInt(finance.FillDropdown(guid).Rows(0)("City_Id"))
+        Dim puneId As Integer = CInt(Assert.Single(finance.FillDropdown(guid).AsEnumerable())("City_Id"))
+        Assert.Equal(cityId, puneId)
         finance.InsertUpdateRecord(0, name & " A", "MG Road", puneId, "Rao", "020-1", "020-2", "a@bank.in")
         finance.InsertUpdateRecord(0, name & " B", "FC Road", puneId, "Joshi", "020-3", "020-4", "b@bank.in")
         Dim found As DataTable = finance.GetAllFinance(0, name & " ")
@@ -125,7 +135,7 @@ Public Class MastersTests
         Dim edited As DataTable = finance.GetAllFinanceForEdit(aId)
         Assert.Equal({name & " C", "JM Road", "020-5"}, {CStr(edited.Rows(0)("Finance")), CStr(edited.Rows(0)("Address")), CStr(edited.Rows(0)("Phone"))})
 
-        TestDatabase.Execute("INSERT INTO Enquiry (Finance_Id, GUID) VALUES (@p0, @p1)", aId, guid)
+        UseIn("Enquiry", "Finance_Id", aId)
         Assert.Single(finance.CheckBeforeDelete(aId).Rows)
         Dim bId As Integer = CInt(found.Rows(1)("Finance_Id"))
         Assert.Empty(finance.CheckBeforeDelete(bId).Rows)
@@ -160,7 +170,7 @@ Public Class MastersTests
         Dim bId As Integer = CInt(all.Select("Publication = '" & name & " B'")(0)("Publication_Id"))
 
         publications.UpdatePublication(aId, name & " C")
-        TestDatabase.Execute("INSERT INTO Source (Publication_Id, GUID) VALUES (@p0, @p1)", aId, guid)
+        UseIn("Source", "Publication_Id", aId)
         Assert.Single(publications.CheckBeforeDelete(aId).Rows)
         Assert.Empty(publications.CheckBeforeDelete(bId).Rows)
         publications.DeletePublication(bId)
@@ -203,7 +213,8 @@ Public Class MastersTests
         Assert.DoesNotContain(name, Names(masters.GetAllRecord(0, 100000, "Position")))
         Assert.Equal(name, CStr(TestDatabase.Query("SELECT EnquiryType FROM EnquiryType WHERE EnquiryType_Id = @p0", ids("EnquiryType")).Rows(0)(0)))
 
-        TestDatabase.Execute("INSERT INTO Enquiry (Budget_Id, Rooms_Id, GUID) VALUES (@p0, @p1, @p2)", ids("Budget"), ids("Rooms"), guid)
+        UseIn("Enquiry", "Budget_Id", ids("Budget"))
+        UseIn("Enquiry", "Rooms_Id", ids("Rooms"))
         Assert.Single(masters.CheckBeforeDelete(ids("Budget"), "Budget").Rows)
         Assert.Single(masters.CheckBeforeDelete(ids("Rooms"), "Rooms").Rows)
         Assert.Empty(masters.CheckBeforeDelete(ids("Nationality"), "Nationality").Rows)
