@@ -40,15 +40,15 @@ CREATE TABLE FollowupTemp (
   Followup_Id INT NOT NULL,
   Enquiry_Id INT NOT NULL,
   EnquiryName VARCHAR(200) NULL,
-  Fdate DATETIME NULL,
-  NextFdate DATETIME NULL,
-  Remark1 VARCHAR(500) NULL,
+  FollowUp_Date DATETIME NULL,
+  Next_FollowUp DATETIME NULL,
+  Remark1 VARCHAR(1000) NULL,
   Employee_Id INT NULL,
   Employee_Name VARCHAR(200) NULL,
   ProspectGrade_Id INT NULL,
-  CustomerGrade VARCHAR(50) NULL,
+  CustomerGrade VARCHAR(200) NULL,
   FollowupMode_Id INT NULL,
-  FollowupMode VARCHAR(100) NULL
+  FollowupMode VARCHAR(200) NULL
 );
 
 DELIMITER //
@@ -91,51 +91,53 @@ CREATE PROCEDURE SP_Web_FillFollowupTemp(IN UserName VARCHAR(100), IN CompName V
   IN ToDate DATETIME, IN GUID INT)
 BEGIN
   DELETE FROM FollowupTemp WHERE FollowupTemp.CompName = CompName AND FollowupTemp.UserName = UserName;
-  INSERT INTO FollowupTemp (CompName, UserName, GUID, Followup_Id, Enquiry_Id, EnquiryName, Fdate, NextFdate, Remark1,
+  INSERT INTO FollowupTemp (CompName, UserName, GUID, Followup_Id, Enquiry_Id, EnquiryName, FollowUp_Date, Next_FollowUp, Remark1,
     Employee_Id, Employee_Name, ProspectGrade_Id, CustomerGrade, FollowupMode_Id, FollowupMode)
-  SELECT CompName, UserName, e.GUID, f.Followup_Id, f.Enquiry_Id, e.Name, f.Fdate, f.NextFdate, f.Remark1,
+  SELECT CompName, UserName, e.GUID, f.Followup_Id, f.Enquiry_Id, e.Name, f.FollowUp_Date, f.Next_FollowUp, f.Remark1,
     f.Employee_Id, emp.Employee_Name, f.ProspectGrade_Id, g.CustomerGrade, f.FollowupMode_Id, m.FollowupMode
   FROM Followup f
   JOIN Enquiry e ON e.Enquiry_Id = f.Enquiry_Id
   LEFT JOIN Employee emp ON emp.Employee_Id = f.Employee_Id
   LEFT JOIN ProspectGrade g ON g.ProspectGrade_Id = f.ProspectGrade_Id
   LEFT JOIN FollowupMode m ON m.FollowupMode_Id = f.FollowupMode_Id
-  WHERE e.GUID = GUID AND DATE(f.Fdate) BETWEEN DATE(FromDate) AND DATE(ToDate);
+  WHERE e.GUID = GUID AND DATE(f.FollowUp_Date) BETWEEN DATE(FromDate) AND DATE(ToDate);
 END //
 
 -- The lists the report screens filter on: projects, publications, employees, sources of enquiry.
 CREATE PROCEDURE SP_Web_GetReportsFilterData(IN GUID INT)
 BEGIN
-  SELECT p.Project_Id, p.ProjectName FROM Project p WHERE p.GUID = GUID ORDER BY p.ProjectName;
+  SELECT p.Project_Id, p.Project FROM Project p WHERE p.GUID = GUID ORDER BY p.Project;
   SELECT p.Publication_Id, p.Publication FROM Publication p ORDER BY p.Publication;
   SELECT e.Employee_Id, e.Employee_Name FROM Employee e WHERE e.GUID = GUID ORDER BY e.Employee_Name;
-  SELECT s.SOEnquiry_Id, s.SourceofEnquiry FROM SourceofEnquiry s WHERE s.GUID = GUID ORDER BY s.SourceofEnquiry;
+  SELECT s.SOEnquiry_Id, s.SourceEnquiry FROM EnquirySource s WHERE s.GUID = GUID ORDER BY s.SourceEnquiry;
 END //
 
 CREATE PROCEDURE SP_Web_GetBuildingsForProject(IN ProjNo INT, IN GUID INT)
 BEGIN
-  SELECT b.Building_Id, b.BuildingName FROM Building b
-  WHERE b.Project_Id = ProjNo AND b.GUID = GUID ORDER BY b.BuildingName;
+  SELECT b.Building_Id, b.Building FROM Building b
+  JOIN Project p ON p.Project_Id = b.Project_Id
+  WHERE b.Project_Id = ProjNo AND p.GUID = GUID ORDER BY b.Building;
 END //
 
 -- Alert reports: ReportType 1 pages the DND numbers, 2 the e-mail unsubscribers; an empty or
--- NULL DNDNumber/EmailId lists all, otherwise those containing it. Then the total count.
+-- NULL DNDNumber/EmailId lists all, otherwise those containing it. Then the total count. The two
+-- lists carry no tenant (AlertDL records them without one), so GUID is taken but not used.
 CREATE PROCEDURE SP_Web_GetReportList(IN ReportType INT, IN DNDNumber VARCHAR(50), IN EmailId VARCHAR(200),
   IN PageIndex INT, IN PageSize INT, IN GUID INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
   IF ReportType = 1 THEN
     SELECT d.DND_Id, d.Name, d.DND_MobileNo, d.Remark FROM DNDPhoneNumbers d
-    WHERE d.GUID = GUID AND (IFNULL(DNDNumber, '') = '' OR d.DND_MobileNo LIKE CONCAT('%', DNDNumber, '%'))
+    WHERE (IFNULL(DNDNumber, '') = '' OR d.DND_MobileNo LIKE CONCAT('%', DNDNumber, '%'))
     ORDER BY d.DND_MobileNo LIMIT skipped, PageSize;
     SELECT COUNT(*) AS RecordCount FROM DNDPhoneNumbers d
-    WHERE d.GUID = GUID AND (IFNULL(DNDNumber, '') = '' OR d.DND_MobileNo LIKE CONCAT('%', DNDNumber, '%'));
+    WHERE (IFNULL(DNDNumber, '') = '' OR d.DND_MobileNo LIKE CONCAT('%', DNDNumber, '%'));
   ELSE
     SELECT u.Unsubscriber_Id, u.UnsubscriberName, u.EmailID, u.Remark FROM EmailUnsubscriber u
-    WHERE u.GUID = GUID AND (IFNULL(EmailId, '') = '' OR u.EmailID LIKE CONCAT('%', EmailId, '%'))
+    WHERE (IFNULL(EmailId, '') = '' OR u.EmailID LIKE CONCAT('%', EmailId, '%'))
     ORDER BY u.EmailID LIMIT skipped, PageSize;
     SELECT COUNT(*) AS RecordCount FROM EmailUnsubscriber u
-    WHERE u.GUID = GUID AND (IFNULL(EmailId, '') = '' OR u.EmailID LIKE CONCAT('%', EmailId, '%'));
+    WHERE (IFNULL(EmailId, '') = '' OR u.EmailID LIKE CONCAT('%', EmailId, '%'));
   END IF;
 END //
 
@@ -143,12 +145,12 @@ END //
 -- advertisement with enquiries or bills in the range its enquiries and its billed amount.
 CREATE PROCEDURE SP_MarketingSummary(IN From_Date DATETIME, IN To_Date DATETIME, IN GUID INT)
 BEGIN
-  SELECT s.SourceofEnquiry, COUNT(e.Enquiry_Id) AS Enquiries
-  FROM SourceofEnquiry s
+  SELECT s.SourceEnquiry, COUNT(e.Enquiry_Id) AS Enquiries
+  FROM EnquirySource s
   JOIN Enquiry e ON e.SOEnquiry_Id = s.SOEnquiry_Id AND e.GUID = GUID
     AND DATE(e.EDate) BETWEEN DATE(From_Date) AND DATE(To_Date)
   WHERE s.GUID = GUID
-  GROUP BY s.SOEnquiry_Id, s.SourceofEnquiry ORDER BY s.SourceofEnquiry;
+  GROUP BY s.SOEnquiry_Id, s.SourceEnquiry ORDER BY s.SourceEnquiry;
   SELECT a.Source,
     (SELECT COUNT(*) FROM Enquiry e WHERE e.Information_Source = a.Source_Id AND e.GUID = GUID
        AND DATE(e.EDate) BETWEEN DATE(From_Date) AND DATE(To_Date)) AS Enquiries,

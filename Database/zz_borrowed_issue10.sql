@@ -4,8 +4,8 @@
 -- issue 5 (othermasters.sql)
 CREATE TABLE IF NOT EXISTS ProspectGrade (
   ProspectGrade_Id INT AUTO_INCREMENT PRIMARY KEY,
-  CustomerGrade VARCHAR(50) NOT NULL,
-  GradeDesc VARCHAR(200) NULL,
+  CustomerGrade VARCHAR(200) NOT NULL,
+  GradeDesc VARCHAR(500) NULL,
   GUID INT NOT NULL DEFAULT 0
 );
 
@@ -15,9 +15,9 @@ CREATE TABLE IF NOT EXISTS FollowupMode (
   GUID INT NOT NULL DEFAULT 0
 );
 
-CREATE TABLE IF NOT EXISTS SourceofEnquiry (
+CREATE TABLE IF NOT EXISTS EnquirySource (
   SOEnquiry_Id INT AUTO_INCREMENT PRIMARY KEY,
-  SourceofEnquiry VARCHAR(100) NOT NULL,
+  SourceEnquiry VARCHAR(200) NOT NULL,
   GUID INT NOT NULL DEFAULT 0
 );
 
@@ -30,49 +30,49 @@ CREATE TABLE IF NOT EXISTS Publication (
 -- issue 6 (users.sql)
 CREATE TABLE IF NOT EXISTS Employee (
   Employee_Id INT AUTO_INCREMENT PRIMARY KEY,
-  Employee_Name VARCHAR(200) NOT NULL,
+  Employee_Name VARCHAR(100) NOT NULL,
+  Created_Date DATETIME NOT NULL,
   GUID INT NOT NULL DEFAULT 0
 );
 
 -- issue 7 (projects.sql)
 CREATE TABLE IF NOT EXISTS Project (
   Project_Id INT AUTO_INCREMENT PRIMARY KEY,
-  ProjectName VARCHAR(200) NOT NULL,
+  Project VARCHAR(100) NOT NULL,
   GUID INT NOT NULL DEFAULT 0
 );
 
 CREATE TABLE IF NOT EXISTS Building (
   Building_Id INT AUTO_INCREMENT PRIMARY KEY,
-  BuildingName VARCHAR(200) NOT NULL,
-  Project_Id INT NOT NULL,
-  GUID INT NOT NULL DEFAULT 0
+  Building VARCHAR(100) NOT NULL,
+  Project_Id INT NOT NULL
 );
 
 -- issue 8 (enquiries.sql)
 CREATE TABLE IF NOT EXISTS Enquiry (
   Enquiry_Id INT AUTO_INCREMENT PRIMARY KEY,
-  Name VARCHAR(200) NULL,
+  Name VARCHAR(200) NOT NULL,
   EDate DATETIME NULL,
-  Information_Source INT NULL,
-  SOEnquiry_Id INT NULL,
+  Information_Source INT NOT NULL DEFAULT 0,
+  SOEnquiry_Id INT NOT NULL DEFAULT 0,
   GUID INT NOT NULL DEFAULT 0
 );
 
 CREATE TABLE IF NOT EXISTS Followup (
   Followup_Id INT AUTO_INCREMENT PRIMARY KEY,
   Enquiry_Id INT NOT NULL,
-  Fdate DATETIME NULL,
-  NextFdate DATETIME NULL,
-  Remark1 VARCHAR(500) NULL,
-  Employee_Id INT NULL,
-  ProspectGrade_Id INT NULL,
-  FollowupMode_Id INT NULL
+  FollowUp_Date DATETIME NULL,
+  Next_FollowUp DATETIME NULL,
+  Remark1 VARCHAR(1000) NULL,
+  Employee_Id INT NOT NULL DEFAULT 0,
+  ProspectGrade_Id INT NOT NULL DEFAULT 0,
+  FollowupMode_Id INT NOT NULL DEFAULT 0
 );
 
 -- issue 9 (media.sql): advertisements (media transactions), their projects, their bills
 CREATE TABLE IF NOT EXISTS Source (
   Source_Id INT AUTO_INCREMENT PRIMARY KEY,
-  Source VARCHAR(200) NULL,
+  Source VARCHAR(200) NOT NULL,
   Date DATETIME NULL,
   Day VARCHAR(20) NULL,
   Publication_Id INT NULL,
@@ -98,15 +98,13 @@ CREATE TABLE IF NOT EXISTS SourceBill (
 CREATE TABLE IF NOT EXISTS DNDPhoneNumbers (
   DND_Id INT AUTO_INCREMENT PRIMARY KEY,
   Name VARCHAR(200) NULL,
-  DND_MobileNo VARCHAR(50) NOT NULL,
-  Remark VARCHAR(500) NULL,
-  GUID INT NOT NULL DEFAULT 0
+  DND_MobileNo VARCHAR(50) NULL,
+  Remark VARCHAR(500) NULL
 );
 
 CREATE TABLE IF NOT EXISTS EmailUnsubscriber (
   Unsubscriber_Id INT AUTO_INCREMENT PRIMARY KEY,
   UnsubscriberName VARCHAR(200) NULL,
-  EmailID VARCHAR(200) NOT NULL,
-  Remark VARCHAR(500) NULL,
-  GUID INT NOT NULL DEFAULT 0
+  EmailID VARCHAR(200) NULL,
+  Remark VARCHAR(500) NULL
 );

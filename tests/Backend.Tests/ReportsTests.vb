@@ -21,23 +21,23 @@ Public Class ReportsTests
         NewId("INSERT INTO ReportGroup (Group_Name, Module_Id, OrganizationById) VALUES ('Enquiries', @p0, '1')", guid)
         NewId("INSERT INTO ReportGroup (Group_Name, Module_Id, OrganizationById) VALUES ('Areas', @p0, '2')", guid)
         TestDatabase.Execute("INSERT INTO Report_Master (Report_Name, Report_File, Group_Id) VALUES ('Sold units', 'sold.rpt', @p0), ('Bookings', 'book.rpt', @p0)", sales)
-        Dim project As Integer = NewId("INSERT INTO Project (ProjectName, GUID) VALUES ('Green Park', @p0)", guid)
-        TestDatabase.Execute("INSERT INTO Building (BuildingName, Project_Id, GUID) VALUES ('B', @p0, @p1), ('A', @p0, @p1), ('X', @p0 + 1000000, @p1)", project, guid)
-        TestDatabase.Execute("INSERT INTO Employee (Employee_Name, GUID) VALUES ('Asha', @p0)", guid)
-        TestDatabase.Execute("INSERT INTO SourceofEnquiry (SourceofEnquiry, GUID) VALUES ('Hoarding', @p0), ('Walk-in', @p0)", guid)
+        Dim project As Integer = NewId("INSERT INTO Project (Project, GUID) VALUES ('Green Park', @p0)", guid)
+        TestDatabase.Execute("INSERT INTO Building (Building, Project_Id) VALUES ('B', @p0), ('A', @p0), ('X', @p0 + 1000000)", project)
+        TestDatabase.Execute("INSERT INTO Employee (Employee_Name, Created_Date, GUID) VALUES ('Asha', NOW(), @p0)", guid)
+        TestDatabase.Execute("INSERT INTO EnquirySource (SourceEnquiry, GUID) VALUES ('Hoarding', @p0), ('Walk-in', @p0)", guid)
 
         Assert.Equal({"Enquiries", "Sales"}, Column(reports.ReportGroup_Get(guid, "1"), "Group_Name"))
         Assert.Equal({"Bookings", "Sold units"}, Column(reports.Report_Master_Get(sales), "Report_Name"))
         Dim filters As DataSet = reports.GetReportsFilterData(guid)
-        Assert.Equal({"Green Park"}, Column(filters.Tables(0), "ProjectName"))
+        Assert.Equal({"Green Park"}, Column(filters.Tables(0), "Project"))
         Assert.Equal({"Asha"}, Column(filters.Tables(2), "Employee_Name"))
-        Assert.Equal({"Hoarding", "Walk-in"}, Column(filters.Tables(3), "SourceofEnquiry"))
-        Assert.Equal({"A", "B"}, Column(reports.GetBuildingsForProject(project, guid), "BuildingName"))
+        Assert.Equal({"Hoarding", "Walk-in"}, Column(filters.Tables(3), "SourceEnquiry"))
+        Assert.Equal({"A", "B"}, Column(reports.GetBuildingsForProject(project, guid), "Building"))
     End Sub
 
     <Fact>
     Public Sub PreparesMediaScheduleAndFollowupsOfADateRange()
-        Dim project As Integer = NewId("INSERT INTO Project (ProjectName, GUID) VALUES ('Green Park', @p0)", guid)
+        Dim project As Integer = NewId("INSERT INTO Project (Project, GUID) VALUES ('Green Park', @p0)", guid)
         Dim paper As Integer = NewId("INSERT INTO Publication (Publication) VALUES ('Daily News')")
         For Each ad In {New With {.Name = "Launch", .Day = "2024-03-05"}, New With {.Name = "Offer", .Day = "2024-03-31"}, New With {.Name = "Old", .Day = "2024-02-28"}}
             Dim source As Integer = NewId("INSERT INTO Source (Source, Date, Publication_Id, GUID) VALUES (@p0, @p1, @p2, @p3)", ad.Name, CDate(ad.Day), paper, guid)
@@ -45,7 +45,7 @@ Public Class ReportsTests
         Next
         Dim grade As Integer = NewId("INSERT INTO ProspectGrade (CustomerGrade, GradeDesc, GUID) VALUES ('A', 'Hot', @p0)", guid)
         Dim enquiry As Integer = NewId("INSERT INTO Enquiry (Name, GUID) VALUES ('Ravi', @p0)", guid)
-        TestDatabase.Execute("INSERT INTO Followup (Enquiry_Id, Fdate, Remark1, ProspectGrade_Id) VALUES (@p0, '2024-03-10 16:30', 'Called', @p1), (@p0, '2024-04-02', 'Late', @p1)", enquiry, grade)
+        TestDatabase.Execute("INSERT INTO Followup (Enquiry_Id, FollowUp_Date, Remark1, ProspectGrade_Id) VALUES (@p0, '2024-03-10 16:30', 'Called', @p1), (@p0, '2024-04-02', 'Late', @p1)", enquiry, grade)
         Dim pc As String = "PC" & guid
 
         reports.PrepareDataForMediaSchedule(#3/1/2024#, #3/31/2024#, project, pc, "ravi")
@@ -73,27 +73,29 @@ Public Class ReportsTests
 
     <Fact>
     Public Sub PagesDndNumbersAndUnsubscribers()
-        TestDatabase.Execute("INSERT INTO DNDPhoneNumbers (Name, DND_MobileNo, GUID) VALUES ('Ravi', '9822000001', @p0), ('Asha', '9822000002', @p0), ('Mina', '9000000003', @p0)", guid)
-        TestDatabase.Execute("INSERT INTO EmailUnsubscriber (UnsubscriberName, EmailID, GUID) VALUES ('Ravi', 'ravi@mail.test', @p0), ('Asha', 'asha@other.test', @p0)", guid)
+        ' The two lists carry no tenant, so this test's own number in each entry keeps them apart.
+        Dim number As String = "9" & guid & "0"
+        TestDatabase.Execute("INSERT INTO DNDPhoneNumbers (Name, DND_MobileNo) VALUES ('Ravi', CONCAT(@p0, '2')), ('Asha', CONCAT(@p0, '1')), ('Mina', CONCAT(@p0, '3')), ('Other', '8000000000')", number)
+        TestDatabase.Execute("INSERT INTO EmailUnsubscriber (UnsubscriberName, EmailID) VALUES ('Ravi', CONCAT(@p0, '@mail.test')), ('Asha', CONCAT(@p0, '@other.test'))", guid)
         Dim service As New ReportService()
 
-        Dim firstPage As DataSet = service.GetReportList(New ReportDL(), 1, "", "", 0, 2, guid)
-        Assert.Equal({"9000000003", "9822000001"}, Column(firstPage.Tables(0), "DND_MobileNo"))
+        Dim firstPage As DataSet = service.GetReportList(New ReportDL(), 1, number, "", 0, 2, guid)
+        Assert.Equal({number & "1", number & "2"}, Column(firstPage.Tables(0), "DND_MobileNo"))
         Assert.Equal(3, CInt(firstPage.Tables(1).Rows(0)("RecordCount")))
-        Assert.Equal({"9822000002"}, Column(service.GetReportList(New ReportDL(), 1, "9822", "", 1, 1, guid).Tables(0), "DND_MobileNo"))
-        Assert.Equal({"Asha"}, Column(service.GetReportList(New ReportDL(), 2, "", "other", 0, 10, guid).Tables(0), "UnsubscriberName"))
+        Assert.Equal({"Mina"}, Column(service.GetReportList(New ReportDL(), 1, number, "", 1, 2, guid).Tables(0), "Name"))
+        Assert.Equal({"Asha"}, Column(service.GetReportList(New ReportDL(), 2, "", guid & "@other", 0, 10, guid).Tables(0), "UnsubscriberName"))
     End Sub
 
     <Fact>
     Public Sub SummarisesMarketingOfADateRange()
-        Dim walkIn As Integer = NewId("INSERT INTO SourceofEnquiry (SourceofEnquiry, GUID) VALUES ('Walk-in', @p0)", guid)
+        Dim walkIn As Integer = NewId("INSERT INTO EnquirySource (SourceEnquiry, GUID) VALUES ('Walk-in', @p0)", guid)
         Dim ad As Integer = NewId("INSERT INTO Source (Source, Date, GUID) VALUES ('Launch', '2024-03-05', @p0)", guid)
         NewId("INSERT INTO Source (Source, Date, GUID) VALUES ('Unused', '2024-03-05', @p0)", guid)
-        TestDatabase.Execute("INSERT INTO Enquiry (Name, EDate, SOEnquiry_Id, Information_Source, GUID) VALUES ('Ravi', '2024-03-10', @p1, @p2, @p0), ('Asha', '2024-03-31 18:00', @p1, NULL, @p0), ('Old', '2024-01-01', @p1, @p2, @p0)", guid, walkIn, ad)
+        TestDatabase.Execute("INSERT INTO Enquiry (Name, EDate, SOEnquiry_Id, Information_Source, GUID) VALUES ('Ravi', '2024-03-10', @p1, @p2, @p0), ('Asha', '2024-03-31 18:00', @p1, 0, @p0), ('Old', '2024-01-01', @p1, @p2, @p0)", guid, walkIn, ad)
         TestDatabase.Execute("INSERT INTO SourceBill (Source_Id, Bill_Date, Net_Amount) VALUES (@p0, '2024-03-20', 1500), (@p0, '2024-04-20', 900)", ad)
 
         Dim summary As DataSet = New DashboardDL().Getsummary(#3/1/2024#, #3/31/2024#, guid)
-        Assert.Equal({"Walk-in"}, Column(summary.Tables(0), "SourceofEnquiry"))
+        Assert.Equal({"Walk-in"}, Column(summary.Tables(0), "SourceEnquiry"))
         Assert.Equal(2, CInt(summary.Tables(0).Rows(0)("Enquiries")))
         Assert.Equal({"Launch"}, Column(summary.Tables(1), "Source"))
         Assert.Equal(1, CInt(summary.Tables(1).Rows(0)("Enquiries")))
