@@ -18,8 +18,7 @@ Public Class ReportsTests
     Public Sub ListsReportGroupsReportsAndFilters()
         ' The module id is this test's own number, so no other test's groups show.
         Dim sales As Integer = NewId("INSERT INTO ReportGroup (Group_Name, Module_Id, OrganizationById) VALUES ('Sales', @p0, '1')", guid)
-        NewId("INSERT INTO ReportGroup (Group_Name, Module_Id, OrganizationById) VALUES ('Enquiries', @p0, '1')", guid)
-        NewId("INSERT INTO ReportGroup (Group_Name, Module_Id, OrganizationById) VALUES ('Areas', @p0, '2')", guid)
+        TestDatabase.Execute("INSERT INTO ReportGroup (Group_Name, Module_Id, OrganizationById) VALUES ('Enquiries', @p0, '1'), ('Areas', @p0, '2')", guid)
         TestDatabase.Execute("INSERT INTO Report_Master (Report_Name, Report_File, Group_Id) VALUES ('Sold units', 'sold.rpt', @p0), ('Bookings', 'book.rpt', @p0)", sales)
         Dim project As Integer = NewId("INSERT INTO Project (Project, GUID) VALUES ('Green Park', @p0)", guid)
         TestDatabase.Execute("INSERT INTO Building (Building, Project_Id) VALUES ('B', @p0), ('A', @p0), ('X', @p0 + 1000000)", project)
