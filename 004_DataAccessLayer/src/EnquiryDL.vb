@@ -252,7 +252,7 @@ Public Class EnquiryDL
 
         Dim dtDetails As DataSet = New DataSet
 
-        dtDetails = objDataAccessLayer.GetMultipleResultSets(StrStoredProcedure, Nothing)
+        dtDetails = objDataAccessLayer.GetMultipleResultSets(StrStoredProcedure, sqlParamList)
 
         If Not dtDetails Is Nothing Then
             If dtDetails.Tables.Count > 0 Then
