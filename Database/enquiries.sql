@@ -380,10 +380,11 @@ END //
 -- The project, its buildings, and its units.
 CREATE PROCEDURE SP_Web_TreeviewProjects(IN projno INT, IN GUID INT)
 BEGIN
-  SELECT p.Project_Id, p.Project_Name FROM Project p WHERE p.Project_Id = projno AND p.GUID = GUID;
-  SELECT b.Building_Id, b.Building_Name FROM Building b WHERE b.Project_Id = projno AND b.GUID = GUID ORDER BY b.Building_Name;
-  SELECT u.Unit_Id, u.Building_Id, u.Unit_No FROM Unit u JOIN Building b ON b.Building_Id = u.Building_Id
-  WHERE b.Project_Id = projno AND b.GUID = GUID ORDER BY u.Building_Id, u.Unit_No;
+  SELECT p.Project_Id, p.Project FROM Project p WHERE p.Project_Id = projno AND p.GUID = GUID;
+  SELECT b.Building_Id, b.Building FROM Building b JOIN Project p ON p.Project_Id = b.Project_Id
+  WHERE b.Project_Id = projno AND p.GUID = GUID ORDER BY b.Building;
+  SELECT u.Unit_Id, u.Building_Id, u.Unit FROM Unit u JOIN Project p ON p.Project_Id = u.Project_Id
+  WHERE u.Project_Id = projno AND p.GUID = GUID ORDER BY u.Building_Id, u.Unit;
 END //
 
 -- The rights the login's category holds on the menu (right) given: a row means yes.
@@ -401,7 +402,7 @@ END //
 CREATE PROCEDURE SP_Web_Enquiry_Master_Show(IN RoleId VARCHAR(100), IN GUID INT)
 BEGIN
   CALL SP_Web_GetCityList(GUID);
-  CALL SP_Web_GetLocationList(GUID);
+  SELECT l.Location_Id, l.Location FROM Location l WHERE l.GUID = GUID ORDER BY l.Location;
   CALL SP_Web_GetNationalityList(GUID);
   CALL SP_Web_GetOccupationList(GUID);
   CALL SP_Web_GetOrganizationList(GUID);
@@ -409,7 +410,7 @@ BEGIN
   CALL SP_Web_GetBudgetList(GUID);
   CALL SP_Web_GetFinanceList(GUID);
   CALL SP_Web_GetEnquirytypeList(GUID);
-  CALL SP_Web_GetBrokerList(GUID);
+  SELECT b.Broker_Id, b.Broker_Name FROM Broker b WHERE b.GUID = GUID ORDER BY b.Broker_Name;
   CALL SP_Web_GetAction_TakenList(GUID);
   CALL SP_Web_GetFirstQuestionList(GUID);
   CALL SP_Web_GetProjectsList(RoleId, GUID);
@@ -447,12 +448,12 @@ END //
 
 CREATE PROCEDURE SP_Web_GetOrganizationList(IN GUID INT)
 BEGIN
-  SELECT m.Organization_Id, m.Organization FROM Organization m WHERE m.GUID = GUID ORDER BY m.Organization;
+  SELECT m.Organization_Id, m.OrgName FROM Organization m WHERE m.GUID = GUID ORDER BY m.OrgName;
 END //
 
 CREATE PROCEDURE SP_Web_GetUNITTYPEList(IN GUID INT)
 BEGIN
-  SELECT m.UnitType_Id, m.UnitType FROM UnitType m WHERE m.GUID = GUID ORDER BY m.UnitType;
+  SELECT m.UnitType_Id, m.UnitType FROM UnitType m ORDER BY m.UnitType;
 END //
 
 CREATE PROCEDURE SP_Web_GetRoomsList(IN GUID INT)
@@ -483,12 +484,12 @@ END //
 
 CREATE PROCEDURE SP_Web_GetSourceFundingList(IN GUID INT)
 BEGIN
-  SELECT m.Funding_Id, m.SourceFunding FROM Funding m WHERE m.GUID = GUID ORDER BY m.SourceFunding;
+  SELECT m.SOFunding_Id, m.SourceFunding FROM Funding m WHERE m.GUID = GUID ORDER BY m.SourceFunding;
 END //
 
 CREATE PROCEDURE SP_Web_GetFinanceList(IN GUID INT)
 BEGIN
-  SELECT m.Finance_Id, m.Finance FROM Finance m WHERE m.GUID = GUID ORDER BY m.Finance;
+  SELECT m.Finance_Id, m.Finance FROM Finance m ORDER BY m.Finance;
 END //
 
 CREATE PROCEDURE SP_Web_GetEnquirytypeList(IN GUID INT)
@@ -496,15 +497,15 @@ BEGIN
   SELECT m.EnquiryType_Id, m.EnquiryType FROM EnquiryType m WHERE m.GUID = GUID ORDER BY m.EnquiryType;
 END //
 
--- Where the enquirer heard of the project (the enquiry's Information_Source).
+-- The advertisement sources where the enquirer heard of the project (the enquiry's Information_Source).
 CREATE PROCEDURE SP_Web_GetSourceList(IN GUID INT)
 BEGIN
-  SELECT m.EnquirySource_Id, m.EnquirySource FROM EnquirySource m WHERE m.GUID = GUID ORDER BY m.EnquirySource;
+  SELECT m.Source_Id, m.Source FROM Source m WHERE m.GUID = GUID ORDER BY m.Source;
 END //
 
 CREATE PROCEDURE SP_Web_GetSourceofInfoList(IN GUID INT)
 BEGIN
-  SELECT m.EnquirySource_Id, m.EnquirySource FROM EnquirySource m WHERE m.GUID = GUID ORDER BY m.EnquirySource;
+  SELECT m.Source_Id, m.Source FROM Source m WHERE m.GUID = GUID ORDER BY m.Source;
 END //
 
 CREATE PROCEDURE SP_Web_GetFirstQuestionList(IN GUID INT)
@@ -520,7 +521,7 @@ END //
 -- The tenant's projects (RoleId is the login name of the form's user).
 CREATE PROCEDURE SP_Web_GetProjectsList(IN RoleId VARCHAR(100), IN GUID INT)
 BEGIN
-  SELECT m.Project_Id, m.Project_Name FROM Project m WHERE m.GUID = GUID ORDER BY m.Project_Name;
+  SELECT m.Project_Id, m.Project FROM Project m WHERE m.GUID = GUID ORDER BY m.Project;
 END //
 
 CREATE PROCEDURE SP_Web_GetSalesPointsList(IN GUID INT)
@@ -535,12 +536,12 @@ END //
 
 CREATE PROCEDURE SP_Web_GetsourceEnquiryList(IN GUID INT)
 BEGIN
-  SELECT m.SourceofEnquiry_Id, m.SourceEnquiry FROM SourceofEnquiry m WHERE m.GUID = GUID ORDER BY m.SourceEnquiry;
+  SELECT m.SOEnquiry_Id, m.SourceEnquiry FROM EnquirySource m WHERE m.GUID = GUID ORDER BY m.SourceEnquiry;
 END //
 
 CREATE PROCEDURE SP_Web_GetBuildingsList()
 BEGIN
-  SELECT m.Building_Id, m.Building_Name, m.Project_Id FROM Building m ORDER BY m.Building_Name;
+  SELECT m.Building_Id, m.Building, m.Project_Id FROM Building m ORDER BY m.Building;
 END //
 
 CREATE PROCEDURE SP_Web_GetEducationList(IN GUID INT)
@@ -573,8 +574,7 @@ BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
   DECLARE tree VARCHAR(200) DEFAULT NULL;
   IF EnquirySearchByTreeID = 1 THEN
-    SELECT IFNULL(MAX(m.Tree_Id), '-') INTO tree FROM Login l JOIN Employee m ON m.Employee_Id = l.Employee_Id
-    WHERE l.Login_Id = LoginID;
+    SELECT IFNULL(MAX(m.Tree_Id), '-') INTO tree FROM Employee m WHERE m.Login_Id = LoginID;
   END IF;
   DROP TEMPORARY TABLE IF EXISTS EnquiryFound;
   CREATE TEMPORARY TABLE EnquiryFound AS
@@ -742,18 +742,18 @@ BEGIN
   VALUES (SRNO, Name, InqDt, ResAddress, Place, OffPhone, ResPhone, MoblNo, OfficeMobile, Email,
     OfficeEmail, Organization, Designation, Comment, SalesExecutiveID, IFNULL(SpouseWorking, 0),
     SpouseCompany, IFNULL(CurrentlyStaying, 0), IFNULL(EnquiryStageId, 0),
-    IFNULL((SELECT MAX(m.SourceofEnquiry_Id) FROM SourceofEnquiry m WHERE m.SourceEnquiry = SourceofEnquiry AND m.GUID = tenant), 0),
+    IFNULL((SELECT MAX(m.SOEnquiry_Id) FROM EnquirySource m WHERE m.SourceEnquiry = SourceofEnquiry AND m.GUID = tenant), 0),
     IFNULL((SELECT MAX(m.EnquiryType_Id) FROM EnquiryType m WHERE m.EnquiryType = InquiryType AND m.GUID = tenant), 0),
-    IFNULL((SELECT MAX(m.Project_Id) FROM Project m WHERE m.Project_Name = Project AND m.GUID = tenant), 0),
-    IFNULL((SELECT MAX(m.UnitType_Id) FROM UnitType m WHERE m.UnitType = UnitType AND m.GUID = tenant), 0),
+    IFNULL((SELECT MAX(m.Project_Id) FROM Project m WHERE m.Project = Project AND m.GUID = tenant), 0),
+    IFNULL((SELECT MAX(m.UnitType_Id) FROM UnitType m WHERE m.UnitType = UnitType), 0),
     IFNULL((SELECT MAX(m.Rooms_Id) FROM Rooms m WHERE m.Rooms = Rooms AND m.GUID = tenant), 0),
     IFNULL((SELECT MAX(m.Budget_Id) FROM Budget m WHERE m.Budget = Budget AND m.GUID = tenant), 0),
     IFNULL((SELECT MAX(m.Occupation_Id) FROM Occupation m WHERE m.Occupation = Occupation AND m.GUID = tenant), 0),
-    IFNULL((SELECT MAX(m.Funding_Id) FROM Funding m WHERE m.SourceFunding = SourceOfFund AND m.GUID = tenant), 0),
+    IFNULL((SELECT MAX(m.SOFunding_Id) FROM Funding m WHERE m.SourceFunding = SourceOfFund AND m.GUID = tenant), 0),
     IFNULL((SELECT MAX(m.Community_Id) FROM Community m WHERE m.Community = Community AND m.GUID = tenant), 0),
     IFNULL((SELECT MAX(m.Broker_Id) FROM Broker m WHERE m.Broker_Name = BrokerAssisted AND m.GUID = tenant), 0),
     IFNULL((SELECT MAX(m.ProspectGrade_Id) FROM ProspectGrade m WHERE m.CustomerGrade = Grade AND m.GUID = tenant), 0),
-    IFNULL((SELECT MAX(m.EnquirySource_Id) FROM EnquirySource m WHERE m.EnquirySource = SourceOfInfo AND m.GUID = tenant), 0),
+    IFNULL((SELECT MAX(m.Source_Id) FROM Source m WHERE m.Source = SourceOfInfo AND m.GUID = tenant), 0),
     tenant);
   SET enquiryId = LAST_INSERT_ID();
   INSERT INTO Followup (Enquiry_Id, FollowUp_Date, Next_FollowUp, Remark1, EnquiryStage_Id,
@@ -859,7 +859,7 @@ BEGIN
   CREATE TEMPORARY TABLE FollowupFound AS
   SELECT e.Enquiry_SrNo, e.Name, e.EDate AS Edate, f.FollowUp_Date, g.CustomerGrade, e.Mobile,
          e.Mobile2, e.Phone_Resi, e.Phone_Resi2, e.Phone_Office, e.Phone_Offi2,
-         p1.Project_Name AS Projnm1, p2.Project_Name AS Projnm2, b.Broker_Name, b.Phone AS Broker_PH,
+         p1.Project AS Projnm1, p2.Project AS Projnm2, b.Broker_Name, b.Broker_PH,
          f.Remark1, f.Remark2, f.Remark3, e.GTC, m.Employee_Name, s.EnquiryStage,
          f.Next_FollowUp AS Next_FollowUp1, se.SourceEnquiry, e.Employee_Id AS Employee_id,
          f.Followup_Id AS FollowUp_Id, pl.Prospect_Location, c.City AS city, o.Occupation,
@@ -874,12 +874,12 @@ BEGIN
   LEFT JOIN Broker b ON b.Broker_Id = e.Broker_Id
   LEFT JOIN Employee m ON m.Employee_Id = e.Employee_Id
   LEFT JOIN EnquiryStage s ON s.EnquiryStage_Id = e.EnquiryStage_Id
-  LEFT JOIN SourceofEnquiry se ON se.SourceofEnquiry_Id = e.SOEnquiry_Id
+  LEFT JOIN EnquirySource se ON se.SOEnquiry_Id = e.SOEnquiry_Id
   LEFT JOIN ProspectLocation pl ON pl.ProspectLocation_Id = e.ProspectLocation_Id
   LEFT JOIN City c ON c.City_Id = e.City_Id
   LEFT JOIN Occupation o ON o.Occupation_Id = e.Occupation_Id
   LEFT JOIN Budget bu ON bu.Budget_Id = e.Budget_Id
-  LEFT JOIN Funding fu ON fu.Funding_Id = e.SOFunding_Id
+  LEFT JOIN Funding fu ON fu.SOFunding_Id = e.SOFunding_Id
   WHERE e.GUID = GUID
     AND (IFNULL(FollowupType, '') <> 'Pending' OR (e.Final_Result = 0 AND e.Booked <> 'Y'))
     AND (IFNULL(FromFollowUpDate, '0001-01-01') < '1900-01-01' OR DATE(f.Next_FollowUp) >= DATE(FromFollowUpDate))
@@ -991,24 +991,25 @@ BEGIN
   SELECT s.ClickToCall FROM Setting s WHERE s.GUID = GUID;
 END //
 
--- Employees that hold a physical number: the agents calls go to.
+-- Employees that hold a physical number now: the agents calls go to.
 CREATE PROCEDURE SP_Web_GetAgentList(IN GUID INT)
 BEGIN
-  SELECT m.Employee_Id, m.Employee_Name, p.PhysicalNo FROM PhysicalNumber p
+  SELECT m.Employee_Id, m.Employee_Name, p.PhysicalNumber FROM PhysicalNo_Emp_Details p
   JOIN Employee m ON m.Employee_Id = p.Employee_Id
-  WHERE p.GUID = GUID AND p.IsActive = 1 ORDER BY m.Employee_Name;
+  WHERE p.GUID = GUID AND (p.ToDate IS NULL OR p.ToDate >= NOW()) ORDER BY m.Employee_Name;
 END //
 
 CREATE PROCEDURE SP_Web_GetPhysicalNumberByEmpID(IN EmpId INT, IN GUID INT)
 BEGIN
-  SELECT p.PhysicalNumber_Id, p.PhysicalNo, p.Employee_Id FROM PhysicalNumber p
-  WHERE p.Employee_Id = EmpId AND p.GUID = GUID AND p.IsActive = 1;
+  SELECT p.PhysicalNumber, p.Employee_Id FROM PhysicalNo_Emp_Details p
+  WHERE p.Employee_Id = EmpId AND p.GUID = GUID AND (p.ToDate IS NULL OR p.ToDate >= NOW());
 END //
 
+-- The virtual number the physical number answers now.
 CREATE PROCEDURE SP_Web_GetVirtualNumberByPhysical(IN PhysicalNo VARCHAR(50), IN GUID INT)
 BEGIN
-  SELECT v.VirtualNumber_Id, v.VirtualNo, v.PhysicalNo FROM VirtualNumber v
-  WHERE v.PhysicalNo = PhysicalNo AND v.GUID = GUID AND v.IsActive = 1;
+  SELECT d.Virtual_Number, d.PhysicalNumber FROM PhysicalNumberDetails d
+  WHERE d.PhysicalNumber = PhysicalNo AND d.GUID = GUID AND NOW() BETWEEN d.FromDate AND d.ToDate;
 END //
 
 DELIMITER ;

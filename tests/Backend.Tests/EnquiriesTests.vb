@@ -12,8 +12,8 @@ Public Class EnquiriesTests
         Return CInt(TestDatabase.Query(sql & "; SELECT LAST_INSERT_ID()", values).Rows(0)(0))
     End Function
 
-    Private Function Employee(ByVal name As String, ByVal treeId As String) As Integer
-        Return Add("INSERT INTO Employee (Employee_Name, Tree_Id, GUID) VALUES (@p0, @p1, @p2)", name, treeId, guid)
+    Private Function Employee(ByVal name As String, ByVal treeId As String, Optional ByVal loginId As Object = Nothing) As Integer
+        Return Add("INSERT INTO Employee (Employee_Name, Tree_Id, Login_Id, Created_Date, GUID) VALUES (@p0, @p1, @p2, NOW(), @p3)", name, treeId, loginId, guid)
     End Function
 
     Private Function NewEnquiry(ByVal name As String, ByVal mobile As String, Optional ByVal handledBy As Integer = 0, Optional ByVal project As Integer = 0) As Enquiry
@@ -107,10 +107,10 @@ Public Class EnquiriesTests
 
     <Fact>
     Public Sub ShowsUnitsTheirEnquirersAndRights()
-        Dim skyline As Integer = Add("INSERT INTO Project (Project_Name, GUID) VALUES ('Skyline', @p0)", guid)
-        Dim towerA As Integer = Add("INSERT INTO Building (Building_Name, Project_Id, GUID) VALUES ('Tower A', @p0, @p1)", skyline, guid)
-        Dim unit As Integer = Add("INSERT INTO Unit (Unit_No, Building_Id, GUID) VALUES ('A-101', @p0, @p1)", towerA, guid)
-        Add("INSERT INTO Unit (Unit_No, Building_Id, GUID) VALUES ('A-102', @p0, @p1)", towerA, guid)
+        Dim skyline As Integer = Add("INSERT INTO Project (Project, GUID) VALUES ('Skyline', @p0)", guid)
+        Dim towerA As Integer = Add("INSERT INTO Building (Building, Project_Id) VALUES ('Tower A', @p0)", skyline)
+        Dim unit As Integer = Add("INSERT INTO Unit (Unit, Project_Id, Building_Id) VALUES ('A-101', @p0, @p1)", skyline, towerA)
+        Add("INSERT INTO Unit (Unit, Project_Id, Building_Id) VALUES ('A-102', @p0, @p1)", skyline, towerA)
         Record(NewEnquiry("Kiran Rao", "9800000004", project:=skyline))
         Dim cancelled As Integer = Record(NewEnquiry("Nitin Shah", "9800000005", project:=skyline))
         Record(NewEnquiry("Pooja Iyer", "9800000006"))
@@ -119,8 +119,8 @@ Public Class EnquiriesTests
         Add("INSERT INTO MenuRights (Cat_Id, Menu_Id, Permission) VALUES (7, 41, 1)")
 
         Dim tree As DataSet = enquiries.GetUnitTreeDetails(skyline, guid)
-        Assert.Equal({"Tower A"}, Column(tree.Tables(1), "Building_Name"))
-        Assert.Equal({"A-101", "A-102"}, Column(tree.Tables(2), "Unit_No"))
+        Assert.Equal({"Tower A"}, Column(tree.Tables(1), "Building"))
+        Assert.Equal({"A-101", "A-102"}, Column(tree.Tables(2), "Unit"))
         Assert.Equal({"Kiran Rao"}, Column(enquiries.GetCustomerForTempBooking(skyline, unit, guid), "Name"))
         Assert.Equal(sales, CInt(enquiries.CheckUserRights("sales" & guid, 41, guid).Rows(0)("Login_Id")))
     End Sub
@@ -140,8 +140,7 @@ Public Class EnquiriesTests
     Public Sub SearchesAndAnalysesEnquiries()
         Dim north As Integer = Employee("Anil", "1.1")
         Dim south As Integer = Employee("Sunita", "2")
-        Dim manager As Integer = Employee("Vijay", "1")
-        Add("INSERT INTO Login (LoginName, Employee_Id, GUID) VALUES (@p0, @p1, @p2)", "vijay" & guid, manager, guid)
+        Employee("Vijay", "1", Add("INSERT INTO Login (LoginName, GUID) VALUES (@p0, @p1)", "vijay" & guid, guid))
         Add("INSERT INTO Setting (EnquirySearchBy_TreeId, GUID) VALUES (1, @p0)", guid)
         Dim budget As Integer = Add("INSERT INTO Budget (Budget, GUID) VALUES ('60-70L', @p0)", guid)
         Dim first As Integer = Record(NewEnquiry("Rahul Deshmukh", "9811111111", north))
@@ -171,7 +170,7 @@ Public Class EnquiriesTests
     <Fact>
     Public Sub ImportsSpreadsheetRows()
         Dim executive As Integer = Employee("Anil", "1")
-        Dim skyline As Integer = Add("INSERT INTO Project (Project_Name, GUID) VALUES ('Skyline', @p0)", guid)
+        Dim skyline As Integer = Add("INSERT INTO Project (Project, GUID) VALUES ('Skyline', @p0)", guid)
         Dim budget As Integer = Add("INSERT INTO Budget (Budget, GUID) VALUES ('50-60L', @p0)", guid)
         Dim ids As New List(Of String)
         For Each name As String In {"Sachin Pawar", "Neha Gokhale"}
