@@ -1,4 +1,4 @@
--- Alerts (issue 11): contacts, contact types and categories, e-mail accounts, alert trays, the
+-- Alerts: contacts, contact types and categories, e-mail accounts, alert trays, the
 -- queued alerts (outbox), scheduler runs and the error table; the procedures of ContactDL,
 -- EmailAcountDL, AlertDL, AlertTrayDL, OutboxDL, SchedulerDL and the lookups offered while an
 -- alert is composed (Project1DL, EventDL, Broker1DL, EnquirySource1DL, Location1DL).
@@ -388,16 +388,12 @@ BEGIN
   SELECT p.Project_Id AS Projno, p.Project AS ProjNm FROM Project p WHERE p.GUID = GUID ORDER BY p.Project;
 END //
 
--- Issue 9 (media.sql) writes the same procedure for MediaTransactionDL, which passes GUID; EventDL
--- passes none: then every event. Kept identical so either copy serves both.
-CREATE OR REPLACE PROCEDURE SP_Web_GetEventList(IN GUID INT)
-BEGIN
-  SELECT e.Event_Id, e.Event FROM Event e WHERE GUID IS NULL OR e.GUID = GUID ORDER BY e.Event;
-END //
+-- SP_Web_GetEventList (EventDL) is media.sql's.
 
-CREATE PROCEDURE SP_Web_GetBrokerList()
+-- EnquiryDL passes GUID; Broker1DL calls it without (all brokers).
+CREATE PROCEDURE SP_Web_GetBrokerList(IN GUID INT)
 BEGIN
-  SELECT b.Broker_Id AS Broker_id, b.Broker_Name FROM Broker b ORDER BY b.Broker_Name;
+  SELECT b.Broker_Id AS Broker_id, b.Broker_Name FROM Broker b WHERE GUID IS NULL OR b.GUID = GUID ORDER BY b.Broker_Name;
 END //
 
 CREATE PROCEDURE SP_Web_GetEnquierySourceList()
@@ -405,9 +401,10 @@ BEGIN
   SELECT s.SOEnquiry_Id, s.SourceEnquiry FROM EnquirySource s ORDER BY s.SourceEnquiry;
 END //
 
-CREATE PROCEDURE sp_Web_GetLocationList()
+-- EnquiryDL passes GUID; Location1DL calls it without (all locations).
+CREATE PROCEDURE sp_Web_GetLocationList(IN GUID INT)
 BEGIN
-  SELECT l.Location_Id AS Location_id, l.Location FROM Location l ORDER BY l.Location;
+  SELECT l.Location_Id AS Location_id, l.Location FROM Location l WHERE GUID IS NULL OR l.GUID = GUID ORDER BY l.Location;
 END //
 
 -- ---------------------------------------------------------------- e-mail accounts

@@ -1,6 +1,10 @@
 -- Enquiries, follow-ups, audit trail, documents, enquiry alerts and call records
 -- (EnquiryDL, CustomerFollowupDL). Masters, employees, logins and projects they join to belong to
--- the other files; zz_borrowed_issue8.sql holds a copy of what they do not have yet.
+-- the other files.
+
+-- Titles and educations offered on the entry form.
+CREATE TABLE Title (Title_Id INT AUTO_INCREMENT PRIMARY KEY, Title VARCHAR(20) NOT NULL);
+CREATE TABLE Education (Education_Id INT AUTO_INCREMENT PRIMARY KEY, Education VARCHAR(100) NOT NULL, GUID INT NOT NULL DEFAULT 0);
 CREATE TABLE Enquiry (
   Enquiry_Id INT AUTO_INCREMENT PRIMARY KEY,
   Enquiry_SrNo VARCHAR(50),

@@ -2,7 +2,7 @@
 -- FinanceDL, FirstQuestionDL, FloorDL, NationalityDL, OccupationDL, OrganizationDL, PositionDL,
 -- PublicationDL, RoomsDL, SalesPointDL) and the procedures MasterInformationDL calls for its
 -- one-screen view of them. City and Location live in city.sql.
--- Enquiry (issue 8), Unit (issue 7) and Source (issue 9) are the tables that use a master: an
+-- Enquiry (enquiries.sql), Unit (projects.sql) and Source (media.sql) are the tables that use a master: an
 -- "IsUsed" procedure returns the rows that still point at it.
 -- Procedures that MasterInformationDL calls without GUID, where another caller passes one, treat a
 -- NULL GUID as "every tenant" when reading and as tenant 0 when inserting.

@@ -334,7 +334,7 @@ BEGIN
 END //
 
 -- Also called by the alert lookups (EventDL), which pass no GUID: then every event.
-CREATE OR REPLACE PROCEDURE SP_Web_GetEventList(IN GUID INT)
+CREATE PROCEDURE SP_Web_GetEventList(IN GUID INT)
 BEGIN
   SELECT e.Event_Id, e.Event FROM Event e WHERE GUID IS NULL OR e.GUID = GUID ORDER BY e.Event;
 END //

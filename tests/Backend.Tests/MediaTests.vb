@@ -163,7 +163,7 @@ Public Class MediaTests
 
         Dim params As New Dictionary(Of String, Object) From {{"@sourceId", 0}, {"@Source", "Hoarding"}, {"@GUID", guid}}
         Dim usedSource As Integer = adverts.InsertUpdateRecord(params, New List(Of String) From {"@sourceId"})
-        TestDatabase.Execute("INSERT INTO Enquiry (Broker_Id, Information_Source, GUID) VALUES (@p0, @p1, @p2)", usedId, usedSource, guid)
+        TestDatabase.Execute("INSERT INTO Enquiry (Name, Broker_Id, Information_Source, GUID) VALUES ('Ravi', @p0, @p1, @p2)", usedId, usedSource, guid)
 
         Assert.Single(brokers.CheckBrokerUsed(usedId, guid).Tables(0).Rows)
         Assert.Empty(brokers.CheckBrokerUsed(freeId, guid).Tables(0).Rows)

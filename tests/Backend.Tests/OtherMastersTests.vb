@@ -93,7 +93,8 @@ Public Class OtherMastersTests
 
     <Fact>
     Public Sub FindsMasterRecordsStillInUse()
-        ' Where each master is used: a table and its column (parking types by a parking).
+        ' Where each master is used: a table and its column (parking types by a parking), beside
+        ' the column the table requires.
         Dim uses As New Dictionary(Of String, String) From {
             {"Area_Requirement", "Enquiry.AreaRequirement_Id"}, {"Funding_Source", "Enquiry.SOFunding_Id"},
             {"Enquiry_Source", "Enquiry.SOEnquiry_Id"}, {"Enquiry_Stage", "Followup.EnquiryStage_Id"},
@@ -108,7 +109,8 @@ Public Class OtherMastersTests
                 Add("Parking", "Stilt", used)
             Else
                 Dim use() As String = uses(m.Type).Split("."c)
-                TestDatabase.Execute("INSERT INTO " & use(0) & " (" & use(1) & ", GUID) VALUES (@p0, @p1)", used, guid)
+                Dim required As String = If(use(0) = "Enquiry", "Name", "Enquiry_Id")
+                TestDatabase.Execute("INSERT INTO " & use(0) & " (" & use(1) & ", " & required & ", GUID) VALUES (@p0, 1, @p1)", used, guid)
             End If
             Assert.Single(masters.CheckDelete(CStr(used), m.Type, guid).Rows)
             Assert.Empty(masters.CheckDelete(CStr(unused), m.Type, guid).Rows)

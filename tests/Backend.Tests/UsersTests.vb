@@ -128,7 +128,7 @@ Public Class UsersTests
         employees.InsertUpdateEmployee(NewEmployee("Meera", kiranId, "1.1"))
         employees.InsertUpdateEmployee(NewEmployee("Sunil", kiranId, "1.2"))
         employees.InsertUpdateEmployee(NewEmployee("Tanvi", kiranId, "1.3"))
-        TestDatabase.Execute("INSERT INTO Enquiry (Employee_Id, GUID) VALUES (@p0, @p1)", EmployeeId("Sunil"), guid)
+        TestDatabase.Execute("INSERT INTO Enquiry (Name, Employee_Id, GUID) VALUES ('Ravi', @p0, @p1)", EmployeeId("Sunil"), guid)
         Call New VirtualNumberBL().SavePhysicalNumberHeader(0, "5550001", "2024-01-01", "", "1", EmployeeId("Tanvi"), guid)
 
         Assert.Equal(1, employees.Get_Emp_Count("", kiranId, "Meera", guid))
