@@ -31,10 +31,16 @@ BEGIN
   SELECT COUNT(*) AS RecordCount FROM City c WHERE c.GUID = GUID;
 END //
 
--- The records that still use the city: none means it may be deleted.
+-- The records that still use the city (locations, enquiries, brokers, agencies, prospect locations,
+-- finance companies): none means it may be deleted.
 CREATE PROCEDURE Sp_Web_CityIsUsed(IN CityId INT, IN GUID INT)
 BEGIN
-  SELECT l.Location_Id, l.Location FROM Location l WHERE l.City_Id = CityId AND l.GUID = GUID;
+  SELECT l.Location_Id, l.Location FROM Location l WHERE l.City_Id = CityId AND l.GUID = GUID
+  UNION ALL SELECT e.Enquiry_Id, e.Name FROM Enquiry e WHERE e.City_Id = CityId AND e.GUID = GUID
+  UNION ALL SELECT b.Broker_Id, b.Broker_Name FROM Broker b WHERE b.City_Id = CityId AND b.GUID = GUID
+  UNION ALL SELECT a.Agency_Id, a.Description FROM Agency a WHERE a.City_Id = CityId AND a.GUID = GUID
+  UNION ALL SELECT p.ProspectLocation_Id, p.Prospect_Location FROM ProspectLocation p WHERE p.City_Id = CityId AND p.GUID = GUID
+  UNION ALL SELECT f.Finance_Id, f.Finance FROM Finance f WHERE f.City_Id = CityId;
 END //
 
 -- How many other cities already carry the name.

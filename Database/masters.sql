@@ -879,7 +879,12 @@ END //
 
 CREATE PROCEDURE Sp_CityIsUsed(IN CityId INT)
 BEGIN
-  SELECT l.Location_Id, l.Location FROM Location l WHERE l.City_Id = CityId;
+  SELECT l.Location_Id, l.Location FROM Location l WHERE l.City_Id = CityId
+  UNION ALL SELECT e.Enquiry_Id, e.Name FROM Enquiry e WHERE e.City_Id = CityId
+  UNION ALL SELECT b.Broker_Id, b.Broker_Name FROM Broker b WHERE b.City_Id = CityId
+  UNION ALL SELECT a.Agency_Id, a.Description FROM Agency a WHERE a.City_Id = CityId
+  UNION ALL SELECT p.ProspectLocation_Id, p.Prospect_Location FROM ProspectLocation p WHERE p.City_Id = CityId
+  UNION ALL SELECT f.Finance_Id, f.Finance FROM Finance f WHERE f.City_Id = CityId;
 END //
 
 CREATE PROCEDURE Sp_City_InsertUpdateDelete(IN vXML TEXT)

@@ -308,15 +308,17 @@ BEGIN
   SET Emp_id = LAST_INSERT_ID();
 END //
 
--- The records that still use the employee: employees under it, its physical numbers and its
--- enquiries. None means it may be deleted.
+-- The records that still use the employee: employees under it, its physical numbers, its
+-- enquiries and follow-ups. None means it may be deleted.
 CREATE PROCEDURE Sp_Web_EmployeeIsUsed(IN EmployeeId INT, IN GUID INT)
 BEGIN
   SELECT 'Employee' AS UsedIn, e.Employee_Id AS Id FROM Employee e WHERE e.Parent_Id = EmployeeId AND e.GUID = GUID
   UNION ALL
   SELECT 'PhysicalNumber', p.PhysicalNumberHeader_Id FROM PhysicalNumberHeader p WHERE p.Employee_Id = EmployeeId AND p.GUID = GUID
   UNION ALL
-  SELECT 'Enquiry', q.Enquiry_Id FROM Enquiry q WHERE q.Employee_Id = EmployeeId AND q.GUID = GUID;
+  SELECT 'Enquiry', q.Enquiry_Id FROM Enquiry q WHERE q.Employee_Id = EmployeeId AND q.GUID = GUID
+  UNION ALL
+  SELECT 'Followup', f.Followup_Id FROM Followup f WHERE f.Employee_Id = EmployeeId AND f.GUID = GUID;
 END //
 
 -- How many other employees under the same parent carry the name (the one at Tree_Id left out).

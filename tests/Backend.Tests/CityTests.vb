@@ -42,5 +42,7 @@ Public Class CityTests
         Assert.Equal(0, cities.Get_City_Count("Pune", 0, TestDatabase.NewGUID()))
         Assert.Single(cities.CheckBeforeDelete(puneId, guid).Rows)
         Assert.Empty(cities.CheckBeforeDelete(CityId(all, "Nagpur"), guid).Rows)
+        TestDatabase.Execute("INSERT INTO Enquiry (Name, City_Id, GUID) VALUES ('Ravi', @p0, @p1)", CityId(all, "Nagpur"), guid)
+        Assert.Single(cities.CheckBeforeDelete(CityId(all, "Nagpur"), guid).Rows)
     End Sub
 End Class
