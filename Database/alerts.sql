@@ -249,10 +249,13 @@ BEGIN
 END //
 
 -- Fills the temporary table PickedContact with the contacts a checklist picks from the brokers,
--- employees and the contact database, in a fixed order. A contact without the address the
--- alert type needs (a mobile number for SMS, type 1; an e-mail address otherwise) is left out.
+-- employees, the contact database and the enquiries (all of them, or the booked ones as customers;
+-- by project, source of enquiry, preferred location and enquiry date, a date before 1900 meaning
+-- none), in a fixed order. A contact without the address the alert type needs (a mobile number
+-- for SMS, type 1; an e-mail address otherwise) is left out.
 CREATE PROCEDURE AlertPickContacts(IN Broker_id TEXT, IN IsEmployee INT, IN IsDatabase INT, IN IsBroker INT,
-  IN LocationList TEXT, IN CotntactType INT, IN TenantGUID INT)
+  IN LocationList TEXT, IN CotntactType INT, IN TenantGUID INT, IN prjno TEXT, IN fromdt DATETIME,
+  IN todate DATETIME, IN SOEnquiryStatus TEXT, IN IsCustomer INT, IN IsEnquiries INT)
 BEGIN
   DROP TEMPORARY TABLE IF EXISTS PickedContact;
   CREATE TEMPORARY TABLE PickedContact (Row_num INT, Source_Id INT, Name VARCHAR(200), Mobile VARCHAR(50), Email VARCHAR(200));
@@ -268,6 +271,14 @@ BEGIN
       FROM Contact c WHERE IsDatabase = 1 AND (TenantGUID IS NULL OR c.GUID = TenantGUID)
        AND (LocationList IS NULL OR TRIM(LocationList) = ''
             OR c.Location IN (SELECT l.Location FROM Location l WHERE AlertListHas(LocationList, l.Location_Id)))
+    UNION ALL
+    SELECT 4, q.Enquiry_Id, q.Name, COALESCE(q.Mobile, ''), COALESCE(q.Email, '')
+      FROM Enquiry q WHERE (IsEnquiries = 1 OR (IsCustomer = 1 AND q.Booked = 'Y'))
+       AND (TenantGUID IS NULL OR q.GUID = TenantGUID)
+       AND (AlertListHas(prjno, q.Reffered_project1) OR AlertListHas(prjno, q.Reffered_project2))
+       AND AlertListHas(SOEnquiryStatus, q.SOEnquiry_Id) AND AlertListHas(LocationList, q.Preffered_Location)
+       AND (fromdt IS NULL OR YEAR(fromdt) < 1900 OR q.EDate >= fromdt)
+       AND (todate IS NULL OR YEAR(todate) < 1900 OR q.EDate < todate + INTERVAL 1 DAY)
   ) p
   WHERE IF(CotntactType = 1, p.Mobile, p.Email) <> '';
 END //
@@ -288,16 +299,16 @@ BEGIN
      AND IF(CotntactType = 1, COALESCE(c.Mobile, ''), COALESCE(c.Email, '')) <> '';
 END //
 
--- The count of the contacts a checklist picks, then the zero-based page of them. Customers,
--- contractors, suppliers and enquiries have no contact table here yet, so their flags, the
--- project, dates, event and enquiry status pick nothing more.
+-- The count of the contacts a checklist picks, then the zero-based page of them. Contractors and
+-- suppliers have no table, so their flags and the event pick nothing more.
 CREATE PROCEDURE SP_Web_GetAlertListPageWise(IN prjno TEXT, IN fromdt DATETIME, IN todate DATETIME, IN event_ID TEXT,
   IN Broker_id TEXT, IN IsCustomer INT, IN IsContractor INT, IN IsEmployee INT, IN IsSupplier INT, IN IsEnquiries INT,
   IN IsDatabase INT, IN IsBroker INT, IN SOEnquiryStatus TEXT, IN PageIndex INT, IN PageSize INT, IN CotntactType INT,
   IN LocationList TEXT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  CALL AlertPickContacts(Broker_id, IsEmployee, IsDatabase, IsBroker, LocationList, CotntactType, NULL);
+  CALL AlertPickContacts(Broker_id, IsEmployee, IsDatabase, IsBroker, LocationList, CotntactType, NULL, prjno, fromdt,
+    todate, SOEnquiryStatus, IsCustomer, IsEnquiries);
   SELECT COUNT(*) AS RecordCount FROM PickedContact;
   SELECT p.Row_num, p.Name, p.Mobile, p.Email, CAST(CotntactType AS CHAR) AS AlertType
     FROM PickedContact p ORDER BY p.Row_num LIMIT skipped, PageSize;
@@ -354,7 +365,8 @@ CREATE PROCEDURE SP_Web_AlertSelectInsert(IN prjno TEXT, IN fromdt DATETIME, IN 
   IN SMSRemark VARCHAR(500), IN SMSCount INT, IN TrayId INT, INOUT Rowaffected INT)
 BEGIN
   CALL AlertPickContacts(Broker_id, IsEmployee, IsDatabase, IsBroker, LocationList, CotntactType,
-    (SELECT t.GUID FROM AlertTray t WHERE t.TrayId = TrayId));
+    (SELECT t.GUID FROM AlertTray t WHERE t.TrayId = TrayId), prjno, fromdt, todate, SOEnquiryStatus, IsCustomer,
+    IsEnquiries);
   CALL AlertQueuePicked(PageIndex * PageSize, PageSize, From_email, From_Mobile, SE_Type, SMS_msg, Submit_date,
     Sent_Date, Status, Submittedby, email_msg, Attach1, Attach2, emailsubject, RemarK, Alert_Type, Is_SMS, Is_Mail,
     Is_Popup, Close_Date, Alert_to, Alert_From, Module_Name, Schedule_Date, GroupBy, GroupOf, CC_Email, BCC_Email,

@@ -83,6 +83,11 @@ Public Class AlertsTests
         Dim brokers As List(Of Object) = alerts.GetContactList(New ContactDL(), New Contactchecklist With {.ISBroker = 1, .Broker = broker1 & "," & broker2}, 1, 1, 1)
         Assert.Equal("9822222222", CType(brokers(0), List(Of Contact)).Single().MobileNo)
         Assert.Equal(2, CInt(brokers(1)))
+
+        ' Customers are the booked enquiries of the chosen projects (the tenant's own number serves as one).
+        TestDatabase.Execute("INSERT INTO Enquiry (Name, Mobile, Reffered_project1, Booked, GUID) VALUES ('Gita', '9833333333', @p0, 'Y', @p0), ('Hari', '9844444444', @p0, 'N', @p0), ('Ila', '9855555555', 0, 'Y', @p0)", guid)
+        Dim customers As List(Of Object) = alerts.GetContactList(New ContactDL(), New Contactchecklist With {.ISCustomer = 1, .ProjNo = CStr(guid)}, 0, 10, 1)
+        Assert.Equal({"Gita"}, CType(customers(0), List(Of Contact)).Select(Function(c) c.Name))
     End Sub
 
     <Fact>
