@@ -449,11 +449,15 @@ BEGIN
 END //
 
 -- The tenant's accounts of the login (all of them for an empty login); AccessToName is the name
--- of the employee the account is open to.
+-- of the employee the account is open to; a setting never given reads as empty text.
 CREATE PROCEDURE SP_Web_GetEmailAccounts(IN LoginID VARCHAR(100), IN GUID INT)
 BEGIN
-  SELECT a.EmailAccountID, a.EMailID, a.EmailPassword, a.DisplayName, a.Subject, a.MyMailServer, a.MyMailServerPort,
-         a.SSLEnable, a.DefaultCredinatial, a.SMTPDeliveryMethod, a.LoginId, a.AccessTo, e.Employee_Name AS AccessToName
+  SELECT a.EmailAccountID, a.EMailID, COALESCE(a.EmailPassword, '') AS EmailPassword,
+         COALESCE(a.DisplayName, '') AS DisplayName, COALESCE(a.Subject, '') AS Subject,
+         COALESCE(a.MyMailServer, '') AS MyMailServer, COALESCE(a.MyMailServerPort, '') AS MyMailServerPort,
+         COALESCE(a.SSLEnable, '') AS SSLEnable, COALESCE(a.DefaultCredinatial, '') AS DefaultCredinatial,
+         COALESCE(a.SMTPDeliveryMethod, '') AS SMTPDeliveryMethod, COALESCE(a.LoginId, '') AS LoginId, a.AccessTo,
+         e.Employee_Name AS AccessToName
     FROM EmailAccount a LEFT JOIN Employee e ON e.Employee_Id = a.AccessTo
    WHERE a.GUID = GUID AND (LoginID IS NULL OR LoginID = '' OR a.LoginId = LoginID)
    ORDER BY a.EMailID;

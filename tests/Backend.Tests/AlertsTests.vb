@@ -95,7 +95,7 @@ Public Class AlertsTests
         Dim employee As Integer = NewId("INSERT INTO Employee (Employee_Name, Created_Date, GUID) VALUES ('Neha', NOW(), @p0)", guid)
         TestDatabase.Execute("INSERT INTO Login (LoginName, GUID) VALUES (@p0, @p1)", tag, guid)
         Dim firstId As Integer = NewEmailAccount("first@example.test")
-        Dim second As New EmailAccount With {.EMailID = "second@example.test", .EmailPassword = "pw", .DisplayName = "Desk", .Subject = "",
+        Dim second As New EmailAccount With {.EMailID = "second@example.test", .EmailPassword = "pw", .DisplayName = "Desk",
             .MyMailServer = "127.0.0.1", .MyMailServerPort = "2525", .SSLEnable = "False", .DefaultCredinatial = "False",
             .SMTPDeliveryMethod = "Network", .LoginId = tag, .AccessTo = employee}
         second.EmailAccountID = New EmailAccountService(New EmailAcountDL(), second).RegisterEmailAccount("All", guid)
