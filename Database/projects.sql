@@ -369,6 +369,7 @@ END //
 
 -- ---------------------------------------------------------------- units (SaleUnitDefinationDL)
 
+-- A unit saved without amenities keeps '' (CreateUnit reads Amenities as text without a check).
 CREATE PROCEDURE SP_Unit_Insertupdate(IN Iunitno INT, IN Projno INT, IN Unittypeno INT, IN Unitno VARCHAR(100),
   IN Buildno INT, IN Floor INT, IN Amenities VARCHAR(500), IN Tag INT, IN Rooms_Id INT, IN Carpet DOUBLE,
   IN wingNO INT, IN UnitCat_Id INT, IN Unit_Status INT, IN Sanction_Status INT,
@@ -381,13 +382,13 @@ BEGIN
       Amenities, Tag, Unit_Status, Sanction_Status)
     VALUES (Unitno, Projno, Unittypeno, Buildno, Floor, wingNO, UnitCat_Id, Rooms_Id,
       Area_1, Area_2, Area_3, Area_4, Area_5, Area_6, Area_7, Rate_1, Rate_2, Rate_3, Rate_4, Carpet,
-      Amenities, Tag, Unit_Status, Sanction_Status);
+      COALESCE(Amenities, ''), Tag, Unit_Status, Sanction_Status);
   ELSE
     UPDATE Unit u SET u.Unit = Unitno, u.Project_Id = Projno, u.UnitType_Id = Unittypeno, u.Building_Id = Buildno,
       u.Floor_Id = Floor, u.Wing_Id = wingNO, u.UnitCategory_Id = UnitCat_Id, u.Rooms_Id = Rooms_Id,
       u.Area_1 = Area_1, u.Area_2 = Area_2, u.Area_3 = Area_3, u.Area_4 = Area_4, u.Area_5 = Area_5,
       u.Area_6 = Area_6, u.Area_7 = Area_7, u.Rate_1 = Rate_1, u.Rate_2 = Rate_2, u.Rate_3 = Rate_3,
-      u.Rate_4 = Rate_4, u.Carpet_Area = Carpet, u.Amenities = Amenities, u.Tag = Tag,
+      u.Rate_4 = Rate_4, u.Carpet_Area = Carpet, u.Amenities = COALESCE(Amenities, ''), u.Tag = Tag,
       u.Unit_Status = Unit_Status, u.Sanction_Status = Sanction_Status
     WHERE u.Unit_Id = Iunitno;
   END IF;
@@ -513,19 +514,21 @@ END //
 
 -- ---------------------------------------------------------------- tasks (TaskDL)
 
+-- CreateTask reads all four dates without a check: a date not yet set (a task not started or not
+-- finished) comes back as 1900-01-01, SQL Server's zero date.
 CREATE PROCEDURE SP_Web_HighriseSales_GetTaskDetails(IN TaskNo INT)
 BEGIN
   SELECT t.Task_Id AS TaskNO, t.Task AS TaskNM, t.Is_Started AS is_Started, t.Is_Completed AS is_Completed,
-    t.Start_Date AS StartDate, t.Finish_Date AS FinishDate, t.ActualStart_Date AS ActualStartDate,
-    t.Completion_Date AS CompletionDate
+    COALESCE(t.Start_Date, DATE '1900-01-01') AS StartDate, COALESCE(t.Finish_Date, DATE '1900-01-01') AS FinishDate,
+    COALESCE(t.ActualStart_Date, DATE '1900-01-01') AS ActualStartDate, COALESCE(t.Completion_Date, DATE '1900-01-01') AS CompletionDate
   FROM Task t WHERE t.Task_Id = TaskNo;
 END //
 
 CREATE PROCEDURE SP_Web_HighriseSales_GetTasksForProject(IN ProjectNO INT)
 BEGIN
   SELECT t.Task_Id AS TaskNO, t.Task AS TaskNM, t.Is_Started AS is_Started, t.Is_Completed AS is_Completed,
-    t.Start_Date AS StartDate, t.Finish_Date AS FinishDate, t.ActualStart_Date AS ActualStartDate,
-    t.Completion_Date AS CompletionDate
+    COALESCE(t.Start_Date, DATE '1900-01-01') AS StartDate, COALESCE(t.Finish_Date, DATE '1900-01-01') AS FinishDate,
+    COALESCE(t.ActualStart_Date, DATE '1900-01-01') AS ActualStartDate, COALESCE(t.Completion_Date, DATE '1900-01-01') AS CompletionDate
   FROM Task t WHERE t.Project_Id = ProjectNO ORDER BY t.Task_Id;
 END //
 
