@@ -597,7 +597,7 @@ BEGIN
     AND (FetchBookedEnquiries IS NULL OR (FetchBookedEnquiries = 1 AND e.Booked = 'Y')
          OR (FetchOpenEnquiries = 1 AND e.Booked <> 'Y'))
     AND (IFNULL(Booked, '') = '' OR e.Booked = Booked)
-    AND (tree IS NULL OR m.Tree_Id LIKE CONCAT(tree, '%'));
+    AND (tree IS NULL OR m.Tree_Id = tree OR m.Tree_Id LIKE CONCAT(tree, '.%'));
   SELECT * FROM EnquiryFound f ORDER BY f.Enquiry_Id LIMIT skipped, PageSize;
   SELECT COUNT(*) AS RecordCount FROM EnquiryFound;
   DROP TEMPORARY TABLE EnquiryFound;
@@ -626,7 +626,7 @@ BEGIN
     AND (IFNULL(EEndDate, '0001-01-01') < '1900-01-01' OR DATE(e.EDate) <= DATE(EEndDate))
     AND (IFNULL(Reffered_project, 0) = 0 OR Reffered_project IN (e.Reffered_project1, e.Reffered_project2))
     AND (IFNULL(Booked, '') = '' OR e.Booked = Booked)
-    AND (IFNULL(TreeId, '') = '' OR m.Tree_Id LIKE CONCAT(TreeId, '%'));
+    AND (IFNULL(TreeId, '') = '' OR m.Tree_Id = TreeId OR m.Tree_Id LIKE CONCAT(TreeId, '.%'));
   SELECT * FROM EnquiryFound f ORDER BY f.Enquiry_Id LIMIT skipped, PageSize;
   SELECT COUNT(*) AS RecordCount FROM EnquiryFound;
   DROP TEMPORARY TABLE EnquiryFound;
@@ -711,7 +711,7 @@ BEGIN
     AND (IFNULL(ProspectGrade_Id, 0) = 0 OR e.ProspectGrade_Id = ProspectGrade_Id)
     AND (StageFromDate IS NULL OR e.StageChangeDate >= StageFromDate)
     AND (StageToDate IS NULL OR DATE(e.StageChangeDate) <= DATE(StageToDate))
-    AND (tree IS NULL OR m.Tree_Id LIKE CONCAT(tree, '%'));
+    AND (tree IS NULL OR m.Tree_Id = tree OR m.Tree_Id LIKE CONCAT(tree, '.%'));
   SELECT * FROM EnquiryFound f ORDER BY f.Enquiry_Id LIMIT skipped, PageSize;
   SELECT COUNT(*) AS RecordCount FROM EnquiryFound;
   DROP TEMPORARY TABLE EnquiryFound;
