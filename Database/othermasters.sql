@@ -376,9 +376,10 @@ BEGIN
 END //
 
 -- The enquiry sources of the tenant (EnquirySourceDL); EnquirySourceID, when given, picks one.
+-- EnquirySourceBL reads Remark without a DBNull check, so an empty remark comes back as ''.
 CREATE PROCEDURE SP_Web_Get_EnquirySources(IN GUID INT, IN EnquirySourceID INT)
 BEGIN
-  SELECT s.SOEnquiry_Id, s.SourceEnquiry, s.Remark, s.Created_By, s.Created_Date, s.Status
+  SELECT s.SOEnquiry_Id, s.SourceEnquiry, IFNULL(s.Remark, '') AS Remark, s.Created_By, s.Created_Date, s.Status
   FROM EnquirySource s
   WHERE s.GUID = GUID AND (EnquirySourceID IS NULL OR s.SOEnquiry_Id = EnquirySourceID)
   ORDER BY s.SourceEnquiry;
