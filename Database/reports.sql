@@ -28,7 +28,7 @@ CREATE TABLE MediaScheduleTemp (
   Day VARCHAR(20) NULL,
   Publication VARCHAR(100) NULL,
   Page_No VARCHAR(20) NULL,
-  Colour VARCHAR(20) NULL,
+  Colour VARCHAR(50) NULL,
   ExpectedCost DECIMAL(18,2) NULL
 );
 
@@ -83,7 +83,7 @@ END //
 -- Grades and their descriptions, for the note of the call-centre performance report.
 CREATE PROCEDURE SP_Web_GetProspectGradeAndDescription(IN GUID INT)
 BEGIN
-  SELECT g.CustomerGrade, g.GradeDesc FROM ProspectGrade g WHERE g.GUID = GUID ORDER BY g.CustomerGrade;
+  SELECT g.CustomerGrade, IFNULL(g.GradeDesc, '') AS GradeDesc FROM ProspectGrade g WHERE g.GUID = GUID ORDER BY g.CustomerGrade;
 END //
 
 -- Replaces this computer's and user's rows with the tenant's follow-ups of the date range.
