@@ -3,6 +3,7 @@ Imports DataAccessLayer
 Imports Infrastructure
 Imports Xunit
 
+<Collection("App settings")>
 Public Class AlertsTests
     Private ReadOnly guid As Integer = TestDatabase.NewGUID()
     Private ReadOnly tag As String = "t" & guid

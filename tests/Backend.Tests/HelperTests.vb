@@ -26,6 +26,8 @@ Public Class WebMessageBoxTests
     End Sub
 End Class
 
+' Rewrites the app settings file, so it never runs beside the alert tests, which read it.
+<Collection("App settings")>
 Public Class SMSConstraintTests
     Private Shared Sub SetBlockedHours(ByVal fromHour As Integer, ByVal toHour As Integer)
         Dim config As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
