@@ -24,22 +24,23 @@ BEGIN
 END //
 
 -- Zero-based page of the cities, then the total count (as SqlHelper.FilterDataPageWise gives).
+-- Here and in Sp_Web_CityIsUsed a NULL GUID (MasterInformationDL, masters.sql) means every tenant.
 CREATE PROCEDURE SP_Web_GetCityMaster(IN PageIndex INT, IN PageSize INT, IN GUID INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT c.City_Id, c.City FROM City c WHERE c.GUID = GUID ORDER BY c.City LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM City c WHERE c.GUID = GUID;
+  SELECT c.City_Id, c.City FROM City c WHERE (GUID IS NULL OR c.GUID = GUID) ORDER BY c.City LIMIT skipped, PageSize;
+  SELECT COUNT(*) AS RecordCount FROM City c WHERE (GUID IS NULL OR c.GUID = GUID);
 END //
 
 -- The records that still use the city (locations, enquiries, brokers, agencies, prospect locations,
 -- finance companies): none means it may be deleted.
 CREATE PROCEDURE Sp_Web_CityIsUsed(IN CityId INT, IN GUID INT)
 BEGIN
-  SELECT l.Location_Id, l.Location FROM Location l WHERE l.City_Id = CityId AND l.GUID = GUID
-  UNION ALL SELECT e.Enquiry_Id, e.Name FROM Enquiry e WHERE e.City_Id = CityId AND e.GUID = GUID
-  UNION ALL SELECT b.Broker_Id, b.Broker_Name FROM Broker b WHERE b.City_Id = CityId AND b.GUID = GUID
-  UNION ALL SELECT a.Agency_Id, a.Description FROM Agency a WHERE a.City_Id = CityId AND a.GUID = GUID
-  UNION ALL SELECT p.ProspectLocation_Id, p.Prospect_Location FROM ProspectLocation p WHERE p.City_Id = CityId AND p.GUID = GUID
+  SELECT l.Location_Id, l.Location FROM Location l WHERE l.City_Id = CityId AND (GUID IS NULL OR l.GUID = GUID)
+  UNION ALL SELECT e.Enquiry_Id, e.Name FROM Enquiry e WHERE e.City_Id = CityId AND (GUID IS NULL OR e.GUID = GUID)
+  UNION ALL SELECT b.Broker_Id, b.Broker_Name FROM Broker b WHERE b.City_Id = CityId AND (GUID IS NULL OR b.GUID = GUID)
+  UNION ALL SELECT a.Agency_Id, a.Description FROM Agency a WHERE a.City_Id = CityId AND (GUID IS NULL OR a.GUID = GUID)
+  UNION ALL SELECT p.ProspectLocation_Id, p.Prospect_Location FROM ProspectLocation p WHERE p.City_Id = CityId AND (GUID IS NULL OR p.GUID = GUID)
   UNION ALL SELECT f.Finance_Id, f.Finance FROM Finance f WHERE f.City_Id = CityId;
 END //
 

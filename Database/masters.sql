@@ -165,25 +165,23 @@ END //
 CREATE PROCEDURE SP_Web_GetActionTaken(IN PageIndex INT, IN PageSize INT, IN GUID INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT a.ActionTaken_Id, a.ActionTaken FROM ActionTaken a WHERE a.GUID = GUID ORDER BY a.ActionTaken LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM ActionTaken a WHERE a.GUID = GUID;
+  SELECT a.ActionTaken_Id, a.ActionTaken FROM ActionTaken a WHERE (GUID IS NULL OR a.GUID = GUID) ORDER BY a.ActionTaken LIMIT skipped, PageSize;
+  SELECT COUNT(*) AS RecordCount FROM ActionTaken a WHERE (GUID IS NULL OR a.GUID = GUID);
 END //
 
 CREATE PROCEDURE SP_GetActionTaken(IN PageIndex INT, IN PageSize INT)
 BEGIN
-  DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT a.ActionTaken_Id, a.ActionTaken FROM ActionTaken a ORDER BY a.ActionTaken LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM ActionTaken a;
+  CALL SP_Web_GetActionTaken(PageIndex, PageSize, NULL);
 END //
 
 CREATE PROCEDURE Sp_Web_ActionTakenIsUsed(IN actiontakenId INT, IN GUID INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.ActionTaken_Id = actiontakenId AND e.GUID = GUID;
+  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.ActionTaken_Id = actiontakenId AND (GUID IS NULL OR e.GUID = GUID);
 END //
 
 CREATE PROCEDURE Sp_ActionTakenIsUsed(IN actiontakenId INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.ActionTaken_Id = actiontakenId;
+  CALL Sp_Web_ActionTakenIsUsed(actiontakenId, NULL);
 END //
 
 -- How many other action taken rows already carry the name.
@@ -220,25 +218,23 @@ END //
 CREATE PROCEDURE SP_Web_GetBudget(IN PageIndex INT, IN PageSize INT, IN GUID INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT b.Budget_Id, b.Budget FROM Budget b WHERE b.GUID = GUID ORDER BY b.Budget LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM Budget b WHERE b.GUID = GUID;
+  SELECT b.Budget_Id, b.Budget FROM Budget b WHERE (GUID IS NULL OR b.GUID = GUID) ORDER BY b.Budget LIMIT skipped, PageSize;
+  SELECT COUNT(*) AS RecordCount FROM Budget b WHERE (GUID IS NULL OR b.GUID = GUID);
 END //
 
 CREATE PROCEDURE SP_GetBudget(IN PageIndex INT, IN PageSize INT)
 BEGIN
-  DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT b.Budget_Id, b.Budget FROM Budget b ORDER BY b.Budget LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM Budget b;
+  CALL SP_Web_GetBudget(PageIndex, PageSize, NULL);
 END //
 
 CREATE PROCEDURE Sp_Web_BudgetIsUsed(IN budgetId INT, IN GUID INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.Budget_Id = budgetId AND e.GUID = GUID;
+  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.Budget_Id = budgetId AND (GUID IS NULL OR e.GUID = GUID);
 END //
 
 CREATE PROCEDURE Sp_BudgetIsUsed(IN budgetId INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.Budget_Id = budgetId;
+  CALL Sp_Web_BudgetIsUsed(budgetId, NULL);
 END //
 
 CREATE PROCEDURE SP_Web_Budget_Count(IN budget VARCHAR(100), IN budget_id INT, IN GUID INT)
@@ -274,25 +270,23 @@ END //
 CREATE PROCEDURE SP_Web_GetCustomerType(IN PageIndex INT, IN PageSize INT, IN GUID INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT c.CustomerType_Id, c.CustomerType FROM CustomerType c WHERE c.GUID = GUID ORDER BY c.CustomerType LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM CustomerType c WHERE c.GUID = GUID;
+  SELECT c.CustomerType_Id, c.CustomerType FROM CustomerType c WHERE (GUID IS NULL OR c.GUID = GUID) ORDER BY c.CustomerType LIMIT skipped, PageSize;
+  SELECT COUNT(*) AS RecordCount FROM CustomerType c WHERE (GUID IS NULL OR c.GUID = GUID);
 END //
 
 CREATE PROCEDURE SP_GetCustomerType(IN PageIndex INT, IN PageSize INT)
 BEGIN
-  DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT c.CustomerType_Id, c.CustomerType FROM CustomerType c ORDER BY c.CustomerType LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM CustomerType c;
+  CALL SP_Web_GetCustomerType(PageIndex, PageSize, NULL);
 END //
 
 CREATE PROCEDURE Sp_Web_CustomerTypeIsUsed(IN CustType_Id INT, IN GUID INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.CustomerType_Id = CustType_Id AND e.GUID = GUID;
+  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.CustomerType_Id = CustType_Id AND (GUID IS NULL OR e.GUID = GUID);
 END //
 
 CREATE PROCEDURE Sp_CustomerTypeIsUsed(IN CustType_Id INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.CustomerType_Id = CustType_Id;
+  CALL Sp_Web_CustomerTypeIsUsed(CustType_Id, NULL);
 END //
 
 CREATE PROCEDURE SP_Web_Customer_Count(IN CustomerType VARCHAR(100), IN CustType_Id INT, IN GUID INT)
@@ -334,25 +328,23 @@ END //
 CREATE PROCEDURE SP_Web_GetEnquirytype(IN PageIndex INT, IN PageSize INT, IN GUID INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT t.EnquiryType_Id, t.EnquiryType FROM EnquiryType t WHERE t.GUID = GUID ORDER BY t.EnquiryType LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM EnquiryType t WHERE t.GUID = GUID;
+  SELECT t.EnquiryType_Id, t.EnquiryType FROM EnquiryType t WHERE (GUID IS NULL OR t.GUID = GUID) ORDER BY t.EnquiryType LIMIT skipped, PageSize;
+  SELECT COUNT(*) AS RecordCount FROM EnquiryType t WHERE (GUID IS NULL OR t.GUID = GUID);
 END //
 
 CREATE PROCEDURE SP_GetEnquirytype(IN PageIndex INT, IN PageSize INT)
 BEGIN
-  DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT t.EnquiryType_Id, t.EnquiryType FROM EnquiryType t ORDER BY t.EnquiryType LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM EnquiryType t;
+  CALL SP_Web_GetEnquirytype(PageIndex, PageSize, NULL);
 END //
 
 CREATE PROCEDURE Sp_Web_EnquiryTypeIsUsed(IN Enquirytype_id INT, IN GUID INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.EnquiryType_Id = Enquirytype_id AND e.GUID = GUID;
+  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.EnquiryType_Id = Enquirytype_id AND (GUID IS NULL OR e.GUID = GUID);
 END //
 
 CREATE PROCEDURE Sp_EnquiryTypeIsUsed(IN Enquirytype_id INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.EnquiryType_Id = Enquirytype_id;
+  CALL Sp_Web_EnquiryTypeIsUsed(Enquirytype_id, NULL);
 END //
 
 CREATE PROCEDURE SP_Web_Enquiry_Type_Count(IN EnquiryType VARCHAR(100), IN EnquiryType_Id INT, IN GUID INT)
@@ -466,25 +458,23 @@ END //
 CREATE PROCEDURE SP_Web_GetFirstQuestion(IN PageIndex INT, IN PageSize INT, IN GUID INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT q.FirstQuestion_Id, q.FirstQuestion FROM FirstQuestion q WHERE q.GUID = GUID ORDER BY q.FirstQuestion LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM FirstQuestion q WHERE q.GUID = GUID;
+  SELECT q.FirstQuestion_Id, q.FirstQuestion FROM FirstQuestion q WHERE (GUID IS NULL OR q.GUID = GUID) ORDER BY q.FirstQuestion LIMIT skipped, PageSize;
+  SELECT COUNT(*) AS RecordCount FROM FirstQuestion q WHERE (GUID IS NULL OR q.GUID = GUID);
 END //
 
 CREATE PROCEDURE SP_GetFirstQuestion(IN PageIndex INT, IN PageSize INT)
 BEGIN
-  DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT q.FirstQuestion_Id, q.FirstQuestion FROM FirstQuestion q ORDER BY q.FirstQuestion LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM FirstQuestion q;
+  CALL SP_Web_GetFirstQuestion(PageIndex, PageSize, NULL);
 END //
 
 CREATE PROCEDURE Sp_Web_FirstQuestionIsUsed(IN firstquestionId INT, IN GUID INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.FirstQuestion_Id = firstquestionId AND e.GUID = GUID;
+  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.FirstQuestion_Id = firstquestionId AND (GUID IS NULL OR e.GUID = GUID);
 END //
 
 CREATE PROCEDURE Sp_FirstQuestionIsUsed(IN firstquestionId INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.FirstQuestion_Id = firstquestionId;
+  CALL Sp_Web_FirstQuestionIsUsed(firstquestionId, NULL);
 END //
 
 CREATE PROCEDURE SP_Web_First_Question_Count(IN FirstQuestion VARCHAR(200), IN FirstQuestion_Id INT, IN GUID INT)
@@ -520,27 +510,24 @@ END //
 CREATE PROCEDURE SP_Web_GetFloor(IN PageIndex INT, IN PageSize INT, IN GUID INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT f.Floor_Id, f.Floor FROM Floor f WHERE f.GUID = GUID ORDER BY f.Floor LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM Floor f WHERE f.GUID = GUID;
+  SELECT f.Floor_Id, f.Floor FROM Floor f WHERE (GUID IS NULL OR f.GUID = GUID) ORDER BY f.Floor LIMIT skipped, PageSize;
+  SELECT COUNT(*) AS RecordCount FROM Floor f WHERE (GUID IS NULL OR f.GUID = GUID);
 END //
 
 CREATE PROCEDURE SP_GetFloor(IN PageIndex INT, IN PageSize INT)
 BEGIN
-  DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT f.Floor_Id, f.Floor FROM Floor f ORDER BY f.Floor LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM Floor f;
+  CALL SP_Web_GetFloor(PageIndex, PageSize, NULL);
 END //
 
 CREATE PROCEDURE Sp_Web_FloorIsUsed(IN floorId INT, IN GUID INT)
 BEGIN
-  SELECT 'Enquiry' AS UsedBy, e.Enquiry_Id AS Id FROM Enquiry e WHERE e.Floor_Id = floorId AND e.GUID = GUID
+  SELECT 'Enquiry' AS UsedBy, e.Enquiry_Id AS Id FROM Enquiry e WHERE e.Floor_Id = floorId AND (GUID IS NULL OR e.GUID = GUID)
   UNION ALL SELECT 'Unit', u.Unit_Id FROM Unit u WHERE u.Floor_Id = floorId;
 END //
 
 CREATE PROCEDURE Sp_FloorIsUsed(IN floorId INT)
 BEGIN
-  SELECT 'Enquiry' AS UsedBy, e.Enquiry_Id AS Id FROM Enquiry e WHERE e.Floor_Id = floorId
-  UNION ALL SELECT 'Unit', u.Unit_Id FROM Unit u WHERE u.Floor_Id = floorId;
+  CALL Sp_Web_FloorIsUsed(floorId, NULL);
 END //
 
 CREATE PROCEDURE SP_Web_Floor_Count(IN Floor VARCHAR(100), IN Floor_Id INT, IN GUID INT)
@@ -576,25 +563,23 @@ END //
 CREATE PROCEDURE SP_Web_GetNationality(IN PageIndex INT, IN PageSize INT, IN GUID INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT n.Nationality_Id, n.Nationality FROM Nationality n WHERE n.GUID = GUID ORDER BY n.Nationality LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM Nationality n WHERE n.GUID = GUID;
+  SELECT n.Nationality_Id, n.Nationality FROM Nationality n WHERE (GUID IS NULL OR n.GUID = GUID) ORDER BY n.Nationality LIMIT skipped, PageSize;
+  SELECT COUNT(*) AS RecordCount FROM Nationality n WHERE (GUID IS NULL OR n.GUID = GUID);
 END //
 
 CREATE PROCEDURE SP_GetNationality(IN PageIndex INT, IN PageSize INT)
 BEGIN
-  DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT n.Nationality_Id, n.Nationality FROM Nationality n ORDER BY n.Nationality LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM Nationality n;
+  CALL SP_Web_GetNationality(PageIndex, PageSize, NULL);
 END //
 
 CREATE PROCEDURE Sp_Web_NationalityIsUsed(IN nationalityId INT, IN GUID INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.Nationality_Id = nationalityId AND e.GUID = GUID;
+  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.Nationality_Id = nationalityId AND (GUID IS NULL OR e.GUID = GUID);
 END //
 
 CREATE PROCEDURE Sp_NationalityIsUsed(IN nationalityId INT)
 BEGIN
-  SELECT e.Enquiry_Id FROM Enquiry e WHERE e.Nationality_Id = nationalityId;
+  CALL Sp_Web_NationalityIsUsed(nationalityId, NULL);
 END //
 
 CREATE PROCEDURE SP_Web_Nationality_Count(IN Nation VARCHAR(100), IN Nation_Id INT, IN GUID INT)
@@ -704,25 +689,23 @@ END //
 CREATE PROCEDURE SP_Web_GetPosition(IN PageIndex INT, IN PageSize INT, IN GUID INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT p.Position_Id, p.Position FROM Position p WHERE p.GUID = GUID ORDER BY p.Position LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM Position p WHERE p.GUID = GUID;
+  SELECT p.Position_Id, p.Position FROM Position p WHERE (GUID IS NULL OR p.GUID = GUID) ORDER BY p.Position LIMIT skipped, PageSize;
+  SELECT COUNT(*) AS RecordCount FROM Position p WHERE (GUID IS NULL OR p.GUID = GUID);
 END //
 
 CREATE PROCEDURE SP_GetPosition(IN PageIndex INT, IN PageSize INT)
 BEGIN
-  DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT p.Position_Id, p.Position FROM Position p ORDER BY p.Position LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM Position p;
+  CALL SP_Web_GetPosition(PageIndex, PageSize, NULL);
 END //
 
 CREATE PROCEDURE Sp_Web_PositionIsUsed(IN PositionId INT, IN GUID INT)
 BEGIN
-  SELECT s.Source_Id FROM Source s WHERE s.Position_Id = PositionId AND s.GUID = GUID;
+  SELECT s.Source_Id FROM Source s WHERE s.Position_Id = PositionId AND (GUID IS NULL OR s.GUID = GUID);
 END //
 
 CREATE PROCEDURE Sp_PositionIsUsed(IN PositionId INT)
 BEGIN
-  SELECT s.Source_Id FROM Source s WHERE s.Position_Id = PositionId;
+  CALL Sp_Web_PositionIsUsed(PositionId, NULL);
 END //
 
 CREATE PROCEDURE SP_Web_Position_Count(IN Position VARCHAR(100), IN Position_Id INT, IN GUID INT)
@@ -872,19 +855,12 @@ END //
 -- ---------------------------------------------------------------------------------------------
 CREATE PROCEDURE SP_GetCityMaster(IN PageIndex INT, IN PageSize INT)
 BEGIN
-  DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  SELECT c.City_Id, c.City FROM City c ORDER BY c.City LIMIT skipped, PageSize;
-  SELECT COUNT(*) AS RecordCount FROM City c;
+  CALL SP_Web_GetCityMaster(PageIndex, PageSize, NULL);
 END //
 
 CREATE PROCEDURE Sp_CityIsUsed(IN CityId INT)
 BEGIN
-  SELECT l.Location_Id, l.Location FROM Location l WHERE l.City_Id = CityId
-  UNION ALL SELECT e.Enquiry_Id, e.Name FROM Enquiry e WHERE e.City_Id = CityId
-  UNION ALL SELECT b.Broker_Id, b.Broker_Name FROM Broker b WHERE b.City_Id = CityId
-  UNION ALL SELECT a.Agency_Id, a.Description FROM Agency a WHERE a.City_Id = CityId
-  UNION ALL SELECT p.ProspectLocation_Id, p.Prospect_Location FROM ProspectLocation p WHERE p.City_Id = CityId
-  UNION ALL SELECT f.Finance_Id, f.Finance FROM Finance f WHERE f.City_Id = CityId;
+  CALL Sp_Web_CityIsUsed(CityId, NULL);
 END //
 
 CREATE PROCEDURE Sp_City_InsertUpdateDelete(IN vXML TEXT)
