@@ -406,7 +406,7 @@ END //
 CREATE PROCEDURE SP_Web_Enquiry_Master_Show(IN RoleId VARCHAR(100), IN GUID INT)
 BEGIN
   CALL SP_Web_GetCityList(GUID);
-  SELECT l.Location_Id, l.Location FROM Location l WHERE l.GUID = GUID ORDER BY l.Location;
+  CALL SP_Web_GetLocationList(GUID);
   CALL SP_Web_GetNationalityList(GUID);
   CALL SP_Web_GetOccupationList(GUID);
   CALL SP_Web_GetOrganizationList(GUID);
@@ -414,12 +414,12 @@ BEGIN
   CALL SP_Web_GetBudgetList(GUID);
   CALL SP_Web_GetFinanceList(GUID);
   CALL SP_Web_GetEnquirytypeList(GUID);
-  SELECT b.Broker_Id, b.Broker_Name FROM Broker b WHERE b.GUID = GUID ORDER BY b.Broker_Name;
+  CALL SP_Web_GetBrokerList(GUID);
   CALL SP_Web_GetAction_TakenList(GUID);
   CALL SP_Web_GetFirstQuestionList(GUID);
   CALL SP_Web_GetProjectsList(RoleId, GUID);
   CALL SP_Web_GetSalesPointsList(GUID);
-  SELECT m.Employee_Id, m.Employee_Name FROM Employee m WHERE m.GUID = GUID ORDER BY m.Employee_Name;
+  CALL SP_Web_GetEmployeeList(GUID);
   CALL SP_Web_GetsourceEnquiryList(GUID);
 END //
 
