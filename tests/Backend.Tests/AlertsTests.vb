@@ -8,10 +8,6 @@ Public Class AlertsTests
     Private ReadOnly guid As Integer = TestDatabase.NewGUID()
     Private ReadOnly tag As String = "t" & guid
 
-    Private Function NewId(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
-        Return CInt(TestDatabase.Query(sql & "; SELECT LAST_INSERT_ID()", values).Rows(0)(0))
-    End Function
-
     Private Function NewCategory(ByVal name As String) As Integer
         Return NewId("INSERT INTO ContactCategory (Name, GUID) VALUES (@p0, @p1)", name, guid)
     End Function

@@ -8,12 +8,8 @@ Public Class EnquiriesTests
     Private ReadOnly followups As New CustomerFollowupBL()
 
     ''' <summary>Puts a row in and gives back its id.</summary>
-    Private Function Add(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
-        Return CInt(TestDatabase.Query(sql & "; SELECT LAST_INSERT_ID()", values).Rows(0)(0))
-    End Function
-
     Private Function Employee(ByVal name As String, ByVal treeId As String, Optional ByVal loginId As Object = Nothing) As Integer
-        Return Add("INSERT INTO Employee (Employee_Name, Tree_Id, Login_Id, Created_Date, GUID) VALUES (@p0, @p1, @p2, NOW(), @p3)", name, treeId, loginId, guid)
+        Return NewId("INSERT INTO Employee (Employee_Name, Tree_Id, Login_Id, Created_Date, GUID) VALUES (@p0, @p1, @p2, NOW(), @p3)", name, treeId, loginId, guid)
     End Function
 
     Private Function NewEnquiry(ByVal name As String, ByVal mobile As String, Optional ByVal handledBy As Integer = 0, Optional ByVal project As Integer = 0) As Enquiry
@@ -22,10 +18,6 @@ Public Class EnquiriesTests
 
     Private Function Record(ByVal enquiry As Enquiry) As Integer
         Return enquiries.Insert(enquiry, "", 0, 0, 0, guid)
-    End Function
-
-    Private Shared Function Column(ByVal table As DataTable, ByVal name As String) As String()
-        Return table.AsEnumerable().Select(Function(r) CStr(r(name))).ToArray()
     End Function
 
     <Fact>
@@ -55,11 +47,11 @@ Public Class EnquiriesTests
 
     <Fact>
     Public Sub OffersTheEntryFormItsLists()
-        Dim pune As Integer = Add("INSERT INTO City (City, GUID) VALUES ('Pune', @p0)", guid)
-        Add("INSERT INTO City (City, GUID) VALUES ('Nashik', @p0)", guid)
-        Add("INSERT INTO ProspectLocation (Prospect_Location, City_Id, GUID) VALUES ('Baner', @p0, @p1)", pune, guid)
-        Add("INSERT INTO ProspectLocation (Prospect_Location, City_Id, GUID) VALUES ('Gangapur', 0, @p0)", guid)
-        Add("INSERT INTO Budget (Budget, GUID) VALUES ('40-50L', @p0)", guid)
+        Dim pune As Integer = NewId("INSERT INTO City (City, GUID) VALUES ('Pune', @p0)", guid)
+        NewId("INSERT INTO City (City, GUID) VALUES ('Nashik', @p0)", guid)
+        NewId("INSERT INTO ProspectLocation (Prospect_Location, City_Id, GUID) VALUES ('Baner', @p0, @p1)", pune, guid)
+        NewId("INSERT INTO ProspectLocation (Prospect_Location, City_Id, GUID) VALUES ('Gangapur', 0, @p0)", guid)
+        NewId("INSERT INTO Budget (Budget, GUID) VALUES ('40-50L', @p0)", guid)
 
         Dim lists As DataSet = enquiries.LoadMasterData("admin", guid)
         Assert.Equal(16, lists.Tables.Count)
@@ -90,9 +82,9 @@ Public Class EnquiriesTests
 
     <Fact>
     Public Sub KeepsTheDocumentsAnEnquiryHandsIn()
-        Dim kyc As Integer = Add("INSERT INTO DocumentGroup (DocumentGroup, GUID) VALUES ('KYC', @p0)", guid)
-        Dim pan As Integer = Add("INSERT INTO Document (Document, DocumentGroup_Id, GUID) VALUES ('PAN card', @p0, @p1)", kyc, guid)
-        Add("INSERT INTO Document (Document, DocumentGroup_Id, GUID) VALUES ('Passport', @p0, @p1)", kyc, guid)
+        Dim kyc As Integer = NewId("INSERT INTO DocumentGroup (DocumentGroup, GUID) VALUES ('KYC', @p0)", guid)
+        Dim pan As Integer = NewId("INSERT INTO Document (Document, DocumentGroup_Id, GUID) VALUES ('PAN card', @p0, @p1)", kyc, guid)
+        NewId("INSERT INTO Document (Document, DocumentGroup_Id, GUID) VALUES ('Passport', @p0, @p1)", kyc, guid)
         Dim enquiryId As Integer = Record(NewEnquiry("Meera Joshi", "9800000003"))
 
         enquiries.DocumentLinkInsertUpdate(1, enquiryId, pan, 0, "asked")
@@ -107,16 +99,16 @@ Public Class EnquiriesTests
 
     <Fact>
     Public Sub ShowsUnitsTheirEnquirersAndRights()
-        Dim skyline As Integer = Add("INSERT INTO Project (Project, GUID) VALUES ('Skyline', @p0)", guid)
-        Dim towerA As Integer = Add("INSERT INTO Building (Building, Project_Id) VALUES ('Tower A', @p0)", skyline)
-        Dim unit As Integer = Add("INSERT INTO Unit (Unit, Project_Id, Building_Id) VALUES ('A-101', @p0, @p1)", skyline, towerA)
-        Add("INSERT INTO Unit (Unit, Project_Id, Building_Id) VALUES ('A-102', @p0, @p1)", skyline, towerA)
+        Dim skyline As Integer = NewId("INSERT INTO Project (Project, GUID) VALUES ('Skyline', @p0)", guid)
+        Dim towerA As Integer = NewId("INSERT INTO Building (Building, Project_Id) VALUES ('Tower A', @p0)", skyline)
+        Dim unit As Integer = NewId("INSERT INTO Unit (Unit, Project_Id, Building_Id) VALUES ('A-101', @p0, @p1)", skyline, towerA)
+        NewId("INSERT INTO Unit (Unit, Project_Id, Building_Id) VALUES ('A-102', @p0, @p1)", skyline, towerA)
         Record(NewEnquiry("Kiran Rao", "9800000004", project:=skyline))
         Dim cancelled As Integer = Record(NewEnquiry("Nitin Shah", "9800000005", project:=skyline))
         Record(NewEnquiry("Pooja Iyer", "9800000006"))
         enquiries.Enquiry_Cancel(cancelled, 2)
-        Dim sales As Integer = Add("INSERT INTO Login (LoginName, Cat_Id, GUID) VALUES (@p0, 7, @p1)", "sales" & guid, guid)
-        Add("INSERT INTO MenuRights (Cat_Id, Menu_Id, Permission) VALUES (7, 41, 1)")
+        Dim sales As Integer = NewId("INSERT INTO Login (LoginName, Cat_Id, GUID) VALUES (@p0, 7, @p1)", "sales" & guid, guid)
+        NewId("INSERT INTO MenuRights (Cat_Id, Menu_Id, Permission) VALUES (7, 41, 1)")
 
         Dim tree As DataSet = enquiries.GetUnitTreeDetails(skyline, guid)
         Assert.Equal({"Tower A"}, Column(tree.Tables(1), "Building"))
@@ -128,7 +120,7 @@ Public Class EnquiriesTests
     <Fact>
     Public Sub FindsDuplicateEnquiriesAndMissingRights()
         Dim raviId As Integer = Record(NewEnquiry("Ravi Kulkarni", "9800000001"))
-        Add("INSERT INTO Login (LoginName, Cat_Id, GUID) VALUES (@p0, 8, @p1)", "clerk" & guid, guid)
+        NewId("INSERT INTO Login (LoginName, Cat_Id, GUID) VALUES (@p0, 8, @p1)", "clerk" & guid, guid)
 
         Assert.Equal(1, enquiries.Get_Enquiry_Count("Ravi Kulkarni", 0, guid))
         Assert.Equal(0, enquiries.Get_Enquiry_Count("Ravi Kulkarni", raviId, guid))
@@ -140,9 +132,9 @@ Public Class EnquiriesTests
     Public Sub SearchesAndAnalysesEnquiries()
         Dim north As Integer = Employee("Anil", "1.1")
         Dim south As Integer = Employee("Sunita", "2")
-        Employee("Vijay", "1", Add("INSERT INTO Login (LoginName, GUID) VALUES (@p0, @p1)", "vijay" & guid, guid))
-        Add("INSERT INTO Setting (EnquirySearchBy_TreeId, GUID) VALUES (1, @p0)", guid)
-        Dim budget As Integer = Add("INSERT INTO Budget (Budget, GUID) VALUES ('60-70L', @p0)", guid)
+        Employee("Vijay", "1", NewId("INSERT INTO Login (LoginName, GUID) VALUES (@p0, @p1)", "vijay" & guid, guid))
+        NewId("INSERT INTO Setting (EnquirySearchBy_TreeId, GUID) VALUES (1, @p0)", guid)
+        Dim budget As Integer = NewId("INSERT INTO Budget (Budget, GUID) VALUES ('60-70L', @p0)", guid)
         Dim first As Integer = Record(NewEnquiry("Rahul Deshmukh", "9811111111", north))
         Dim rich As Enquiry = NewEnquiry("Rahul Mehta", "9822222222", north)
         rich.BudgetID = budget
@@ -170,8 +162,8 @@ Public Class EnquiriesTests
     <Fact>
     Public Sub ImportsSpreadsheetRows()
         Dim executive As Integer = Employee("Anil", "1")
-        Dim skyline As Integer = Add("INSERT INTO Project (Project, GUID) VALUES ('Skyline', @p0)", guid)
-        Dim budget As Integer = Add("INSERT INTO Budget (Budget, GUID) VALUES ('50-60L', @p0)", guid)
+        Dim skyline As Integer = NewId("INSERT INTO Project (Project, GUID) VALUES ('Skyline', @p0)", guid)
+        Dim budget As Integer = NewId("INSERT INTO Budget (Budget, GUID) VALUES ('50-60L', @p0)", guid)
         Dim ids As New List(Of String)
         For Each name As String In {"Sachin Pawar", "Neha Gokhale"}
             Dim row As New ArrayList From {"Walk-in", 0, "7", "Residential", "Skyline", Date.Today, name, "Kothrud",
@@ -191,8 +183,8 @@ Public Class EnquiriesTests
 
     <Fact>
     Public Sub RecordsFollowupsOnAnEnquiry()
-        Dim visit As Integer = Add("INSERT INTO EnquiryStage (EnquiryStage, GUID) VALUES ('Site visit', @p0)", guid)
-        Dim hot As Integer = Add("INSERT INTO ProspectGrade (CustomerGrade, GUID) VALUES ('Hot', @p0)", guid)
+        Dim visit As Integer = NewId("INSERT INTO EnquiryStage (EnquiryStage, GUID) VALUES ('Site visit', @p0)", guid)
+        Dim hot As Integer = NewId("INSERT INTO ProspectGrade (CustomerGrade, GUID) VALUES ('Hot', @p0)", guid)
         Dim anil As Integer = Employee("Anil Joshi", "1")
         Dim sunita As Integer = Employee("Sunita Rao", "2")
         Dim enquiryId As Integer = Record(NewEnquiry("Ravi Kulkarni", "9800000001", anil))
@@ -234,8 +226,8 @@ Public Class EnquiriesTests
             followups.Insert(New Followup With {.Eid = enquiryId, .Fdate = Date.Today, .NextFdate = Date.Today.AddDays(due), .Remark1 = "call " & name, .Employee_Id = anil, .NextEmployee_Id = anil}, 1)
             due += 1
         Next
-        Add("INSERT INTO Login (LoginName, Cat_Id, GUID) VALUES (@p0, 3, @p1)", "anil" & guid, guid)
-        Add("INSERT INTO Setting (EnquirySearchBy_TreeId, GUID) VALUES (1, @p0)", guid)
+        NewId("INSERT INTO Login (LoginName, Cat_Id, GUID) VALUES (@p0, 3, @p1)", "anil" & guid, guid)
+        NewId("INSERT INTO Setting (EnquirySearchBy_TreeId, GUID) VALUES (1, @p0)", guid)
         Dim caller As String = "+91" & guid
         TestDatabase.Execute("INSERT INTO Knowlarity_Temp_CDR (caller_id, call_duration, start_time, GUID) VALUES (@p0, 0, NOW(), @p1), (@p0, 45, NOW(), @p1)", caller, guid)
 

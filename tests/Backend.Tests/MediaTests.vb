@@ -26,22 +26,18 @@ Public Class MediaTests
                                    0D, 0D, 0D, 0D, 0D, 0D, 0D, netAmount, 0D, 0, 0, 0D, 0D, "", 0D, 0D}
     End Function
 
-    Private Function Names(ByVal table As DataTable, ByVal column As String) As IEnumerable(Of String)
-        Return table.AsEnumerable().Select(Function(r) CStr(r(column)))
-    End Function
-
     <Fact>
     Public Sub KeepsBrokerCategoriesAndBrokerTrees()
         brokers.BrokerCategoryInsertUpdate(New ArrayList From {0, "Individuals", 0, guid})
         brokers.BrokerCategoryInsertUpdate(New ArrayList From {0, "Channel partners", 0, guid})
         Dim page As DataSet = brokers.GetAllRecord(0, 1, guid)
-        Assert.Equal({"Channel partners"}, Names(page.Tables(0), "Broker_Category"))
+        Assert.Equal({"Channel partners"}, Column(page.Tables(0), "Broker_Category"))
         Assert.Equal(2, CInt(page.Tables(1).Rows(0)("RecordCount")))
         Dim categories As DataTable = brokers.GetBrokerCategoryList(guid)
         Dim partnersId As Integer = categories.Select("Broker_Category = 'Channel partners'")(0)("Broker_Category_Id")
         brokers.BrokerCategoryInsertUpdate(New ArrayList From {partnersId, "Partners", 0, guid})
         brokers.BrokerCategoryDelete(categories.Select("Broker_Category = 'Individuals'")(0)("Broker_Category_Id"))
-        Assert.Equal({"Partners"}, Names(brokers.GetBrokerCategoryList(guid), "Broker_Category"))
+        Assert.Equal({"Partners"}, Column(brokers.GetBrokerCategoryList(guid), "Broker_Category"))
 
         Dim leadId As Integer = brokers.BrokerInsertUpdate(BrokerFields(0, "Homes Realty", "B1", partnersId, partnersId, 1))
         Dim subId As Integer = brokers.BrokerInsertUpdate(BrokerFields(0, "Kumar", "B2", partnersId, leadId, 0))
@@ -64,7 +60,7 @@ Public Class MediaTests
         Dim expoId As Integer = media.SaveEvent(New ArrayList From {0, "Home expo", New Date(2026, 3, 1), New Date(2026, 3, 3), 50000D, "", 0, guid})
         media.SaveEvent(New ArrayList From {0, "Diwali offer", New Date(2026, 10, 20), New Date(2026, 11, 5), 80000D, "", 0, guid})
         Assert.Equal(expoId, media.SaveEvent(New ArrayList From {expoId, "Spring home expo", New Date(2026, 3, 1), New Date(2026, 3, 3), 60000D, "", 0, guid}))
-        Assert.Equal({"Diwali offer", "Spring home expo"}, Names(media.GetEventList(guid), "Event"))
+        Assert.Equal({"Diwali offer", "Spring home expo"}, Column(media.GetEventList(guid), "Event"))
         Assert.Equal(60000D, CDec(media.GetEventDetails(expoId, guid).Rows(0)("Budget_Amount")))
         Assert.Equal(60000D, CDec(media.GetBudgetAmount(expoId, guid).Rows(0)("Budget_Amount")))
 
@@ -72,9 +68,9 @@ Public Class MediaTests
         media.SaveMedia(New ArrayList From {0, "Radio", "", guid})
         Dim dailyId As Integer = media.Advertisement_Media_InsertUpdate(New ArrayList From {0, printId, "Daily Times", ""})
         Dim eveningId As Integer = media.Advertisement_Media_InsertUpdate(New ArrayList From {0, printId, "Evening News", ""})
-        Assert.Equal({"Print", "Radio"}, Names(media.GetMediaList(guid), "Description"))
-        Assert.Equal({"Daily Times", "Evening News"}, Names(media.GetMediaByGroup(printId), "Description"))
-        Assert.Equal({"Daily Times", "Evening News"}, Names(media.GetMedia_ChannelList(guid), "Media"))
+        Assert.Equal({"Print", "Radio"}, Column(media.GetMediaList(guid), "Description"))
+        Assert.Equal({"Daily Times", "Evening News"}, Column(media.GetMediaByGroup(printId), "Description"))
+        Assert.Equal({"Daily Times", "Evening News"}, Column(media.GetMedia_ChannelList(guid), "Media"))
 
         TestDatabase.Execute("INSERT INTO City (City, GUID) VALUES ('Pune', @p0)", guid)
         Dim cityId As Integer = media.GetCityList(guid).Rows(0)("City_Id")
@@ -82,8 +78,8 @@ Public Class MediaTests
         media.AdvertisementAgencyMediaInsertUpdate(New ArrayList From {agencyId, dailyId})
         media.AdvertisementAgencyMediaInsertUpdate(New ArrayList From {agencyId, eveningId})
         media.AdvertisementAgencyMediaDelete(New ArrayList From {agencyId, dailyId})
-        Assert.Equal({"Evening News"}, Names(media.GetADVERTISEMENT_AGENCY_MEDIA(agencyId), "Media"))
-        Assert.Equal({"Pune"}, Names(media.GetAgencyList(guid), "City"))
+        Assert.Equal({"Evening News"}, Column(media.GetADVERTISEMENT_AGENCY_MEDIA(agencyId), "Media"))
+        Assert.Equal({"Pune"}, Column(media.GetAgencyList(guid), "City"))
         Assert.Equal("Rao", CStr(media.GetAgencyDetails(agencyId, guid).Rows(0)("ContactPerson")))
     End Sub
 
@@ -92,7 +88,7 @@ Public Class MediaTests
         Dim groupId As Integer = media.SaveMedia(New ArrayList From {0, "Print", "", guid})
         Dim sourceId As Integer = media.SaveMediaTranEntry(SourceFields(0, "Times ad", groupId, 0, 0))
         Assert.Equal(sourceId, media.SaveMediaTranEntry(SourceFields(sourceId, "Times front page", groupId, 0, 0)))
-        Assert.Equal({"Times front page"}, Names(media.GetMediaTransactionList(guid), "Source"))
+        Assert.Equal({"Times front page"}, Column(media.GetMediaTransactionList(guid), "Source"))
         Assert.Equal(25000D, CDec(media.GetMediaTransactionEntryDetails(sourceId, guid).Rows(0)("ExpectedCost")))
 
         Dim projectId As Integer = guid
@@ -106,8 +102,8 @@ Public Class MediaTests
         Assert.Equal(2, media.GetPurOrderNoList(projectId, guid).Rows.Count)
         media.DeleteWODetails(sourceId, guid * 10 + 1)
         media.DeletePODetails(sourceId, guid * 10 + 2)
-        Assert.Equal({"WO 2"}, Names(media.GetWorkOrderList(sourceId), "Description"))
-        Assert.Equal({"PO 1"}, Names(media.GetPurOrderList(sourceId), "Description"))
+        Assert.Equal({"WO 2"}, Column(media.GetWorkOrderList(sourceId), "Description"))
+        Assert.Equal({"PO 1"}, Column(media.GetPurOrderList(sourceId), "Description"))
         Assert.Equal("WO 1", CStr(media.GetWorkOrderDetails(guid * 10 + 1).Rows(0)("Description")))
         Assert.Equal("PO 2", CStr(media.GetPurOrderDetails(guid * 10 + 2).Rows(0)("Description")))
 
@@ -116,7 +112,7 @@ Public Class MediaTests
         media.SaveSourceBills(BillFields(sourceId, "B-1", 11400D))
         media.SaveSourceBills(BillFields(sourceId, "B-2", 5700D))
         Dim bills As DataTable = media.GetBillList(sourceId)
-        Assert.Equal({"B-1", "B-2"}, Names(bills, "Bill_No"))
+        Assert.Equal({"B-1", "B-2"}, Column(bills, "Bill_No"))
         Assert.Equal(17100D, CDec(media.GetTotalBillAmt(sourceId).Rows(0)(0)))
         Dim firstBill As Integer = bills.Rows(0)("Bill_Id")
         Assert.Equal(11400D, CDec(media.GetBillDetails(firstBill).Rows(0)("Net_Amount")))
@@ -131,7 +127,7 @@ Public Class MediaTests
             Dim params As New Dictionary(Of String, Object) From {{"@sourceId", 0}, {"@Source", name}, {"@Is_Active", 1}, {"@GUID", guid}}
             ids.Add(adverts.InsertUpdateRecord(params, New List(Of String) From {"@sourceId"}))
         Next
-        Assert.Equal({"Hoarding", "Newspaper"}, Names(adverts.GetAllSource(New Dictionary(Of String, Object) From {{"@GUID", guid}}).Tables(0), "Source"))
+        Assert.Equal({"Hoarding", "Newspaper"}, Column(adverts.GetAllSource(New Dictionary(Of String, Object) From {{"@GUID", guid}}).Tables(0), "Source"))
 
         Dim hoarding As New Dictionary(Of String, Object) From {{"@sourceId", ids(0)}}
         For Each projectId As Integer In {guid, guid + 1}
@@ -145,7 +141,7 @@ Public Class MediaTests
         Assert.NotEmpty(adverts.FillDropdown().Tables)
 
         adverts.DeleteRecord(hoarding)
-        Assert.Equal({"Newspaper"}, Names(adverts.GetAllSource(New Dictionary(Of String, Object) From {{"@GUID", guid}}).Tables(0), "Source"))
+        Assert.Equal({"Newspaper"}, Column(adverts.GetAllSource(New Dictionary(Of String, Object) From {{"@GUID", guid}}).Tables(0), "Source"))
     End Sub
 
     <Fact>

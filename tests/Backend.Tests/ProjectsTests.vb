@@ -10,12 +10,8 @@ Public Class ProjectsTests
     Private ReadOnly units As New SaleUnitDefinationDL()
 
     ''' <summary>Inserts one row and gives back its new id.</summary>
-    Private Function Insert(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
-        Return CInt(TestDatabase.Query(sql & "; SELECT LAST_INSERT_ID()", values).Rows(0)(0))
-    End Function
-
     Private Function NewProject(ByVal name As String) As Integer
-        Return Insert("INSERT INTO Project (Project, Company_No, GUID) VALUES (@p0, 7, @p1)", name, guid)
+        Return NewId("INSERT INTO Project (Project, Company_No, GUID) VALUES (@p0, 7, @p1)", name, guid)
     End Function
 
     Private Function NewBuilding(ByVal project As Integer, ByVal name As String) As Integer
@@ -27,17 +23,13 @@ Public Class ProjectsTests
         Return CInt(TestDatabase.Query("SELECT Unit_Id FROM Unit WHERE Building_Id = @p0 AND Unit = @p1", building, name).Rows(0)(0))
     End Function
 
-    Private Shared Function Column(ByVal table As DataTable, ByVal name As String) As String()
-        Return table.AsEnumerable().Select(Function(r) CStr(r(name))).ToArray()
-    End Function
-
     <Fact>
     Public Sub ListsProjectsTheirTowersFloorsTypesAndUnits()
         Dim alpha As Integer = NewProject("Alpha")
         Dim beta As Integer = NewProject("Beta")
         Dim tower As Integer = NewBuilding(alpha, "Tower A")
-        Dim floor As Integer = Insert("INSERT INTO Floor (Floor, GUID) VALUES ('Ground', @p0)", guid)
-        Dim type As Integer = Insert("INSERT INTO UnitType (UnitType) VALUES ('2BHK')")
+        Dim floor As Integer = NewId("INSERT INTO Floor (Floor, GUID) VALUES ('Ground', @p0)", guid)
+        Dim type As Integer = NewId("INSERT INTO UnitType (UnitType) VALUES ('2BHK')")
         NewUnit(alpha, tower, "A-101", floor:=floor, type:=type)
         Dim template As String = "Visit us " & guid
         TestDatabase.Execute("INSERT INTO SMSTemplate (SMSTemplate) VALUES (@p0)", template)
@@ -61,7 +53,7 @@ Public Class ProjectsTests
     <Fact>
     Public Sub AddsEditsListsAndDeletesBuildings()
         Dim project As Integer = NewProject("Alpha")
-        Dim type As Integer = Insert("INSERT INTO BuildingType (BuildingType) VALUES (@p0)", "Type " & guid)
+        Dim type As Integer = NewId("INSERT INTO BuildingType (BuildingType) VALUES (@p0)", "Type " & guid)
         Dim towerA As Integer = buildings.InsertUpdateBuilding(New Building With {.Bldg = "Tower A", .Projno = project, .LandArea = 1200.5D, .BuiltUpArea = 900, .GovtRate = 3500, .BuildingType = type})
         Dim towerB As Integer = NewBuilding(project, "Tower B")
         Assert.Equal(towerB, buildings.InsertUpdateBuilding(New Building With {.BldgId = towerB, .Bldg = "Tower C", .Projno = project}))
@@ -137,9 +129,9 @@ Public Class ProjectsTests
     Public Sub ReadsTaskTreeOfProject()
         Dim project As Integer = NewProject("Alpha")
         Const taskSql As String = "INSERT INTO Task (Task, Project_Id, Parent_Id, Task_Type, VolOfWork, UnitOfWork, Start_Date, Finish_Date, ActualStart_Date, Completion_Date) VALUES (@p0, @p1, @p2, @p3, @p4, 'm3', '2024-01-01', '2024-03-01', '2024-01-05', '2024-03-10')"
-        Dim frame As Integer = Insert(taskSql, "Structure", project, 0, 31, 0)
-        Dim slab As Integer = Insert(taskSql, "Slab", project, frame, 4, 12.5)
-        Insert(taskSql, "Plinth", project, frame, 31, 0)
+        Dim frame As Integer = NewId(taskSql, "Structure", project, 0, 31, 0)
+        Dim slab As Integer = NewId(taskSql, "Slab", project, frame, 4, 12.5)
+        NewId(taskSql, "Plinth", project, frame, 31, 0)
         Dim tasks As New TaskBL()
 
         Dim first As EntityFramework.Task = tasks.GetFirstLevelTasks(project).Single()
@@ -155,12 +147,12 @@ Public Class ProjectsTests
     Public Sub MakesQuotationsFromPriceListsAndTemplates()
         Dim project As Integer = NewProject("Alpha")
         Dim tower As Integer = NewBuilding(project, "Tower A")
-        Dim category As Integer = Insert("INSERT INTO UnitCategory (UnitCategory, Building_Id) VALUES ('2BHK', @p0)", tower)
+        Dim category As Integer = NewId("INSERT INTO UnitCategory (UnitCategory, Building_Id) VALUES ('2BHK', @p0)", tower)
         Dim unit As Integer = NewUnit(project, tower, "101", category:=category)
-        Dim priceList As Integer = Insert("INSERT INTO PriceList (PriceList, UnitCategory_Id, Rate_1, GUID) VALUES ('Launch', @p0, 4800, @p1)", category, guid)
-        Dim pst As Integer = Insert("INSERT INTO PaymentScheduleTemplate (PaymentScheduleTemplate, Building_Id, GUID) VALUES ('Standard', @p0, @p1)", tower, guid)
+        Dim priceList As Integer = NewId("INSERT INTO PriceList (PriceList, UnitCategory_Id, Rate_1, GUID) VALUES ('Launch', @p0, 4800, @p1)", category, guid)
+        Dim pst As Integer = NewId("INSERT INTO PaymentScheduleTemplate (PaymentScheduleTemplate, Building_Id, GUID) VALUES ('Standard', @p0, @p1)", tower, guid)
         TestDatabase.Execute("INSERT INTO PaymentScheduleTemplateDetail (PaymentScheduleTemplate_Id, Percent) VALUES (@p0, 10), (@p0, 90)", pst)
-        Dim oct As Integer = Insert("INSERT INTO OtherChargeTemplate (OtherChargeTemplate, Building_Id, GUID) VALUES ('Charges', @p0, @p1)", tower, guid)
+        Dim oct As Integer = NewId("INSERT INTO OtherChargeTemplate (OtherChargeTemplate, Building_Id, GUID) VALUES ('Charges', @p0, @p1)", tower, guid)
         TestDatabase.Execute("INSERT INTO OtherChargeTemplateDetail (OtherChargeTemplate_Id, Description, Amount) VALUES (@p0, 'Club house', 50000)", oct)
         Dim payType As String = "Cheque " & guid
         TestDatabase.Execute("INSERT INTO PayType (PayType) VALUES (@p0)", payType)
@@ -192,7 +184,7 @@ Public Class ProjectsTests
         Dim towerA As Integer = NewBuilding(project, "Tower A")
         Dim towerB As Integer = NewBuilding(project, "Tower B")
         Dim east As Integer = wings.InsertUpdateWing(New Wing With {.Wing = "East", .Projno = project, .BldgNo = towerA})
-        Dim category As Integer = Insert("INSERT INTO UnitCategory (UnitCategory, Building_Id) VALUES ('2BHK', @p0)", towerA)
+        Dim category As Integer = NewId("INSERT INTO UnitCategory (UnitCategory, Building_Id) VALUES ('2BHK', @p0)", towerA)
         Dim unit As Integer = NewUnit(project, towerA, "101", wing:=east, category:=category)
         Dim idle As Integer = NewUnit(project, towerA, "102")
         TestDatabase.Execute("INSERT INTO Quotation (Enquiry_Id, Unit_Id) VALUES (501, @p0)", unit)

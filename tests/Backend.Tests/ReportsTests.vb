@@ -6,14 +6,6 @@ Public Class ReportsTests
     Private ReadOnly guid As Integer = TestDatabase.NewGUID()
     Private ReadOnly reports As New ReportsBL()
 
-    Private Function Column(ByVal table As DataTable, ByVal name As String) As String()
-        Return table.AsEnumerable().Select(Function(r) CStr(r(name))).ToArray()
-    End Function
-
-    Private Function NewId(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
-        Return CInt(TestDatabase.Query(sql & "; SELECT LAST_INSERT_ID()", values).Rows(0)(0))
-    End Function
-
     <Fact>
     Public Sub ListsReportGroupsReportsAndFilters()
         ' The module id is this test's own number, so no other test's groups show.

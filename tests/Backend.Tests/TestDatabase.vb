@@ -22,16 +22,18 @@ Public Module TestDatabase
 
     ''' <summary>Runs sql with values bound to @p0, @p1, ...</summary>
     Public Sub Execute(ByVal sql As String, ByVal ParamArray values() As Object)
-        Using connection As New MySqlConnection(ConnectionString)
-            connection.Open()
-            Using command As New MySqlCommand(sql, connection)
-                For i As Integer = 0 To values.Length - 1
-                    command.Parameters.AddWithValue("@p" & i, values(i))
-                Next
-                command.ExecuteNonQuery()
-            End Using
-        End Using
+        Query(sql, values)
     End Sub
+
+    ''' <summary>Runs the INSERT of sql (values bound as in Execute) and gives the new row's id.</summary>
+    Public Function NewId(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
+        Return CInt(Query(sql & "; SELECT LAST_INSERT_ID()", values).Rows(0)(0))
+    End Function
+
+    ''' <summary>The values of one column of table, as text.</summary>
+    Public Function Column(ByVal table As DataTable, ByVal name As String) As String()
+        Return table.AsEnumerable().Select(Function(r) CStr(r(name))).ToArray()
+    End Function
 
     ''' <summary>Reads back the rows of sql, with values bound to @p0, @p1, ...</summary>
     Public Function Query(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
