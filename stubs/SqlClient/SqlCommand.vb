@@ -78,15 +78,10 @@ Namespace Global.System.Data.SqlClient
         Friend Sub AddLeftOutParameters()
             If Inner.CommandType <> CommandType.StoredProcedure Then Return
             Inner.CommandText = Inner.CommandText.Trim("["c, "]"c)
-            Dim declared As New List(Of String)
-            Using query As New MySqlCommand("SELECT PARAMETER_NAME FROM information_schema.PARAMETERS WHERE SPECIFIC_SCHEMA = DATABASE() AND SPECIFIC_NAME = @name AND PARAMETER_NAME IS NOT NULL", Inner.Connection)
-                query.Parameters.AddWithValue("@name", Inner.CommandText)
-                Using reader As MySqlDataReader = query.ExecuteReader()
-                    While reader.Read()
-                        declared.Add(reader.GetString(0))
-                    End While
-                End Using
-            End Using
+            ' MySqlConnector reads the declared parameters once per procedure and keeps them.
+            Dim probe As New MySqlCommand(Inner.CommandText, Inner.Connection) With {.CommandType = CommandType.StoredProcedure}
+            MySqlCommandBuilder.DeriveParameters(probe)
+            Dim declared As IEnumerable(Of String) = probe.Parameters.Cast(Of MySqlParameter)().Select(Function(p) p.ParameterName)
             For Each name As String In declared
                 If Not Inner.Parameters.Contains(name) Then Inner.Parameters.AddWithValue(name, DBNull.Value)
             Next
