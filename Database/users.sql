@@ -301,10 +301,8 @@ CREATE PROCEDURE SP_Employee_Insert(INOUT Emp_id INT, IN EmpNm VARCHAR(100), IN 
   IN LoginWeb_Id VARCHAR(100), IN Parent_Id INT, IN Created_By VARCHAR(100), IN Created_Date DATETIME,
   IN Group_Id INT, IN Tree_Id VARCHAR(100), IN GUID INT)
 BEGIN
-  INSERT INTO Employee (Employee_Name, Employee_Ph, Employee_Address, Designation, Employee_Mobile, CTC,
-    Login_Id, Parent_Id, Created_By, Created_Date, Group_Id, Tree_Id, GUID)
-  VALUES (EmpNm, EmpPH, EmpAdd, Desi, Employee_Mobile, COALESCE(CTC, 0), NULLIF(LoginWeb_Id, ''), Parent_Id,
-    COALESCE(Created_By, ''), COALESCE(Created_Date, NOW()), COALESCE(Group_Id, 0), Tree_Id, COALESCE(GUID, 0));
+  CALL SP_WEB_Employee_Insert(0, EmpNm, EmpPH, EmpAdd, Desi, Employee_Mobile, CTC, LoginWeb_Id, Parent_Id, Created_By,
+    Created_Date, Group_Id, Tree_Id, COALESCE(GUID, 0));
   SET Emp_id = LAST_INSERT_ID();
 END //
 
