@@ -410,7 +410,7 @@ END //
 
 CREATE PROCEDURE SP_Web_GetEnquierySourceList()
 BEGIN
-  SELECT s.SOEnquiry_Id, s.SourceEnquiry FROM EnquirySource s ORDER BY s.SourceEnquiry;
+  CALL SP_Web_GetSourceofEnquiryList();
 END //
 
 -- EnquiryDL passes GUID; Location1DL calls it without (all locations).

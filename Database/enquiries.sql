@@ -509,7 +509,7 @@ END //
 
 CREATE PROCEDURE SP_Web_GetSourceofInfoList(IN GUID INT)
 BEGIN
-  SELECT m.Source_Id, m.Source FROM Source m WHERE m.GUID = GUID ORDER BY m.Source;
+  CALL SP_Web_GetSourceList(GUID);
 END //
 
 CREATE PROCEDURE SP_Web_GetFirstQuestionList(IN GUID INT)

@@ -419,7 +419,7 @@ END //
 
 CREATE PROCEDURE sp_Web_GetMediaChannelDetails_GroupWise(IN Media_Group_Id INT)
 BEGIN
-  SELECT m.Media_Id, m.Media_Group_Id, m.Description, m.Remark FROM Media m WHERE m.Media_Group_Id = Media_Group_Id ORDER BY m.Description;
+  CALL SP_Web_GetADVERTISEMENT_MEDIAList(Media_Group_Id);
 END //
 
 CREATE PROCEDURE SP_Web_GetAdvertisementMediaDetails(IN MEDIA_ID INT)
@@ -429,7 +429,7 @@ END //
 
 CREATE PROCEDURE SP_Web_GetADVERTISEMENT_MEDIADetails(IN MEDIA_ID INT)
 BEGIN
-  SELECT m.Media_Id, m.Media_Group_Id, m.Description, m.Remark FROM Media m WHERE m.Media_Id = MEDIA_ID;
+  CALL SP_Web_GetAdvertisementMediaDetails(MEDIA_ID);
 END //
 
 -- Every media (channel) of the tenant's groups.
