@@ -562,7 +562,8 @@ BEGIN
   SELECT t.HTMLFilePath FROM AlertTray t WHERE t.TrayId = TrayId;
 END //
 
--- Recounts the sent, failed and pending alerts of the trays of the type still open or released.
+-- Recounts the sent, failed and pending alerts of the trays of the type (1 SMS, any other the
+-- e-mail trays) still open or released.
 CREATE PROCEDURE sp_web_UpdateAlertTray(IN AlertType INT)
 BEGIN
   UPDATE AlertTray t SET
@@ -570,7 +571,7 @@ BEGIN
     t.FailureInNos = (SELECT COUNT(*) FROM Alert a WHERE a.TrayId = t.TrayId
                         AND IF(a.Alert_Type = 1, a.SMSStatus NOT IN (0, 1, 99), a.Status IN (2, 4))),
     t.Pending = (SELECT COUNT(*) FROM Alert a WHERE a.TrayId = t.TrayId AND IF(a.Alert_Type = 1, a.SMSStatus, a.Status) = 0)
-   WHERE t.Type = AlertType AND t.TrayStatus IN (1, 2);
+   WHERE IF(AlertType = 1, t.Type = 1, t.Type <> 1) AND t.TrayStatus IN (1, 2);
 END //
 
 CREATE PROCEDURE SP_Web_UpdatePendingAlerts(IN TrayId INT, IN Pending INT)
@@ -657,8 +658,10 @@ BEGIN
      AND (a.Schedule_Date IS NULL OR a.Schedule_Date <= NOW());
 END //
 
+-- Ends the batch: the trays' counts are saved, then its alerts leave the batch.
 CREATE PROCEDURE sp_web_UpdateAlertBatch(IN AlertType INT)
 BEGIN
+  CALL sp_web_UpdateAlertTray(AlertType);
   UPDATE Alert a SET a.InBatch = 0 WHERE a.InBatch = 1 AND IF(AlertType = 1, a.Is_SMS = 1, a.Is_Mail = 1);
 END //
 

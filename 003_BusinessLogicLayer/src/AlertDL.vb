@@ -114,10 +114,11 @@ Public Class AlertDL
     ''' </summary>
     Public Function UpdateAlertStatus(ByVal Alert) As Integer Implements IAlertRepository.UpdateAlertStatus
         Dim result As Integer
-        ' Email, AppPopup and WebCommunication share one status column set, so all three go
-        ' through the email update; only SMS writes the separate SMS status and remark.
+        ' The e-mail types (text, HTML, embedded image), AppPopup and WebCommunication share one
+        ' status column set, so all go through the email update; only SMS writes the separate SMS
+        ' status and remark.
         Select Case Alert.Alert_Type
-            Case AlertType.Email
+            Case AlertType.Email, AlertType.HTMLEmail, AlertType.EmbeddedEmail
                 result = UpdateEmailAlertStatus(CType(Alert, Alert))
             Case AlertType.AppPopup
                 result = UpdateEmailAlertStatus(CType(Alert, Alert))
