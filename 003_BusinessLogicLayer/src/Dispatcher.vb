@@ -38,7 +38,8 @@ Public Class Dispatcher
     End Sub
     ''' <summary>
     ''' Order is send, post-send action, status save. If InvokeAlert throws, PostAlertAction is
-    ''' skipped and only the catch's save runs. Only failures add to TotalDispatchesProcessed here.
+    ''' skipped and only the catch's save runs. PoolProcessing counts the thread once it has ended,
+    ''' whether it failed or not.
     ''' </summary>
     Public Sub DispatchAlert(ByVal Alert As BusinessLogicLayer.Alert)
         Dim updateStatus As Integer
@@ -48,9 +49,6 @@ Public Class Dispatcher
             Alert.PostAlertAction(alertDL)
             updateStatus = alertDL.UpdateAlertStatus(Alert)
         Catch ex1 As WebException
-            ' Each failure adds one to the shared counter that PoolProcessing compares with
-            ' TotalDispatchesToBeProcessed.
-            BusinessLogicLayer.DispatchPool.TotalDispatchesProcessed = BusinessLogicLayer.DispatchPool.TotalDispatchesProcessed + 1
             Dim objErrorLogger = New Infrastructure.ErrorLogger()
             objErrorLogger.ErrorMessageDescription = "[Invoking Alert Web Exception MSG:" + ex1.Message.ToString().Trim() & "]; " & DebugInfo(Alert) & "]; [STACK_TRACE: " + ex1.StackTrace.ToString().Trim() + "]"
             Me.AlertQueue.CreateAlertTrayErrorLog(objErrorLogger.ErrorMessageDescription)
@@ -61,7 +59,6 @@ Public Class Dispatcher
             Alert.SmsRemark = "Web Exception"
             updateStatus = alertDL.UpdateAlertStatus(Alert)
         Catch ex2 As SmtpFailedRecipientException
-            BusinessLogicLayer.DispatchPool.TotalDispatchesProcessed = BusinessLogicLayer.DispatchPool.TotalDispatchesProcessed + 1
             Alert.EmailStatus = Utility.BitYesNo.RecipientNotFound
             Alert.Remark = "Invalid Reciepent"
             ' Only email fields change on this path; the SMS status is left as it was.
@@ -70,7 +67,6 @@ Public Class Dispatcher
             objErrorLogger.ErrorMessageDescription = "[Invoking Alert  Other Exception MSG:" + ex2.Message.ToString().Trim() & "]; " & DebugInfo(Alert) & "]; [STACK_TRACE: " + ex2.StackTrace.ToString().Trim() + "]"
             Me.AlertQueue.CreateAlertTrayErrorLog(objErrorLogger.ErrorMessageDescription)
         Catch ex5 As SmtpException
-            BusinessLogicLayer.DispatchPool.TotalDispatchesProcessed = BusinessLogicLayer.DispatchPool.TotalDispatchesProcessed + 1
             Dim objErrorLogger = New Infrastructure.ErrorLogger()
             objErrorLogger.ErrorMessageDescription = "[Invoking Alert  SmtpException MSG:" + ex5.Message.ToString().Trim() & "]; " & DebugInfo(Alert) & "]; [STACK_TRACE: " + ex5.StackTrace.ToString().Trim() + "]"
             Me.AlertQueue.CreateAlertTrayErrorLog(objErrorLogger.ErrorMessageDescription)
@@ -83,7 +79,6 @@ Public Class Dispatcher
             Alert.Remark = "Smtp Exception"
             updateStatus = alertDL.UpdateAlertStatus(Alert)
         Catch ex As Exception
-            BusinessLogicLayer.DispatchPool.TotalDispatchesProcessed = BusinessLogicLayer.DispatchPool.TotalDispatchesProcessed + 1
             Dim objErrorLogger = New Infrastructure.ErrorLogger()
             objErrorLogger.ErrorMessageDescription = "[Invoking Alert  Other Exception MSG:" + ex.Message.ToString().Trim() & "]; " & DebugInfo(Alert) & "]; [STACK_TRACE: " + ex.StackTrace.ToString().Trim() + "]"
             Me.AlertQueue.CreateAlertTrayErrorLog(objErrorLogger.ErrorMessageDescription)
