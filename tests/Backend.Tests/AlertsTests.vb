@@ -1,6 +1,9 @@
 Imports BusinessLogicLayer
 Imports DataAccessLayer
+Imports System.IO
 Imports Infrastructure
+Imports MimeKit
+Imports ProEmail
 Imports Xunit
 
 <Collection("App settings")>
@@ -34,10 +37,31 @@ Public Class AlertsTests
             .Submit_date = Now, .schedule_date = Now, .Sent_Date = Now, .Close_Date = Now}
     End Function
 
-    Private Function BookTray(ByVal total As Integer) As AlertTray
-        Dim tray As New AlertTray With {.Type = 2, .TotalRecordsForTray = total, .EmailAccountID = NewEmailAccount(tag & "-" & total & "@example.test"), .ProcessedBy = tag}
+    Private Function BookTray(ByVal total As Integer, Optional ByVal type As Integer = 2, Optional ByVal htmlFile As String = Nothing, Optional ByVal image As EmbeddeImage = Nothing) As AlertTray
+        Dim tray As New AlertTray With {.Type = type, .TotalRecordsForTray = total, .HTMLFilePath = htmlFile, .EmbeddedImage = image,
+            .EmailAccountID = NewEmailAccount(tag & "-" & total & "-" & type & "@example.test"), .ProcessedBy = tag}
         tray.BookAlertTray(New AlertTrayDL())
         Return tray
+    End Function
+
+    ''' <summary>A contact of this test, with its own address and number.</summary>
+    Private Function Person(ByVal name As String, ByVal number As Integer) As Contact
+        Return New Contact With {.ContactId = number, .Name = tag & " " & name, .EmailId = name & "." & tag & "@example.test", .MobileNo = "9" & guid & number}
+    End Function
+
+    ''' <summary>Queues the alert in the tray for each contact, as the alert composer does.</summary>
+    Private Sub Queue(ByVal tray As AlertTray, ByVal alert As Alert, ByVal ParamArray contacts() As Contact)
+        alert.Alert_Type = tray.Type
+        Call New AlertService(alert, New AlertDL(), tray, New AlertTrayDL(), New ContactDL(), Nothing, New List(Of Object) From {contacts.ToList()}).SendAlert(False, 0)
+    End Sub
+
+    ''' <summary>The mails the listener received for this test's contacts, by address.</summary>
+    Private Function MailsOfThisTest(ByVal smtp As SmtpListener) As Dictionary(Of String, MimeMessage)
+        Return smtp.Received.Where(Function(m) m.To.Mailboxes.Single().Address.Contains(tag)).ToDictionary(Function(m) m.To.Mailboxes.Single().Address)
+    End Function
+
+    Private Function Statuses(ByVal tray As AlertTray, ByVal column As String) As String()
+        Return TestDatabase.Column(TestDatabase.Query("SELECT " & column & " FROM Alert WHERE TrayId = @p0 ORDER BY SE_id", tray.TrayId), column)
     End Function
 
     <Fact>
@@ -235,5 +259,136 @@ Public Class AlertsTests
         ' A failure is logged for the tray.
         Dim errorId As Integer = New AlertTrayDL().SaveTrayException(New ErrorLogger With {.ErrorMessageDescription = tag})
         Assert.Equal(tag, CStr(TestDatabase.Query("SELECT ErrorMessageDescription FROM ErrorMessage WHERE ErrorMessageID = @p0", errorId).Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub SendsQueuedEmailAlerts()
+        Dim page As String = Path.GetFullPath(tag & ".html")
+        File.WriteAllText(page, "<h1>Skyline launch</h1>")
+        Dim brochure As String = Path.GetFullPath(tag & "-brochure.txt")
+        File.WriteAllText(brochure, "Floor plans")
+        Dim picture As String = Path.GetFullPath(tag & ".jpg")
+        File.WriteAllBytes(picture, {255, 216, 255, 217})
+        Dim html As AlertTray = BookTray(2, AlertType.HTMLEmail, page)
+        Dim launch As Alert = NewAlert()
+        launch.Attach1 = brochure
+        Queue(html, launch, Person("asha", 1), Person("ravi", 2))
+        Dim embedded As AlertTray = BookTray(1, AlertType.EmbeddedEmail, image:=New EmbeddeImage With {.Path = picture, .Type = "image/jpeg", .URL = "http://localhost/skyline"})
+        Queue(embedded, NewAlert(), Person("meena", 3))
+
+        Using smtp As New SmtpListener()
+            Call New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.Email}).SendAlerts()
+            Dim mails As Dictionary(Of String, MimeMessage) = MailsOfThisTest(smtp)
+            Assert.Equal(3, mails.Count)
+            Dim asha As MimeMessage = mails("asha." & tag & "@example.test")
+            Assert.Equal("Launch", asha.Subject)
+            Assert.Contains("<p>Hello</P>", asha.HtmlBody)
+            Assert.Contains("<h1>Skyline launch</h1>", asha.HtmlBody)
+            Assert.Contains("Unsubscribe.aspx?Id=asha." & tag & "@example.test&Name=" & tag & " asha", asha.HtmlBody)
+            Assert.Equal("Floor plans", New StreamReader(CType(asha.Attachments.Single(), MimePart).Content.Open()).ReadToEnd())
+            Assert.Contains("<h1>Skyline launch</h1>", mails("ravi." & tag & "@example.test").HtmlBody)
+            Assert.Contains(mails("meena." & tag & "@example.test").BodyParts, Function(p) p.ContentId = "msgimage")
+        End Using
+        Assert.Equal({"1", "1"}, Statuses(html, "Status"))
+        Assert.Equal({"1"}, Statuses(embedded, "Status"))
+        Dim counts As DataRow = TestDatabase.Query("SELECT SuccessInNos, Pending FROM AlertTray WHERE TrayId = @p0", html.TrayId).Rows(0)
+        Assert.Equal({2, 0}, {CInt(counts(0)), CInt(counts(1))})
+        Dim run As DataRow = TestDatabase.Query("SELECT ScheduleTypeId, StatusId, CompletedOn FROM SchedulerLog ORDER BY ScheduleId DESC LIMIT 1").Rows(0)
+        Assert.Equal({2, 0}, {CInt(run(0)), CInt(run(1))})
+        Assert.False(IsDBNull(run(2)))
+    End Sub
+
+    <Fact>
+    Public Sub SendsInParallelWhenMuiltProcessingIs1()
+        Dim tray As AlertTray = BookTray(2)
+        Queue(tray, NewAlert(), Person("asha", 1), Person("ravi", 2))
+        SetAppSetting("MuiltProcessing", "1")
+        Try
+            ' With no mail server answering, each alert fails on its own thread; the run still ends
+            ' and the alerts stay queued for the next run.
+            Dim failing As New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.Email})
+            Assert.True(Task.Run(AddressOf failing.SendAlerts).Wait(TimeSpan.FromSeconds(60)))
+            Assert.Equal({"0", "0"}, Statuses(tray, "Status"))
+            Assert.Equal({"Smtp Exception", "Smtp Exception"}, Statuses(tray, "Remark"))
+            Using smtp As New SmtpListener()
+                Call New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.Email}).SendAlerts()
+                Assert.Equal({"asha", "ravi"}, MailsOfThisTest(smtp).Keys.Select(Function(k) k.Split("."c)(0)).OrderBy(Function(k) k))
+            End Using
+        Finally
+            SetAppSetting("MuiltProcessing", "0")
+        End Try
+        Assert.Equal({"1", "1"}, Statuses(tray, "Status"))
+    End Sub
+
+    Private Function NewSmsAlert() As Alert
+        Dim alert As Alert = NewAlert()
+        alert.Is_Mail = 0
+        alert.Is_SMS = 1
+        alert.From_Mobile = "9800000000"
+        alert.SMS_msg = "Site visit & lunch on Sunday"
+        Return alert
+    End Function
+
+    <Fact>
+    Public Sub SendsQueuedSmsAlerts()
+        Dim tray As AlertTray = BookTray(2, AlertType.SMS)
+        Queue(tray, NewSmsAlert(), Person("asha", 1), Person("ravi", 2))
+        Dim gateway As New SmsGateway.Gateway("http://127.0.0.1:5080/", "backend", "secret")
+        gateway.Start()
+        Try
+            Call New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.SMS}).SendAlerts()
+            Dim received = gateway.Messages.Where(Function(m) m.ToNo.StartsWith("9" & guid)).ToList()
+            Assert.Equal({"9" & guid & "1", "9" & guid & "2"}, received.Select(Function(m) m.ToNo))
+            Assert.All(received, Sub(m) Assert.Equal("Site visit & lunch on Sunday", m.Message))
+            Assert.Equal(Statuses(tray, "SE_id"), received.Select(Function(m) m.UmsgID))
+
+            Dim account As New SMSUser()
+            Assert.Equal(1000 - gateway.Messages.Count, account.SMSBalance)
+            Assert.Equal(gateway.ExpiresOn, account.ExpiresOnDate)
+            Assert.True(SMSAPISetting.CheckGatewayAccess())
+        Finally
+            gateway.Stop()
+        End Try
+        Assert.Equal({"1", "1"}, Statuses(tray, "SMSStatus"))
+        Assert.Equal({"Sent", "Sent"}, Statuses(tray, "SMSRemark"))
+    End Sub
+
+    <Fact>
+    Public Sub CancelsQueuedAlerts()
+        Dim tray As AlertTray = BookTray(2)
+        Queue(tray, NewAlert(), Person("asha", 1), Person("ravi", 2))
+        Dim proxy As New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.Email})
+        proxy.CancelAlerts()
+        Using smtp As New SmtpListener()
+            proxy.SendAlerts()
+            Assert.Empty(MailsOfThisTest(smtp))
+        End Using
+        Assert.Equal({"3", "3"}, Statuses(tray, "Status"))
+    End Sub
+
+    <Fact>
+    Public Sub FailedAlertsAreMarkedAndLogged()
+        ' A recipient without an address fails alone; the next one is still sent.
+        Dim tray As AlertTray = BookTray(2)
+        Dim nobody As Contact = Person("nobody", 1)
+        nobody.EmailId = ""
+        Queue(tray, NewAlert(), nobody, Person("ravi", 2))
+        Using smtp As New SmtpListener()
+            Call New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.Email}).SendAlerts()
+            Assert.Equal({"ravi." & tag & "@example.test"}, MailsOfThisTest(smtp).Keys)
+        End Using
+        Assert.Equal({"2", "1"}, Statuses(tray, "Status"))
+        Assert.Equal("Internet Exception", Statuses(tray, "Remark")(0))
+        Dim trayLog As String = File.ReadAllText("./TrayErrorLog" & MonthName(Date.Now.Month) & Year(Date.Today) & ".txt")
+        Assert.Contains("Contact:" & tag & " nobody", trayLog)
+
+        ' With the SMS gateway not answering, the alert stays queued and the error is saved.
+        Dim sms As AlertTray = BookTray(1, AlertType.SMS)
+        Queue(sms, NewSmsAlert(), Person("asha", 3))
+        Assert.False(SMSAPISetting.CheckGatewayAccess())
+        Call New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.SMS}).SendAlerts()
+        Assert.Equal({"0"}, Statuses(sms, "SMSStatus"))
+        Assert.Equal({"Web Exception"}, Statuses(sms, "SMSRemark"))
+        Assert.Equal(1, CInt(TestDatabase.Query("SELECT COUNT(*) FROM ErrorMessage WHERE ErrorMessageDescription LIKE @p0", "%Contact:" & tag & " asha;%").Rows(0)(0)))
     End Sub
 End Class

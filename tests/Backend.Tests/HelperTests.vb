@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports BusinessLogicLayer
 Imports Infrastructure
 Imports Xunit
@@ -30,13 +29,8 @@ End Class
 <Collection("App settings")>
 Public Class SMSConstraintTests
     Private Shared Sub SetBlockedHours(ByVal fromHour As Integer, ByVal toHour As Integer)
-        Dim config As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
-        config.AppSettings.Settings.Remove("SMSBlockFromTime")
-        config.AppSettings.Settings.Remove("SMSBlockToTime")
-        config.AppSettings.Settings.Add("SMSBlockFromTime", fromHour.ToString())
-        config.AppSettings.Settings.Add("SMSBlockToTime", toHour.ToString())
-        config.Save()
-        ConfigurationManager.RefreshSection("appSettings")
+        SetAppSetting("SMSBlockFromTime", fromHour.ToString())
+        SetAppSetting("SMSBlockToTime", toHour.ToString())
     End Sub
 
     <Fact>
