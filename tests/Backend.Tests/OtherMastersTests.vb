@@ -128,6 +128,8 @@ Public Class OtherMastersTests
         Assert.Equal({"Hoarding", "Newspaper"}, sources.Select(Function(s) s.SourceEnquiry))
         Assert.Equal(hoardingId, sources(0).SOEnquiryID)
         Assert.Equal(("note", "tester", New Date(2024, 5, 1), 1), (sources(0).Remark, sources(0).CreatedBy, sources(0).CreatedDate, sources(0).Status))
+        Dim allSources As DataTable = New DataAccessLayer.SourceofEnquiryDL().SP_Web_GetSourceofEnquiryList()
+        Assert.Equal("Hoarding", CStr(allSources.Select("SOEnquiry_Id = " & hoardingId)(0)("SourceEnquiry")))
     End Sub
 
     <Fact>
