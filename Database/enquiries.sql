@@ -604,13 +604,18 @@ BEGIN
 END //
 
 -- As SP_Web_Enquiry_Search, with every filter given: empty text, id 0 and dates before 1900
--- match all; TreeId keeps the enquiries handled by employees under that node of the sales tree.
+-- match all; TreeId keeps the enquiries handled by employees under that node of the sales tree,
+-- Employee_Id those handled by that employee or those under it (0 keeps all).
 CREATE PROCEDURE SP_Web_Enquiry_Search_New(IN Name VARCHAR(200), IN Enquiry_id INT,
   IN Mobile VARCHAR(50), IN Phone_Office VARCHAR(50), IN Phone_Resi VARCHAR(50),
   IN EStartDate DATETIME, IN EEndDate DATETIME, IN Reffered_project INT, IN Booked VARCHAR(10),
   IN TreeId VARCHAR(200), IN PageIndex INT, IN PageSize INT, IN GUID INT, IN Employee_Id INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
+  DECLARE tree VARCHAR(200) DEFAULT NULL;
+  IF IFNULL(Employee_Id, 0) <> 0 THEN
+    SELECT IFNULL(MAX(m.Tree_Id), '-') INTO tree FROM Employee m WHERE m.Employee_Id = Employee_Id;
+  END IF;
   DROP TEMPORARY TABLE IF EXISTS EnquiryFound;
   CREATE TEMPORARY TABLE EnquiryFound AS
   SELECT e.Enquiry_Id, e.Name, e.EDate, e.Mobile, e.Phone_Resi, e.Phone_Office, e.Email,
@@ -626,7 +631,8 @@ BEGIN
     AND (IFNULL(EEndDate, '0001-01-01') < '1900-01-01' OR DATE(e.EDate) <= DATE(EEndDate))
     AND (IFNULL(Reffered_project, 0) = 0 OR Reffered_project IN (e.Reffered_project1, e.Reffered_project2))
     AND (IFNULL(Booked, '') = '' OR e.Booked = Booked)
-    AND (IFNULL(TreeId, '') = '' OR m.Tree_Id = TreeId OR m.Tree_Id LIKE CONCAT(TreeId, '.%'));
+    AND (IFNULL(TreeId, '') = '' OR m.Tree_Id = TreeId OR m.Tree_Id LIKE CONCAT(TreeId, '.%'))
+    AND (tree IS NULL OR m.Tree_Id = tree OR m.Tree_Id LIKE CONCAT(tree, '.%'));
   SELECT * FROM EnquiryFound f ORDER BY f.Enquiry_Id LIMIT skipped, PageSize;
   SELECT COUNT(*) AS RecordCount FROM EnquiryFound;
   DROP TEMPORARY TABLE EnquiryFound;

@@ -132,7 +132,7 @@ Public Class EnquiriesTests
     Public Sub SearchesAndAnalysesEnquiries()
         Dim north As Integer = Employee("Anil", "1.1")
         Dim south As Integer = Employee("Sunita", "2")
-        Employee("Vijay", "1", NewId("INSERT INTO Login (LoginName, GUID) VALUES (@p0, @p1)", "vijay" & guid, guid))
+        Dim head As Integer = Employee("Vijay", "1", NewId("INSERT INTO Login (LoginName, GUID) VALUES (@p0, @p1)", "vijay" & guid, guid))
         NewId("INSERT INTO Setting (EnquirySearchBy_TreeId, GUID) VALUES (1, @p0)", guid)
         Dim budget As Integer = NewId("INSERT INTO Budget (Budget, GUID) VALUES ('60-70L', @p0)", guid)
         Dim first As Integer = Record(NewEnquiry("Rahul Deshmukh", "9811111111", north))
@@ -151,6 +151,8 @@ Public Class EnquiriesTests
 
         Dim southern As DataSet = enquiries.GetEnquirySearchDetails("Rahul", 0, "", "", "", Date.MinValue, Date.MinValue, 0, "", "2", 0, 10, guid, 0)
         Assert.Equal({"Rahul Nair"}, Column(southern.Tables(0), "Name"))
+        Dim byHead As DataSet = enquiries.GetEnquirySearchDetails("Rahul", 0, "", "", "", Date.MinValue, Date.MinValue, 0, "", "", 0, 10, guid, head)
+        Assert.Equal({"Rahul Deshmukh", "Rahul Mehta"}, Column(byHead.Tables(0), "Name"))
 
         Dim analysis As DataSet = enquiries.GetEnquiryAnalysis_Details(New Enquiry With {.BudgetID = budget}, 0, 1, 0, 0, Nothing, Nothing, 0, guid, 0)
         Assert.Equal({"Rahul Mehta"}, Column(analysis.Tables(0), "Name"))
