@@ -199,13 +199,24 @@ BEGIN
   SELECT m.Menu_Id, m.Menu_Name FROM Menu m ORDER BY m.Sort_Order, m.Menu_Id;
 END //
 
--- Every menu with the category's permission on it (0 where none is set); Menu_Id first, as
--- SaveMenuRecord reads the menu from column 0.
+-- Every menu with the permissions of categories 1 to CatId on it (0 where none is set), one
+-- column per category, the category's own named Permission, then the menu name: SaveMenuRecord
+-- reads the menu from column 0 and the category's permission from column CatId.
 CREATE PROCEDURE SP_GetMenuRights(IN CatId INT)
 BEGIN
-  SELECT m.Menu_Id, m.Menu_Name, COALESCE(r.Permission, 0) AS Permission
-  FROM Menu m LEFT JOIN MenuRights r ON r.Menu_Id = m.Menu_Id AND r.Cat_Id = CatId
-  ORDER BY m.Sort_Order, m.Menu_Id;
+  DECLARE k INT DEFAULT 1;
+  SET @cols = '';
+  WHILE k < CatId DO
+    SET @cols = CONCAT(@cols, 'COALESCE(MAX(CASE WHEN r.Cat_Id = ', k, ' THEN r.Permission END), 0) AS Cat_', k, ', ');
+    SET k = k + 1;
+  END WHILE;
+  SET @sql = CONCAT('SELECT m.Menu_Id, ', @cols, 'COALESCE(MAX(CASE WHEN r.Cat_Id = ? THEN r.Permission END), 0) AS Permission, ',
+    'm.Menu_Name FROM Menu m LEFT JOIN MenuRights r ON r.Menu_Id = m.Menu_Id ',
+    'GROUP BY m.Menu_Id, m.Menu_Name, m.Sort_Order ORDER BY m.Sort_Order, m.Menu_Id');
+  SET @CatId = CatId;
+  PREPARE stmt FROM @sql;
+  EXECUTE stmt USING @CatId;
+  DEALLOCATE PREPARE stmt;
 END //
 
 CREATE PROCEDURE SP_ManagePermission_InsertUpdate(IN Cat_Id INT, IN Permission INT, IN Menu INT)

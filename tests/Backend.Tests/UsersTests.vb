@@ -79,6 +79,15 @@ Public Class UsersTests
         Dim rights As DataTable = menuRights.GetMenuRights(catId)
         Assert.Equal(1, CInt(rights.Select("Menu_Id = " & citiesId)(0)("Permission")))
         Assert.Equal(0, CInt(rights.Select("Menu_Name = 'Budgets" & guid & "'")(0)("Permission")))
+        ' The rights screen hands the table it loaded back to SaveMenuRecord, for any category.
+        For Each category As Integer In {catId, catId + 2}
+            Dim grid As DataTable = menuRights.GetMenuRights(category)
+            grid.Select("Menu_Name = 'Budgets" & guid & "'")(0)("Permission") = 1
+            Call New DataAccessLayer.MenuRightsDL().SaveMenuRecord(category, grid)
+            Dim saved As DataTable = menuRights.GetMenuRights(category)
+            Assert.Equal(1, CInt(saved.Select("Menu_Name = 'Budgets" & guid & "'")(0)("Permission")))
+            Assert.Equal(If(category = catId, 1, 0), CInt(saved.Select("Menu_Id = " & citiesId)(0)("Permission")))
+        Next
 
         Dim name As String = "neha" & guid
         Assert.Empty(menuRights.ValidateLogin(name).Rows)
