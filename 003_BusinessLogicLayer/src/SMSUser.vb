@@ -106,9 +106,9 @@ Public Class SMSUser
     Public Sub IsUserAccountExpired()
 
         If (DateTime.Now.Date >= StartedOnDate And DateTime.Now.Date <= ExpiresOnDate) Then
-            IsAccountExpired = True
-        Else
             IsAccountExpired = False
+        Else
+            IsAccountExpired = True
         End If
 
     End Sub
@@ -116,7 +116,7 @@ Public Class SMSUser
     Public Function IsAbletoConnectSMSGateway() As Boolean
 
 
-        Return True
+        Return SMSAPISetting.CheckGatewayAccess()
     End Function
 
     Public Function IsReminderLimitcrossed() As Boolean

@@ -335,6 +335,7 @@ Public Class AlertsTests
         Queue(tray, NewSmsAlert(), Person("asha", 1), Person("ravi", 2))
         Dim gateway As New SmsGateway.Gateway("http://127.0.0.1:5080/", "backend", "secret")
         gateway.Start()
+        Dim account As SMSUser
         Try
             Call New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.SMS}).SendAlerts()
             Dim received = gateway.Messages.Where(Function(m) m.ToNo.StartsWith("9" & guid)).ToList()
@@ -342,13 +343,17 @@ Public Class AlertsTests
             Assert.All(received, Sub(m) Assert.Equal("Site visit & lunch on Sunday", m.Message))
             Assert.Equal(Statuses(tray, "SE_id"), received.Select(Function(m) m.UmsgID))
 
-            Dim account As New SMSUser()
+            account = New SMSUser()
             Assert.Equal(1000 - gateway.Messages.Count, account.SMSBalance)
             Assert.Equal(gateway.ExpiresOn, account.ExpiresOnDate)
-            Assert.True(SMSAPISetting.CheckGatewayAccess())
+            Assert.False(account.IsAccountExpired)
+            Assert.True(account.IsAbletoConnectSMSGateway())
+            gateway.ExpiresOn = Today.AddDays(-1)
+            Assert.True(New SMSUser().IsAccountExpired)
         Finally
             gateway.Stop()
         End Try
+        Assert.False(account.IsAbletoConnectSMSGateway())
         Assert.Equal({"1", "1"}, Statuses(tray, "SMSStatus"))
         Assert.Equal({"Sent", "Sent"}, Statuses(tray, "SMSRemark"))
     End Sub
