@@ -2,7 +2,8 @@
 -- queued alerts (outbox), scheduler runs and the error table; the procedures of ContactDL,
 -- EmailAcountDL, AlertDL, AlertTrayDL, OutboxDL, SchedulerDL and the lookups offered while an
 -- alert is composed (Project1DL, EventDL, Broker1DL, EnquirySource1DL, Location1DL).
--- A tray belongs to the tenant (GUID) of its e-mail account, an alert to that of its tray.
+-- A tray belongs to the tenant (GUID) of its e-mail account, an alert to that of its tray; an
+-- alert picked for a tray without an e-mail account (an SMS tray) to that of its contact.
 
 CREATE TABLE ContactCategory (
   Category_Id INT AUTO_INCREMENT PRIMARY KEY,
@@ -242,6 +243,13 @@ BEGIN
    WHERE c.GUID = GUID AND c.Mobile <> '';
 END //
 
+-- The tenant of a tray that has an e-mail account; NULL for a tray without one, whose picks look
+-- at every tenant and whose alerts take the tenant of the contact picked.
+CREATE FUNCTION AlertTrayTenant(TrayId INT) RETURNS INT READS SQL DATA
+BEGIN
+  RETURN (SELECT t.GUID FROM AlertTray t WHERE t.TrayId = TrayId AND t.EmailAccountID <> 0);
+END //
+
 -- Whether a comma list is empty (no filter) or holds the value.
 CREATE FUNCTION AlertListHas(list TEXT, value INT) RETURNS INT DETERMINISTIC
 BEGIN
@@ -258,21 +266,21 @@ CREATE PROCEDURE AlertPickContacts(IN Broker_id TEXT, IN IsEmployee INT, IN IsDa
   IN todate DATETIME, IN SOEnquiryStatus TEXT, IN IsCustomer INT, IN IsEnquiries INT)
 BEGIN
   DROP TEMPORARY TABLE IF EXISTS PickedContact;
-  CREATE TEMPORARY TABLE PickedContact (Row_num INT, Source_Id INT, Name VARCHAR(200), Mobile VARCHAR(50), Email VARCHAR(200));
+  CREATE TEMPORARY TABLE PickedContact (Row_num INT, Source_Id INT, Name VARCHAR(200), Mobile VARCHAR(50), Email VARCHAR(200), GUID INT);
   INSERT INTO PickedContact
-  SELECT ROW_NUMBER() OVER (ORDER BY p.Kind, p.Source_Id), p.Source_Id, p.Name, p.Mobile, p.Email FROM (
-    SELECT 1 AS Kind, b.Broker_Id AS Source_Id, b.Broker_Name AS Name, COALESCE(b.Broker_PH, '') AS Mobile, COALESCE(b.Email, '') AS Email
-      FROM Broker b WHERE IsBroker = 1 AND AlertListHas(Broker_id, b.Broker_Id) AND (TenantGUID IS NULL OR b.GUID = TenantGUID)
+  SELECT ROW_NUMBER() OVER (ORDER BY p.Kind, p.Source_Id), p.Source_Id, p.Name, p.Mobile, p.Email, p.GUID FROM (
+    SELECT 1 AS Kind, b.Broker_Id AS Source_Id, b.Broker_Name AS Name, COALESCE(b.Broker_PH, '') AS Mobile, COALESCE(b.Email, '') AS Email,
+      b.GUID FROM Broker b WHERE IsBroker = 1 AND AlertListHas(Broker_id, b.Broker_Id) AND (TenantGUID IS NULL OR b.GUID = TenantGUID)
     UNION ALL
-    SELECT 2, e.Employee_Id, e.Employee_Name, COALESCE(e.Employee_Mobile, ''), ''
+    SELECT 2, e.Employee_Id, e.Employee_Name, COALESCE(e.Employee_Mobile, ''), '', e.GUID
       FROM Employee e WHERE IsEmployee = 1 AND (TenantGUID IS NULL OR e.GUID = TenantGUID)
     UNION ALL
-    SELECT 3, c.Contact_Id, c.Name, COALESCE(c.Mobile, ''), COALESCE(c.Email, '')
+    SELECT 3, c.Contact_Id, c.Name, COALESCE(c.Mobile, ''), COALESCE(c.Email, ''), c.GUID
       FROM Contact c WHERE IsDatabase = 1 AND (TenantGUID IS NULL OR c.GUID = TenantGUID)
        AND (LocationList IS NULL OR TRIM(LocationList) = ''
             OR c.Location IN (SELECT l.Location FROM Location l WHERE AlertListHas(LocationList, l.Location_Id)))
     UNION ALL
-    SELECT 4, q.Enquiry_Id, q.Name, COALESCE(q.Mobile, ''), COALESCE(q.Email, '')
+    SELECT 4, q.Enquiry_Id, q.Name, COALESCE(q.Mobile, ''), COALESCE(q.Email, ''), q.GUID
       FROM Enquiry q WHERE (IsEnquiries = 1 OR (IsCustomer = 1 AND q.Booked = 'Y'))
        AND (TenantGUID IS NULL OR q.GUID = TenantGUID)
        AND (AlertListHas(prjno, q.Reffered_project1) OR AlertListHas(prjno, q.Reffered_project2))
@@ -288,9 +296,9 @@ CREATE PROCEDURE AlertPickDatabaseContacts(IN CategoryList1 TEXT, IN CategoryLis
   IN CategoryList4 TEXT, IN CategoryList5 TEXT, IN CotntactType INT, IN TenantGUID INT)
 BEGIN
   DROP TEMPORARY TABLE IF EXISTS PickedContact;
-  CREATE TEMPORARY TABLE PickedContact (Row_num INT, Source_Id INT, Name VARCHAR(200), Mobile VARCHAR(50), Email VARCHAR(200));
+  CREATE TEMPORARY TABLE PickedContact (Row_num INT, Source_Id INT, Name VARCHAR(200), Mobile VARCHAR(50), Email VARCHAR(200), GUID INT);
   INSERT INTO PickedContact
-  SELECT ROW_NUMBER() OVER (ORDER BY c.Contact_Id), c.Contact_Id, c.Name, COALESCE(c.Mobile, ''), COALESCE(c.Email, '')
+  SELECT ROW_NUMBER() OVER (ORDER BY c.Contact_Id), c.Contact_Id, c.Name, COALESCE(c.Mobile, ''), COALESCE(c.Email, ''), c.GUID
     FROM Contact c
    WHERE (TenantGUID IS NULL OR c.GUID = TenantGUID)
      AND AlertListHas(CategoryList1, c.Category1) AND AlertListHas(CategoryList2, c.Category2)
@@ -346,13 +354,14 @@ BEGIN
     COALESCE(Alert_Type, 0), COALESCE(Is_SMS, 0), COALESCE(Is_Mail, 0), COALESCE(Is_Popup, 0), Close_Date,
     COALESCE(Alert_to, 0), COALESCE(Alert_From, 0), Module_Name, Schedule_Date, GroupBy, GroupOf, CC_Email, BCC_Email,
     COALESCE(SMSstatus, 0), SMSRemark, COALESCE(SMSCount, 0), COALESCE(TrayId, 0),
-    COALESCE((SELECT t.GUID FROM AlertTray t WHERE t.TrayId = TrayId), 0)
+    COALESCE(AlertTrayTenant(TrayId), p.GUID)
     FROM PickedContact p WHERE p.Row_num > skipped ORDER BY p.Row_num LIMIT PageSize;
   SET Rowaffected = ROW_COUNT();
   DROP TEMPORARY TABLE PickedContact;
 END //
 
--- Queues the page (batch) of the contacts a checklist picks, within the tenant of the tray.
+-- Queues the page (batch) of the contacts a checklist picks, within the tenant of the tray (see
+-- AlertTrayTenant).
 CREATE PROCEDURE SP_Web_AlertSelectInsert(IN prjno TEXT, IN fromdt DATETIME, IN todate DATETIME, IN event_ID TEXT,
   IN Broker_id TEXT, IN IsCustomer INT, IN IsContractor INT, IN IsEmployee INT, IN IsSupplier INT, IN IsEnquiries INT,
   IN IsDatabase INT, IN IsBroker INT, IN SOEnquiryStatus TEXT, IN PageIndex INT, IN PageSize INT, IN CotntactType INT,
@@ -365,7 +374,7 @@ CREATE PROCEDURE SP_Web_AlertSelectInsert(IN prjno TEXT, IN fromdt DATETIME, IN 
   IN SMSRemark VARCHAR(500), IN SMSCount INT, IN TrayId INT, INOUT Rowaffected INT)
 BEGIN
   CALL AlertPickContacts(Broker_id, IsEmployee, IsDatabase, IsBroker, LocationList, CotntactType,
-    (SELECT t.GUID FROM AlertTray t WHERE t.TrayId = TrayId), prjno, fromdt, todate, SOEnquiryStatus, IsCustomer,
+    AlertTrayTenant(TrayId), prjno, fromdt, todate, SOEnquiryStatus, IsCustomer,
     IsEnquiries);
   CALL AlertQueuePicked(PageIndex * PageSize, PageSize, From_email, From_Mobile, SE_Type, SMS_msg, Submit_date,
     Sent_Date, Status, Submittedby, email_msg, Attach1, Attach2, emailsubject, RemarK, Alert_Type, Is_SMS, Is_Mail,
@@ -385,7 +394,7 @@ CREATE PROCEDURE SP_Web_AlertsSelectInsertFromContacts(IN event_ID TEXT, IN IsDa
   IN CategoryList2 TEXT, IN CategoryList3 TEXT, IN CategoryList4 TEXT, IN CategoryList5 TEXT)
 BEGIN
   CALL AlertPickDatabaseContacts(CategoryList1, CategoryList2, CategoryList3, CategoryList4, CategoryList5, Alert_Type,
-    (SELECT t.GUID FROM AlertTray t WHERE t.TrayId = TrayId));
+    AlertTrayTenant(TrayId));
   CALL AlertQueuePicked(PageIndex * PageSize, PageSize, From_email, From_Mobile, SE_Type, SMS_msg, Submit_date,
     Sent_Date, Status, Submittedby, email_msg, Attach1, Attach2, emailsubject, RemarK, Alert_Type, Is_SMS, Is_Mail,
     Is_Popup, Close_Date, Alert_to, Alert_From, Module_Name, Schedule_Date, GroupBy, GroupOf, CC_Email, BCC_Email,

@@ -183,6 +183,20 @@ Public Class AlertsTests
         Call New AlertService(toAll, New AlertDL(), picked, trayDL, New ContactDL(), Nothing, contacts).ScheduleAlert()
         Assert.Equal(2, CInt(TestDatabase.Query("SELECT COUNT(*) FROM Alert WHERE TrayId = @p0", picked.TrayId).Rows(0)(0)))
         Assert.Equal("meena@example.test", CStr(TestDatabase.Query("SELECT To_email FROM Alert WHERE TrayId = @p0 ORDER BY SE_id", picked.TrayId).Rows(0)(0)))
+
+        ' An SMS to all enquiries of a project, on a tray without an e-mail account: each alert
+        ' takes the tenant of its enquiry, so the tenant's outbox shows them.
+        TestDatabase.Execute("INSERT INTO Enquiry (Name, Mobile, Reffered_project1, GUID) VALUES ('Gita', @p1, @p0, @p0), ('Hari', @p2, @p0, @p0)", guid, "9" & guid & "1", "9" & guid & "2")
+        Dim sms As New AlertTray With {.Type = AlertType.SMS, .TotalRecordsForTray = 2, .ProcessedBy = tag}
+        sms.BookAlertTray(trayDL)
+        Dim toEnquiries As Alert = NewSmsAlert()
+        toEnquiries.Alert_Type = AlertType.SMS
+        toEnquiries.TrayUsed = sms.TrayId
+        Call New AlertService(toEnquiries, New AlertDL(), sms, trayDL, New ContactDL(), Nothing, New Contactchecklist With {.ISEnquires = 1, .ProjNo = CStr(guid)}).SendAlert(True, 0)
+        Dim filters As New List(Of String)(Enumerable.Repeat("", 14))
+        filters(12) = "9" & guid
+        Dim outbox As List(Of Alert) = CType(New OutboxService().GetAlertBrowseDetails(New OutboxDL(), filters, 0, 10, guid)(0), List(Of Alert))
+        Assert.Equal({"9" & guid & "1", "9" & guid & "2"}, outbox.Select(Function(a) a.To_Mobile).OrderBy(Function(m) m))
     End Sub
 
     <Fact>
