@@ -566,6 +566,22 @@ BEGIN
   SELECT s.EnquirySearchBy_TreeId FROM Setting s WHERE s.GUID = GUID;
 END //
 
+-- Whether an employee at Tree_Id stands at the node tree of the sales tree or under it; a NULL
+-- node keeps every employee.
+CREATE FUNCTION SalesTreeHas(tree VARCHAR(200), Tree_Id VARCHAR(200)) RETURNS INT DETERMINISTIC
+BEGIN
+  RETURN tree IS NULL OR Tree_Id = tree OR Tree_Id LIKE CONCAT(tree, '.%');
+END //
+
+-- The sales-tree node of an employee: NULL for none (0), '-' (no node) for an unknown one.
+CREATE FUNCTION EmployeeSalesTree(Employee_Id INT) RETURNS VARCHAR(200) READS SQL DATA
+BEGIN
+  IF IFNULL(Employee_Id, 0) = 0 THEN
+    RETURN NULL;
+  END IF;
+  RETURN (SELECT IFNULL(MAX(m.Tree_Id), '-') FROM Employee m WHERE m.Employee_Id = Employee_Id);
+END //
+
 -- Zero-based page of the enquiries that match every filter given, then the count. A filter left
 -- out (NULL) matches all; by the tree, only enquiries handled by the login's employee or those
 -- under it in the sales tree.
@@ -597,7 +613,7 @@ BEGIN
     AND (FetchBookedEnquiries IS NULL OR (FetchBookedEnquiries = 1 AND e.Booked = 'Y')
          OR (FetchOpenEnquiries = 1 AND e.Booked <> 'Y'))
     AND (IFNULL(Booked, '') = '' OR e.Booked = Booked)
-    AND (tree IS NULL OR m.Tree_Id = tree OR m.Tree_Id LIKE CONCAT(tree, '.%'));
+    AND SalesTreeHas(tree, m.Tree_Id);
   SELECT * FROM EnquiryFound f ORDER BY f.Enquiry_Id LIMIT skipped, PageSize;
   SELECT COUNT(*) AS RecordCount FROM EnquiryFound;
   DROP TEMPORARY TABLE EnquiryFound;
@@ -612,10 +628,7 @@ CREATE PROCEDURE SP_Web_Enquiry_Search_New(IN Name VARCHAR(200), IN Enquiry_id I
   IN TreeId VARCHAR(200), IN PageIndex INT, IN PageSize INT, IN GUID INT, IN Employee_Id INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  DECLARE tree VARCHAR(200) DEFAULT NULL;
-  IF IFNULL(Employee_Id, 0) <> 0 THEN
-    SELECT IFNULL(MAX(m.Tree_Id), '-') INTO tree FROM Employee m WHERE m.Employee_Id = Employee_Id;
-  END IF;
+  DECLARE tree VARCHAR(200) DEFAULT EmployeeSalesTree(Employee_Id);
   DROP TEMPORARY TABLE IF EXISTS EnquiryFound;
   CREATE TEMPORARY TABLE EnquiryFound AS
   SELECT e.Enquiry_Id, e.Name, e.EDate, e.Mobile, e.Phone_Resi, e.Phone_Office, e.Email,
@@ -631,8 +644,8 @@ BEGIN
     AND (IFNULL(EEndDate, '0001-01-01') < '1900-01-01' OR DATE(e.EDate) <= DATE(EEndDate))
     AND (IFNULL(Reffered_project, 0) = 0 OR Reffered_project IN (e.Reffered_project1, e.Reffered_project2))
     AND (IFNULL(Booked, '') = '' OR e.Booked = Booked)
-    AND (IFNULL(TreeId, '') = '' OR m.Tree_Id = TreeId OR m.Tree_Id LIKE CONCAT(TreeId, '.%'))
-    AND (tree IS NULL OR m.Tree_Id = tree OR m.Tree_Id LIKE CONCAT(tree, '.%'));
+    AND SalesTreeHas(NULLIF(TreeId, ''), m.Tree_Id)
+    AND SalesTreeHas(tree, m.Tree_Id);
   SELECT * FROM EnquiryFound f ORDER BY f.Enquiry_Id LIMIT skipped, PageSize;
   SELECT COUNT(*) AS RecordCount FROM EnquiryFound;
   DROP TEMPORARY TABLE EnquiryFound;
@@ -658,10 +671,7 @@ CREATE PROCEDURE SP_Web_EnquiryAnalysis_Details(IN SOEnquiry_Id INT, IN Handled_
   IN Employee_Id INT)
 BEGIN
   DECLARE skipped INT DEFAULT PageIndex * PageSize;
-  DECLARE tree VARCHAR(200) DEFAULT NULL;
-  IF IFNULL(Employee_Id, 0) <> 0 THEN
-    SELECT IFNULL(MAX(m.Tree_Id), '-') INTO tree FROM Employee m WHERE m.Employee_Id = Employee_Id;
-  END IF;
+  DECLARE tree VARCHAR(200) DEFAULT EmployeeSalesTree(Employee_Id);
   DROP TEMPORARY TABLE IF EXISTS EnquiryFound;
   CREATE TEMPORARY TABLE EnquiryFound AS
   SELECT e.Enquiry_Id, e.Name, e.EDate, e.Mobile, e.Email, e.Phone_Resi, e.Employee_Id,
@@ -717,7 +727,7 @@ BEGIN
     AND (IFNULL(ProspectGrade_Id, 0) = 0 OR e.ProspectGrade_Id = ProspectGrade_Id)
     AND (StageFromDate IS NULL OR e.StageChangeDate >= StageFromDate)
     AND (StageToDate IS NULL OR DATE(e.StageChangeDate) <= DATE(StageToDate))
-    AND (tree IS NULL OR m.Tree_Id = tree OR m.Tree_Id LIKE CONCAT(tree, '.%'));
+    AND SalesTreeHas(tree, m.Tree_Id);
   SELECT * FROM EnquiryFound f ORDER BY f.Enquiry_Id LIMIT skipped, PageSize;
   SELECT COUNT(*) AS RecordCount FROM EnquiryFound;
   DROP TEMPORARY TABLE EnquiryFound;
