@@ -48,16 +48,16 @@ Public Class Gateway
 
     Private Sub Serve()
         While listener.IsListening
-            Dim context As HttpListenerContext
+            ' Stop closes the listener, which ends a wait for a request or a reply being written.
             Try
-                context = listener.GetContext()
+                Dim context As HttpListenerContext = listener.GetContext()
+                Dim answer As Byte() = Text.Encoding.UTF8.GetBytes(Reply(context.Request.QueryString) & vbCrLf)
+                context.Response.ContentType = "text/plain"
+                context.Response.OutputStream.Write(answer, 0, answer.Length)
+                context.Response.Close()
             Catch ex As HttpListenerException
                 Exit While
             End Try
-            Dim answer As Byte() = Text.Encoding.UTF8.GetBytes(Reply(context.Request.QueryString) & vbCrLf)
-            context.Response.ContentType = "text/plain"
-            context.Response.OutputStream.Write(answer, 0, answer.Length)
-            context.Response.Close()
         End While
     End Sub
 
