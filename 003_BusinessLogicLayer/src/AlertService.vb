@@ -185,7 +185,7 @@ Public Class AlertService
         Dim AlertTrayFailedCount As Integer = 0
         Dim AlertTrayTotalRecords As Integer = 0
 
-        Dim IBatch As New Object
+        Dim IBatch As AlertTray = Me.AlertTray
 
         Me.Exceptioncount = 0
 
