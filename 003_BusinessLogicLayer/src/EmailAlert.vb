@@ -99,8 +99,8 @@ Public Class EmailAlert
   '''' </summary>
   '''' <remarks></remarks>
   Public Sub ComposeMessage()
-    ' Any failure below, such as a missing template file or EmbeddeImage not being set, is caught
-    ' and dropped, and Message keeps its last value.
+    ' Any failure below, such as a missing template file or EmbeddeImage not being set, reaches
+    ' the caller, so no mail goes out with uncomposed text.
     Try
 
       ' Type 3 result: the caller's text in its own html wrapper, followed by the whole file read
@@ -137,7 +137,7 @@ Public Class EmailAlert
       End If
 
     Catch ex As Exception
-
+      Throw
     End Try
 
   End Sub

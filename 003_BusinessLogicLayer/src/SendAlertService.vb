@@ -152,6 +152,9 @@ Public Class SendAlertService
                     'then update the AlertQueue accordingly; Implies Single and Multiple Alert Tray detection
                     If jk <> Item.TrayUsed Then
                         jk = Item.TrayUsed
+                        ' Drops the previous tray's agent first, so that no item of this tray can
+                        ' take it, even when this tray's agent cannot be made.
+                        objPool.Clear()
                         'Set the AlertType
                         AlertType = Item.Alert_Type
                         ' Types 2, 3 and 4 are email and anything else is SMS. Type 3 also needs
@@ -171,15 +174,8 @@ Public Class SendAlertService
                             Item.EmailAlert = CreateNewEmailAlert(Item)
                             Item.EmailAlert.EmailAccount = Item.EmailAccount
 
-                            ' Drops the previous tray's agent so the next Dequeue can only return
-                            ' this tray's agent.
-                            objPool.Clear()
-
-
                         Else
                             Item.smsAlert = New SMSAlert()
-
-                            objPool.Clear()
 
                         End If
                     Else

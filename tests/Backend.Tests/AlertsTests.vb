@@ -395,11 +395,16 @@ Public Class AlertsTests
         Dim nobody As Contact = Person("nobody", 1)
         nobody.EmailId = ""
         Queue(tray, NewAlert(), nobody, Person("ravi", 2))
+        ' An HTML tray whose page is missing sends none of its mails, not even through the agent of
+        ' the tray before it.
+        Dim missing As AlertTray = BookTray(2, AlertType.HTMLEmail, Path.GetFullPath(tag & "-missing.html"))
+        Queue(missing, NewAlert(), Person("gita", 3), Person("hari", 4))
         Using smtp As New SmtpListener()
             Call New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.Email}).SendAlerts()
             Assert.Equal({"ravi." & tag & "@example.test"}, MailsOfThisTest(smtp).Keys)
         End Using
         Assert.Equal({"2", "1"}, Statuses(tray, "Status"))
+        Assert.Equal({"2", "2"}, Statuses(missing, "Status"))
         Assert.Equal("Internet Exception", Statuses(tray, "Remark")(0))
         Dim trayLog As String = File.ReadAllText("./TrayErrorLog" & MonthName(Date.Now.Month) & Year(Date.Today) & ".txt")
         Assert.Contains("Contact:" & tag & " nobody", trayLog)
