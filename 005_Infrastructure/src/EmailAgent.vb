@@ -10,7 +10,7 @@ Public Class EmailAgent
         Try
             Dim fromCredential As New System.Net.NetworkCredential(EmailAccount.EMailID, EmailAccount.EmailPassword)
             ' The port, SSLEnable and DefaultCredinatial are converted implicitly, so a
-            ' non-numeric port or non-Boolean text throws at this point.
+            ' non-numeric port or non-Boolean text throws at this point, and reaches the caller.
             mySmtpClient = New SmtpClient(EmailAccount.MyMailServer, EmailAccount.MyMailServerPort)
             mySmtpClient.EnableSsl = EmailAccount.SSLEnable
             mySmtpClient.UseDefaultCredentials = EmailAccount.DefaultCredinatial
@@ -28,7 +28,7 @@ Public Class EmailAgent
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Public Function EmailRequest(ByVal objMailMessage As MailMessage) As Boolean

@@ -399,6 +399,10 @@ Public Class AlertsTests
         ' the tray before it.
         Dim missing As AlertTray = BookTray(2, AlertType.HTMLEmail, Path.GetFullPath(tag & "-missing.html"))
         Queue(missing, NewAlert(), Person("gita", 3), Person("hari", 4))
+        ' An account whose port is not a number fails its alert with that error.
+        Dim wrongPort As AlertTray = BookTray(1)
+        TestDatabase.Execute("UPDATE EmailAccount SET MyMailServerPort = 'abc' WHERE EmailAccountID = @p0", wrongPort.EmailAccountID)
+        Queue(wrongPort, NewAlert(), Person("ila", 5))
         Using smtp As New SmtpListener()
             Call New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.Email}).SendAlerts()
             Assert.Equal({"ravi." & tag & "@example.test"}, MailsOfThisTest(smtp).Keys)
@@ -408,6 +412,8 @@ Public Class AlertsTests
         Assert.Equal("Internet Exception", Statuses(tray, "Remark")(0))
         Dim trayLog As String = File.ReadAllText("./TrayErrorLog" & MonthName(Date.Now.Month) & Year(Date.Today) & ".txt")
         Assert.Contains("Contact:" & tag & " nobody", trayLog)
+        Assert.Equal({"2"}, Statuses(wrongPort, "Status"))
+        Assert.Contains("Conversion from string ""abc""", trayLog)
 
         ' With the SMS gateway not answering, the alert stays queued and the error is saved.
         Dim sms As AlertTray = BookTray(1, AlertType.SMS)
