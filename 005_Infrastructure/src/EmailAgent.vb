@@ -18,11 +18,12 @@ Public Class EmailAgent
             ' one used. Setting UseDefaultCredentials later would replace it.
             mySmtpClient.Credentials = fromCredential
             ' Only "IIS" and "Specified" select a pickup directory; any other value, including
-            ' Nothing, uses network delivery.
+            ' Nothing, uses network delivery. "Specified" writes to the PickupDirectoryLocation setting.
             If (EmailAccount.SMTPDeliveryMethod = "IIS") Then
                 mySmtpClient.DeliveryMethod = SmtpDeliveryMethod.PickupDirectoryFromIis
             ElseIf (EmailAccount.SMTPDeliveryMethod = "Specified") Then
                 mySmtpClient.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory
+                mySmtpClient.PickupDirectoryLocation = EmailSettings.PickupDirectoryLocation
             Else
                 mySmtpClient.DeliveryMethod = SmtpDeliveryMethod.Network
             End If

@@ -292,6 +292,12 @@ Public Class AlertsTests
         Queue(html, launch, Person("asha", 1), Person("ravi", 2))
         Dim embedded As AlertTray = BookTray(1, AlertType.EmbeddedEmail, image:=New EmbeddeImage With {.Path = picture, .Type = "image/jpeg", .URL = "http://localhost/skyline"})
         Queue(embedded, NewAlert(), Person("meena", 3))
+        ' An account that delivers to a pickup folder leaves its mail in the folder the settings name.
+        Dim pickup As String = Directory.CreateDirectory(Path.GetFullPath(tag & "-pickup")).FullName
+        SetAppSetting("PickupDirectoryLocation", pickup)
+        Dim picked As AlertTray = BookTray(3)
+        TestDatabase.Execute("UPDATE EmailAccount SET SMTPDeliveryMethod = 'Specified' WHERE EmailAccountID = @p0", picked.EmailAccountID)
+        Queue(picked, NewAlert(), Person("kiran", 4))
 
         Using smtp As New SmtpListener()
             Call New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.Email}).SendAlerts()
@@ -308,6 +314,8 @@ Public Class AlertsTests
         End Using
         Assert.Equal({"1", "1"}, Statuses(html, "Status"))
         Assert.Equal({"1"}, Statuses(embedded, "Status"))
+        Assert.Equal({"1"}, Statuses(picked, "Status"))
+        Assert.Contains("kiran." & tag & "@example.test", File.ReadAllText(Directory.GetFiles(pickup, "*.eml").Single()))
         Dim counts As DataRow = TestDatabase.Query("SELECT SuccessInNos, Pending FROM AlertTray WHERE TrayId = @p0", html.TrayId).Rows(0)
         Assert.Equal({2, 0}, {CInt(counts(0)), CInt(counts(1))})
         Dim run As DataRow = TestDatabase.Query("SELECT ScheduleTypeId, StatusId, CompletedOn FROM SchedulerLog ORDER BY ScheduleId DESC LIMIT 1").Rows(0)
