@@ -152,11 +152,15 @@ Public Class AlertService
 
 
         Catch ex As SqlClient.SqlException
-            ' Unlike the general branch below, this branch neither terminates nor saves the tray,
-            ' and it does not store the error log.
+            ' Like the general branch below, a database failure terminates the tray and saves it
+            ' with the error.
             Dim errorLog As New ErrorLogger
+            Me.AlertTray.Remark = "Process Terminated for Database Error"
             errorLog.ErrorMessageDescription = "Process Terminated for Database Error | Error:" & ex.Message.ToString.Trim() & "]; " & DebugInfo() & "]; [STACK_TRACE: " & ex.StackTrace.ToString.Trim() & "]"
-            Me.AlertTray.CreateAlertTrayErrorLog(Me.AlertTray.Remark)
+            Me.AlertTray.CreateAlertTrayErrorLog(errorLog.ErrorMessageDescription)
+            Me.AlertTray.TerminateAlertTray()
+            AlertTrayDL.InsertUpdate(Me.AlertTray)
+            AlertTrayDL.SaveTrayException(errorLog)
             Exit Sub
         Catch ex As Exception
             ' Any other failure, including a rethrown batch failure, terminates the tray and saves
@@ -222,8 +226,12 @@ Public Class AlertService
 
         Catch ex As SqlClient.SqlException
             Dim errorLog As New ErrorLogger
+            IBatch.Remark = "Process Terminated for Database Error"
             errorLog.ErrorMessageDescription = "Process Terminated for Database Error | Error:" & ex.Message.ToString.Trim() & "]; " & DebugInfo() & "]; [STACK_TRACE: " & ex.StackTrace.ToString.Trim() & "]"
-            IBatch.CreateAlertTrayErrorLog(IBatch.Remark)
+            IBatch.CreateAlertTrayErrorLog(errorLog.ErrorMessageDescription)
+            IBatch.TerminateAlertTray()
+            AlertTrayDL.InsertUpdate(IBatch)
+            AlertTrayDL.SaveTrayException(errorLog)
             Exit Sub
         Catch ex As Exception
             Dim errorLog As New ErrorLogger

@@ -423,6 +423,17 @@ Public Class AlertsTests
         Assert.Equal({"2"}, Statuses(wrongPort, "Status"))
         Assert.Contains("Conversion from string ""abc""", trayLog)
 
+        ' A database failure while a tray is filled terminates the tray and saves it with the error.
+        Dim broken As AlertTray = BookTray(3)
+        TestDatabase.Execute("DROP PROCEDURE SP_Web_UpdatePendingAlerts")
+        Try
+            Call New AlertService(NewAlert(), New AlertDL(), broken, New AlertTrayDL(), New ContactDL(), Nothing, New List(Of Object) From {New List(Of Contact)}).SendAlert(False, 0)
+        Finally
+            TestDatabase.Execute("CREATE PROCEDURE SP_Web_UpdatePendingAlerts(IN TrayId INT, IN Pending INT) UPDATE AlertTray t SET t.Pending = Pending WHERE t.TrayId = TrayId")
+        End Try
+        Dim report As AlertTray = New AlertTrayDL().GetAlertTrayReport(New AlertTray With {.TrayId = broken.TrayId})
+        Assert.Equal((3, "Process Terminated for Database Error"), (report.TrayStatus, report.Remark))
+
         ' With the SMS gateway not answering, the alert stays queued and the error is saved.
         Dim sms As AlertTray = BookTray(1, AlertType.SMS)
         Queue(sms, NewSmsAlert(), Person("asha", 3))
