@@ -686,7 +686,8 @@ BEGIN
          a.SETypeinfo_Id, a.Alert_Type, a.Is_SMS, a.Is_Mail, a.Is_Popup, COALESCE(a.Close_Date, '1900-01-01') AS Close_Date,
          a.Alert_to, a.Alert_From, COALESCE(a.Module_Name, '') AS Module_Name,
          COALESCE(a.Schedule_Date, NOW()) AS schedule_date, COALESCE(a.GroupBy, '') AS GroupBy,
-         COALESCE(a.GroupOf, '') AS GroupOf, COALESCE(a.BCC_Email, '') AS BCC_Email, a.SMSStatus,
+         COALESCE(a.GroupOf, '') AS GroupOf, COALESCE(a.CC_Email, '') AS CC_Email,
+         COALESCE(a.BCC_Email, '') AS BCC_Email, a.SMSStatus,
          COALESCE(a.SMSRemark, '') AS SMSRemark, a.SMSCount, a.TrayId
     FROM Alert a
    WHERE a.InBatch = 1

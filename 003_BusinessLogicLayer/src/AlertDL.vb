@@ -229,6 +229,7 @@ Public Class AlertDL
                 Alert.schedule_date = CDate(i.Item("schedule_date"))
                 Alert.GroupBy = i.Item("GroupBy")
                 Alert.GroupOf = i.Item("GroupOf")
+                Alert.CCEmail = i.Item("CC_Email")
                 Alert.BCCEmail = i.Item("BCC_Email")
                 Alert.SmsStatus = CInt(i.Item("SMSStatus"))
                 Alert.SmsRemark = i.Item("SMSRemark")

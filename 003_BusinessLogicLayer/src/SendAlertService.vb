@@ -123,6 +123,9 @@ Public Class SendAlertService
             ' exactly one recipient per mail.
             alert.EmailAlert.objMailMessage.To.Clear()
             alert.EmailAlert.objMailMessage.To.Add(alert.To_email.Trim())
+            ' The copies the alert was saved with go out with it.
+            If alert.CCEmail <> "" Then alert.EmailAlert.objMailMessage.CC.Add(alert.CCEmail)
+            If alert.BCCEmail <> "" Then alert.EmailAlert.objMailMessage.Bcc.Add(alert.BCCEmail)
             alert.EmailAlert.objMailMessage.Subject = alert.emailsubject
         Else
             alert.smsAlert.To_Mobile = alert.To_Mobile

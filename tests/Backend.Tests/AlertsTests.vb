@@ -289,6 +289,7 @@ Public Class AlertsTests
         Dim html As AlertTray = BookTray(2, AlertType.HTMLEmail, page)
         Dim launch As Alert = NewAlert()
         launch.Attach1 = brochure
+        launch.CCEmail = "manager." & tag & "@example.test"
         Queue(html, launch, Person("asha", 1), Person("ravi", 2))
         Dim embedded As AlertTray = BookTray(1, AlertType.EmbeddedEmail, image:=New EmbeddeImage With {.Path = picture, .Type = "image/jpeg", .URL = "http://localhost/skyline"})
         Queue(embedded, NewAlert(), Person("meena", 3))
@@ -305,6 +306,7 @@ Public Class AlertsTests
             Assert.Equal(3, mails.Count)
             Dim asha As MimeMessage = mails("asha." & tag & "@example.test")
             Assert.Equal("Launch", asha.Subject)
+            Assert.Equal("manager." & tag & "@example.test", asha.Cc.Mailboxes.Single().Address)
             Assert.Contains("<p>Hello</P>", asha.HtmlBody)
             Assert.Contains("<h1>Skyline launch</h1>", asha.HtmlBody)
             Assert.Contains("Unsubscribe.aspx?Id=asha." & tag & "@example.test&Name=" & tag & " asha", asha.HtmlBody)
