@@ -572,15 +572,18 @@ BEGIN
 END //
 
 -- Recounts the sent, failed and pending alerts of the trays of the type (1 SMS, any other the
--- e-mail trays) still open or released.
-CREATE PROCEDURE sp_web_UpdateAlertTray(IN AlertType INT)
+-- e-mail trays) still open or released; given a TrayId, that tray alone, and given UpdateFor, only
+-- its sent (1) or failed (2) alerts.
+CREATE PROCEDURE sp_web_UpdateAlertTray(IN TrayId INT, IN UpdateFor INT, IN AlertType INT)
 BEGIN
   UPDATE AlertTray t SET
-    t.SuccessInNos = (SELECT COUNT(*) FROM Alert a WHERE a.TrayId = t.TrayId AND IF(a.Alert_Type = 1, a.SMSStatus, a.Status) = 1),
-    t.FailureInNos = (SELECT COUNT(*) FROM Alert a WHERE a.TrayId = t.TrayId
-                        AND IF(a.Alert_Type = 1, a.SMSStatus NOT IN (0, 1, 99), a.Status IN (2, 4))),
-    t.Pending = (SELECT COUNT(*) FROM Alert a WHERE a.TrayId = t.TrayId AND IF(a.Alert_Type = 1, a.SMSStatus, a.Status) = 0)
-   WHERE IF(AlertType = 1, t.Type = 1, t.Type <> 1) AND t.TrayStatus IN (1, 2);
+    t.SuccessInNos = IF(UpdateFor = 2, t.SuccessInNos,
+      (SELECT COUNT(*) FROM Alert a WHERE a.TrayId = t.TrayId AND IF(a.Alert_Type = 1, a.SMSStatus, a.Status) = 1)),
+    t.FailureInNos = IF(UpdateFor = 1, t.FailureInNos, (SELECT COUNT(*) FROM Alert a WHERE a.TrayId = t.TrayId
+                        AND IF(a.Alert_Type = 1, a.SMSStatus NOT IN (0, 1, 99), a.Status IN (2, 4)))),
+    t.Pending = IF(UpdateFor IS NULL,
+      (SELECT COUNT(*) FROM Alert a WHERE a.TrayId = t.TrayId AND IF(a.Alert_Type = 1, a.SMSStatus, a.Status) = 0), t.Pending)
+   WHERE IF(TrayId IS NULL, IF(AlertType = 1, t.Type = 1, t.Type <> 1) AND t.TrayStatus IN (1, 2), t.TrayId = TrayId);
 END //
 
 CREATE PROCEDURE SP_Web_UpdatePendingAlerts(IN TrayId INT, IN Pending INT)
@@ -670,7 +673,7 @@ END //
 -- Ends the batch: the trays' counts are saved, then its alerts leave the batch.
 CREATE PROCEDURE sp_web_UpdateAlertBatch(IN AlertType INT)
 BEGIN
-  CALL sp_web_UpdateAlertTray(AlertType);
+  CALL sp_web_UpdateAlertTray(NULL, NULL, AlertType);
   UPDATE Alert a SET a.InBatch = 0 WHERE a.InBatch = 1 AND IF(AlertType = 1, a.Is_SMS = 1, a.Is_Mail = 1);
 END //
 

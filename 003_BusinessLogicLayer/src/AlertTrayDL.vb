@@ -178,6 +178,8 @@ Public Class AlertTrayDL
         Dim objhelper As New SQLHelper()
         Dim spname As String = "sp_web_UpdateAlertTray"
         Dim paramCust As New Dictionary(Of String, Object)()
+        paramCust.Add("@TrayId", TrayId)
+        paramCust.Add("@UpdateFor", UpdateFor)
         paramCust.Add("@AlertType", AlertType)
         Dim isAdded = objhelper.ExecuteStoredProcedure(spname, paramCust, Nothing)
         Return (isAdded)

@@ -435,6 +435,11 @@ Public Class AlertsTests
         End Try
         Dim report As AlertTray = New AlertTrayDL().GetAlertTrayReport(New AlertTray With {.TrayId = broken.TrayId})
         Assert.Equal((3, "Process Terminated for Database Error"), (report.TrayStatus, report.Remark))
+        ' Recounting that tray by its id counts what it did send and fail.
+        TestDatabase.Execute("INSERT INTO Alert (TrayId, Alert_Type, Is_Mail, Status, GUID) VALUES (@p0, 2, 1, 1, @p1), (@p0, 2, 1, 2, @p1)", broken.TrayId, guid)
+        Call New SendAlertService(New AlertDL(), New AlertQueue With {.AlertType = AlertType.Email}, New EmailAcountDL(), New AlertTrayDL(), New SchedulerDL(), New Scheduler()).UpdateAlertTray(broken.TrayId, AlertType.Email)
+        report = New AlertTrayDL().GetAlertTrayReport(New AlertTray With {.TrayId = broken.TrayId})
+        Assert.Equal((1, 1), (report.SuccessInNos, report.FailureInNos))
 
         ' With the SMS gateway not answering, the alert stays queued and the error is saved.
         Dim sms As AlertTray = BookTray(1, AlertType.SMS)
