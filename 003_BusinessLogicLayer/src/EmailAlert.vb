@@ -146,7 +146,7 @@ Public Class EmailAlert
     ' RecipientName must not be Nothing, because Trim on it throws here.
     Dim MsgBody As String = "<html><body><p> Dear " & RecipientName.Trim & ",<p /></body></html>"
     ' This overwrites MessageBody, dropping anything appended to it earlier.
-    MessageBody = Me.Message
+    MessageBody = MsgBody & Me.Message
 
   End Sub
 

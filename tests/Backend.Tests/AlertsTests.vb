@@ -307,6 +307,7 @@ Public Class AlertsTests
             Dim asha As MimeMessage = mails("asha." & tag & "@example.test")
             Assert.Equal("Launch", asha.Subject)
             Assert.Equal("manager." & tag & "@example.test", asha.Cc.Mailboxes.Single().Address)
+            Assert.Contains("Dear " & tag & " asha,", asha.HtmlBody)
             Assert.Contains("<p>Hello</P>", asha.HtmlBody)
             Assert.Contains("<h1>Skyline launch</h1>", asha.HtmlBody)
             Assert.Contains("Unsubscribe.aspx?Id=asha." & tag & "@example.test&Name=" & tag & " asha", asha.HtmlBody)
