@@ -240,9 +240,10 @@ Public Class EmailAlert
 
         'Create the HTML view with embedded image
 
-        Dim haveViewImage As System.Net.Mail.AlternateView = New System.Net.Mail.AlternateView(Me.EmbeddeImage.Path, Me.EmbeddeImage.Type)
-        ' This view is the image file itself, with EmbeddeImage.Type as its media type.
-        haveViewImage.ContentId = "msgimage"
+        Dim haveViewImage As System.Net.Mail.AlternateView = System.Net.Mail.AlternateView.CreateAlternateViewFromString(MessageBody, Nothing, "text/html")
+        ' The image goes with the HTML view as the resource its cid:msgimage names.
+        haveViewImage.LinkedResources.Add(objLinkedResource)
+        objMailMessage.AlternateViews.Add(haveView)
         objMailMessage.AlternateViews.Add(haveViewImage)
 
       Case 5

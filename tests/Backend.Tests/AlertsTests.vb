@@ -313,7 +313,10 @@ Public Class AlertsTests
             Assert.Contains("Unsubscribe.aspx?Id=asha." & tag & "@example.test&Name=" & tag & " asha", asha.HtmlBody)
             Assert.Equal("Floor plans", New StreamReader(CType(asha.Attachments.Single(), MimePart).Content.Open()).ReadToEnd())
             Assert.Contains("<h1>Skyline launch</h1>", mails("ravi." & tag & "@example.test").HtmlBody)
-            Assert.Contains(mails("meena." & tag & "@example.test").BodyParts, Function(p) p.ContentId = "msgimage")
+            Dim meena As MimeMessage = mails("meena." & tag & "@example.test")
+            Assert.Contains("<p> Hello </p>", meena.HtmlBody)
+            Assert.Contains("<img src='cid:msgimage'", meena.HtmlBody)
+            Assert.Contains(meena.BodyParts, Function(p) p.ContentId = "msgimage" AndAlso p.ContentType.MimeType = "image/jpeg")
         End Using
         Assert.Equal({"1", "1"}, Statuses(html, "Status"))
         Assert.Equal({"1"}, Statuses(embedded, "Status"))
