@@ -40,10 +40,9 @@ Public Class SMSAlert
     ''' Invokes the web request and gets the status
     ''' </summary>
     Public Function InvokeSMSAlert() As String
-        ' & becomes %26 so the message text cannot start a new query parameter. SMS_msg itself is
-        ' changed in place and must be set, or Replace throws.
-        SMS_msg = SMS_msg.Replace("&", "%26")
-        urlQueryString = "?UserName=" & Trim(Me.SMSUserID) & "&Password=" & Trim(Me.SMSUserPassword) & "&FromNo=" & Trim(Me.From_Mobile) & "&ToNo=" & Trim(Me.To_Mobile) & "&Message=" & Me.SMS_msg.Trim & "&UmsgID=" & Me.SE_id
+        ' Each value is URL-encoded, so "&", "+", "#" and "%" reach the gateway as they were written.
+        ' SMS_msg must be set, or Trim throws.
+        urlQueryString = "?UserName=" & Uri.EscapeDataString(Trim(Me.SMSUserID)) & "&Password=" & Uri.EscapeDataString(Trim(Me.SMSUserPassword)) & "&FromNo=" & Uri.EscapeDataString(Trim(Me.From_Mobile)) & "&ToNo=" & Uri.EscapeDataString(Trim(Me.To_Mobile)) & "&Message=" & Uri.EscapeDataString(Me.SMS_msg.Trim) & "&UmsgID=" & Me.SE_id
         urlQueryString = SMSGatewayURL + urlQueryString
         webResponse = WebRequest.MakeWebRequest(urlQueryString)
         Return webResponse
@@ -66,7 +65,7 @@ Public Class SMSAlert
     End Sub
     Public Function GetSMSUserDetails() As String
         ' Builds the same balance query as SMSUser.GetSMSUserDetails.
-        urlQueryString = "?CheckUserValidityAndBalance=1&UserName=" & SMSAPISetting.SMSUserID.Trim & "&Password=" & SMSAPISetting.SMSUserPassword.Trim & ""
+        urlQueryString = "?CheckUserValidityAndBalance=1&UserName=" & Uri.EscapeDataString(SMSAPISetting.SMSUserID.Trim) & "&Password=" & Uri.EscapeDataString(SMSAPISetting.SMSUserPassword.Trim) & ""
         Dim URL As String = SMSGatewayURL + urlQueryString
         webResponse = WebRequest.MakeWebRequest(URL)
         Return webResponse

@@ -49,7 +49,7 @@ Public Class SMSUser
     ''' </summary>
     ''' <returns>user status responce</returns>
     Public Function GetSMSUserDetails() As String
-        urlQueryString = "?CheckUserValidityAndBalance=1&UserName=" & SMSAPISetting.SMSUserID.Trim & "&Password=" & SMSAPISetting.SMSUserPassword.Trim & ""
+        urlQueryString = "?CheckUserValidityAndBalance=1&UserName=" & Uri.EscapeDataString(SMSAPISetting.SMSUserID.Trim) & "&Password=" & Uri.EscapeDataString(SMSAPISetting.SMSUserPassword.Trim) & ""
         Dim URL As String = SMSGatewayURL + urlQueryString
         webResponse = WebRequest.MakeWebRequest(URL)
         Return webResponse

@@ -356,7 +356,7 @@ Public Class AlertsTests
         alert.Is_Mail = 0
         alert.Is_SMS = 1
         alert.From_Mobile = "9800000000"
-        alert.SMS_msg = "Site visit & lunch on Sunday"
+        alert.SMS_msg = "Site visit & lunch on Sunday #2: 50% off + parking"
         Return alert
     End Function
 
@@ -371,7 +371,7 @@ Public Class AlertsTests
             Call New SendEmailAlertServiceProxy(New AlertQueue With {.AlertType = AlertType.SMS}).SendAlerts()
             Dim received = gateway.Messages.Where(Function(m) m.ToNo.StartsWith("9" & guid)).ToList()
             Assert.Equal({"9" & guid & "1", "9" & guid & "2"}, received.Select(Function(m) m.ToNo))
-            Assert.All(received, Sub(m) Assert.Equal("Site visit & lunch on Sunday", m.Message))
+            Assert.All(received, Sub(m) Assert.Equal("Site visit & lunch on Sunday #2: 50% off + parking", m.Message))
             Assert.Equal(Statuses(tray, "SE_id"), received.Select(Function(m) m.UmsgID))
 
             account = New SMSUser()
