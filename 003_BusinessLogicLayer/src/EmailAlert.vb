@@ -156,11 +156,11 @@ Public Class EmailAlert
   '''' <remarks></remarks>
   Public Sub AddUnsubscriber()
 
-    ' The leading and trailing spaces end the unquoted href value below. For example, URL "u", Id
-    ' "a@b" and Name "Ann" give " u?Id=a@b&Name=Ann ".
-    EmailUnsubscribeURL = " " & Infrastructure.EmailAccount.UnsubscribeEmailURL & "?Id=" & RecipientEmailID & "&Name=" & Trim(RecipientName) & " "
+    ' Id and Name are URL-encoded and the href below is quoted, so a space or "&" keeps the link
+    ' whole. For example, URL "u", Id "a@b" and Name "Ann Lee" give "u?Id=a%40b&Name=Ann%20Lee".
+    EmailUnsubscribeURL = Infrastructure.EmailAccount.UnsubscribeEmailURL & "?Id=" & Uri.EscapeDataString(RecipientEmailID) & "&Name=" & Uri.EscapeDataString(Trim(RecipientName))
 
-    Dim str As String = "<html><body ><br> <p> " & System.Environment.NewLine & " </p><br><p />" & "Please click <a href=" & EmailUnsubscribeURL & ">here</a> to Unsubscribe.<p /></body></html>"
+    Dim str As String = "<html><body ><br> <p> " & System.Environment.NewLine & " </p><br><p />" & "Please click <a href=""" & EmailUnsubscribeURL & """>here</a> to Unsubscribe.<p /></body></html>"
     ' This appends a second html document after the body. It must run after AddReciverName, which
     ' would otherwise overwrite it.
     MessageBody = MessageBody & str

@@ -310,7 +310,7 @@ Public Class AlertsTests
             Assert.Contains("Dear " & tag & " asha,", asha.HtmlBody)
             Assert.Contains("<p>Hello</P>", asha.HtmlBody)
             Assert.Contains("<h1>Skyline launch</h1>", asha.HtmlBody)
-            Assert.Contains("Unsubscribe.aspx?Id=asha." & tag & "@example.test&Name=" & tag & " asha", asha.HtmlBody)
+            Assert.Contains("href=""http://localhost/Unsubscribe.aspx?Id=asha." & tag & "%40example.test&Name=" & tag & "%20asha""", asha.HtmlBody)
             Assert.Equal("Floor plans", New StreamReader(CType(asha.Attachments.Single(), MimePart).Content.Open()).ReadToEnd())
             Assert.Contains("<h1>Skyline launch</h1>", mails("ravi." & tag & "@example.test").HtmlBody)
             Dim meena As MimeMessage = mails("meena." & tag & "@example.test")
