@@ -216,11 +216,11 @@ Public Class MediaTransactionBL
     End Function
     Public Function AdvertisementAgencyMediaInsertUpdate(ByVal ParamList As ArrayList) As Integer
         Dim objMediaTransactionDL As New DataAccessLayer.MediaTransactionDL
-        objMediaTransactionDL.AdvertisementAgencyMediaInsertUpdate(ParamList)
+        Return objMediaTransactionDL.AdvertisementAgencyMediaInsertUpdate(ParamList)
     End Function
     Public Function AdvertisementAgencyMediaDelete(ByVal ParamList As ArrayList) As Integer
         Dim objMediaTransactionDL As New DataAccessLayer.MediaTransactionDL
-        objMediaTransactionDL.AdvertisementAgencyMediaDelete(ParamList)
+        Return objMediaTransactionDL.AdvertisementAgencyMediaDelete(ParamList)
     End Function
     Public Function GetADVERTISEMENT_AGENCY_MEDIA(ByVal intAgencyId As Integer) As DataTable
         Dim objMediaTransactionDL As New DataAccessLayer.MediaTransactionDL

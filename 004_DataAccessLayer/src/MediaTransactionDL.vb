@@ -461,7 +461,7 @@ Public Class MediaTransactionDL
         dict.Add("@Agency_Id", ParamList(0))
         dict.Add("@Media_Id", ParamList(1))
 
-        objDatabase.ExecuteStoredProcedure(strProcName, dict, lstVarOutParams)
+        Return objDatabase.ExecuteStoredProcedure(strProcName, dict, lstVarOutParams)
 
     End Function
     ''' <summary>
@@ -477,7 +477,7 @@ Public Class MediaTransactionDL
         dict.Add("@Agency_Id", ParamList(0))
         dict.Add("@Media_Id", ParamList(1))
 
-        objDatabase.ExecuteStoredProcedure(strProcName, dict, lstVarOutParams)
+        Return objDatabase.ExecuteStoredProcedure(strProcName, dict, lstVarOutParams)
 
     End Function
     Public Function GetADVERTISEMENT_AGENCY_MEDIA(ByVal intAgencyId As Integer) As DataTable
