@@ -76,7 +76,7 @@ Public Class MasterInformationBL
         Return objMasterInformationDL.GetAllRecord(intPageIndex, intPageSize, strType)
     End Function
     Public Function UpdateData(ByRef ds As DataSet) As Boolean
-        objMasterInformationDL.UpdateData(ds)
+        Return objMasterInformationDL.UpdateData(ds) <> 0
     End Function
 
     ''' <summary>

@@ -266,7 +266,8 @@ Public Class MasterInformationDL
     ''' <summary>
     ''' Saves every master table in ds as a batch. Each non-empty table goes to its
     ''' InsertUpdateDelete procedure as a single XML parameter, so the rows' Flag values decide what
-    ''' the procedure does with each one.
+    ''' the procedure does with each one. Returns the rows the procedures affected, all tables
+    ''' together.
     ''' </summary>
     Public Function UpdateData(ByVal ds As DataSet) As Integer
         Dim intFlagAndId As Integer
@@ -290,7 +291,7 @@ Public Class MasterInformationDL
                         ' name, so the procedure sees <Masters><EnquiryType .../></Masters>;
                         ' renaming the DataTable changes the element names it has to read.
                         objParams.Add("@vXML", CreateXML(ds.Tables("EnquiryType")).OuterXml)
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "CustomerType"
                     ds.DataSetName = "CustomerTypes"
@@ -299,7 +300,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_CustomerType_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("CustomerType")).OuterXml)
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
 
                 Case "City"
@@ -310,7 +311,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_City_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("City")).OuterXml)
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Budget"
                     If ds.Tables("Budget").Rows.Count > 0 Then
@@ -318,7 +319,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_Budget_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("Budget")).OuterXml)
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Floor"
                     If ds.Tables("Floor").Rows.Count > 0 Then
@@ -326,7 +327,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_Floor_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("Floor")).OuterXml)
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Nationality"
                     If ds.Tables("Nationality").Rows.Count > 0 Then
@@ -334,7 +335,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_Nationality_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("Nationality")).OuterXml)
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "ActionTaken"
                     If ds.Tables("ActionTaken").Rows.Count > 0 Then
@@ -342,7 +343,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_ActionTaken_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("ActionTaken")).OuterXml)
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "FirstQuestion"
                     If ds.Tables("FirstQuestion").Rows.Count > 0 Then
@@ -350,7 +351,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_FirstQuestion_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("FirstQuestion")).OuterXml)
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 ' The table is named "SalesPoint" but its procedure is
                 ' Sp_SalesPoints_InsertUpdateDelete.
@@ -361,7 +362,7 @@ Public Class MasterInformationDL
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("SalesPoint")).OuterXml)
 
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Publication"
                     If ds.Tables("Publication").Rows.Count > 0 Then
@@ -369,7 +370,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_Publication_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("Publication")).OuterXml)
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Position"
                     If ds.Tables("Position").Rows.Count > 0 Then
@@ -377,7 +378,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_Position_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("Position")).OuterXml)
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Rooms"
                     If ds.Tables("Rooms").Rows.Count > 0 Then
@@ -387,11 +388,11 @@ Public Class MasterInformationDL
                         ' Rooms is the only table built with CreateXMLExtraCol, so its rows must
                         ' carry an ExtraCol column as well as Name, ID and Flag.
                         objParams.Add("@vXML", CreateXMLExtraCol(ds.Tables("Rooms")).OuterXml)
-                        intFlagAndId = objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
             End Select
         Next
-        Return intResult
+        Return intFlagAndId
     End Function
     ''' <summary>
     ''' Turns every row of dt into one element under a "Masters" root, with attributes Name, ID and

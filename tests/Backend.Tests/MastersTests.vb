@@ -246,7 +246,7 @@ Public Class MastersTests
             rooms.Columns.Add(column)
         Next
         rooms.Rows.Add(name & " 2 BHK", 0, "I", 2)
-        masters.UpdateData(ds)
+        Assert.True(masters.UpdateData(ds))
 
         Dim saved As DataTable = TestDatabase.Query("SELECT Budget FROM Budget WHERE Budget LIKE @p0 ORDER BY Budget", name & " %")
         Assert.Equal({name & " <new> & ""quoted""", name & " renamed"}, saved.AsEnumerable().Select(Function(r) CStr(r(0))))
