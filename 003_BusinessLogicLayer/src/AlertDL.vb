@@ -245,14 +245,15 @@ Public Class AlertDL
         Dim IS_SMS As Integer = 0
         Dim IS_EMAIL As Integer = 0
         Dim IS_POPUP As Integer = 0
-        ' Unlike GetAlertsList, WebCommunication has no case here, so for that type all three
-        ' flags are sent as 0.
+        ' The same flags as GetAlertsList, so the count matches the list.
         Select Case AlertQueue.AlertType
             Case AlertType.SMS
                 IS_SMS = 1
             Case AlertType.Email
                 IS_EMAIL = 1
             Case AlertType.AppPopup
+                IS_EMAIL = 1
+            Case AlertType.WebCommunication
                 IS_EMAIL = 1
         End Select
         Dim ds As New DataSet

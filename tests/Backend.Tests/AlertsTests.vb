@@ -175,6 +175,8 @@ Public Class AlertsTests
         Dim saved As DataTable = TestDatabase.Query("SELECT To_email, GUID FROM Alert WHERE TrayId = @p0 ORDER BY SE_id", tray.TrayId)
         Assert.Equal({"asha@example.test", "ravi@example.test"}, saved.AsEnumerable().Select(Function(r) r.Field(Of String)("To_email")))
         Assert.Equal(guid, CInt(saved.Rows(0)("GUID")))
+        ' Web communication is queued, listed and counted through the mail flag.
+        Assert.Equal(2, New AlertDL().GetAlertsListCount(New AlertQueue With {.AlertType = AlertType.WebCommunication}, guid))
 
         ' All the contacts a checklist picks from the contact database, and one scheduled alert.
         Dim investor As Integer = NewId("INSERT INTO ContactType (Type_Name, Category_Id, GUID) VALUES ('Investor', 0, @p0)", guid)
