@@ -212,14 +212,15 @@ Public Class SendAlertService
                     result = objAlertDL.UpdateAlertStatus(Item)
 
                     'Against Item Enqueue again for Utilizing it again
-                    If Item.Alert_Type = 1 Then
+                    ' By the same types that took it: 2, 3 and 4 the e-mail agent, any other the SMS one.
+                    If Not (Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4) Then
                         objPool.Enqueue(Item.smsAlert)
                     Else
                         objPool.Enqueue(Item.EmailAlert)
 
                     End If
                 Catch wex As WebException
-                    If Item.Alert_Type = 1 Then
+                    If Not (Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4) Then
                         objPool.Enqueue(Item.smsAlert)
                     Else
                         objPool.Enqueue(Item.EmailAlert)
@@ -236,7 +237,7 @@ Public Class SendAlertService
                     Item.SmsRemark = "Web Exception"
                     result = objAlertDL.UpdateAlertStatus(Item)
                 Catch rex As SmtpFailedRecipientException
-                    If Item.Alert_Type = 1 Then
+                    If Not (Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4) Then
                         objPool.Enqueue(Item.smsAlert)
                     Else
                         objPool.Enqueue(Item.EmailAlert)
@@ -248,7 +249,7 @@ Public Class SendAlertService
                     errorLog.ErrorMessageDescription = "[Invoking Alert  Other Exception MSG:" & rex.Message.ToString().Trim() & "]; " & DebugInfo(Item) & "]; [STACK_TRACE: " & rex.StackTrace.ToString().Trim & "]"
                     AlertQueue.CreateAlertTrayErrorLog(errorLog.ErrorMessageDescription)
                 Catch ef As SmtpException
-                    If Item.Alert_Type = 1 Then
+                    If Not (Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4) Then
                         objPool.Enqueue(Item.smsAlert)
                     Else
                         objPool.Enqueue(Item.EmailAlert)
@@ -267,7 +268,7 @@ Public Class SendAlertService
                     Item.Remark = "Smtp Exception"
                     result = objAlertDL.UpdateAlertStatus(Item)
                 Catch ex As Exception
-                    If Item.Alert_Type = 1 Then
+                    If Not (Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4) Then
                         objPool.Enqueue(Item.smsAlert)
                     Else
                         objPool.Enqueue(Item.EmailAlert)
