@@ -145,8 +145,8 @@ Public Class AlertTray
                 'UI lead batcjsize different than all others
                 Me.TotalBatchesInTray = System.Math.Ceiling(Me.TotalRecordsForTray / Me.BatchSize)
             Case 1
-                ' Any nonzero record count gives exactly one batch.
-                Me.TotalBatchesInTray = System.Math.Ceiling(Me.TotalRecordsForTray / Me.TotalRecordsForTray)
+                ' Any nonzero record count gives exactly one batch, and no records none.
+                Me.TotalBatchesInTray = System.Math.Ceiling(Me.TotalRecordsForTray / System.Math.Max(Me.TotalRecordsForTray, 1))
         End Select
 
     End Sub
