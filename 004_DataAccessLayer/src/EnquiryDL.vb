@@ -212,15 +212,15 @@ Public Class EnquiryDL
         sqlParamList.Add("@Nationality", objEnquiry.Nationality)
         If objEnquiry.FromEdate = Nothing Then
             Dim strFromEdate As String = Nothing
-            sqlParamList.Add("@FromEdate ", strFromEdate)
+            sqlParamList.Add("@FromEdate", strFromEdate)
         Else
-            sqlParamList.Add("@FromEdate ", Convert.ToDateTime(objEnquiry.FromEdate))
+            sqlParamList.Add("@FromEdate", Convert.ToDateTime(objEnquiry.FromEdate))
         End If
         If objEnquiry.ToEdate = Nothing Then
             Dim strToEdate As String = Nothing
-            sqlParamList.Add("@ToEdate ", strToEdate)
+            sqlParamList.Add("@ToEdate", strToEdate)
         Else
-            sqlParamList.Add("@ToEdate ", Convert.ToDateTime(objEnquiry.ToEdate))
+            sqlParamList.Add("@ToEdate", Convert.ToDateTime(objEnquiry.ToEdate))
         End If
         sqlParamList.Add("@FlagEnqBooking", objEnquiry.FlagEnqBooking)
         sqlParamList.Add("@PageIndex", intPageIndex)
@@ -790,7 +790,7 @@ Public Class EnquiryDL
             sqlParamList.Add("@agent_number", KnowlarityData.Rows(0).Item("agent_number"))
             sqlParamList.Add("@call_recording", KnowlarityData.Rows(0).Item("call_recording"))
             sqlParamList.Add("@call_type", KnowlarityData.Rows(0).Item("call_direction"))
-            sqlParamList.Add("@uuid ", KnowlarityData.Rows(0).Item("uuid"))
+            sqlParamList.Add("@uuid", KnowlarityData.Rows(0).Item("uuid"))
             sqlParamList.Add("@customer_number", KnowlarityData.Rows(0).Item("customer_number"))
             sqlParamList.Add("@application", "konnect")
             sqlParamList.Add("@k_number", KnowlarityData.Rows(0).Item("k_number"))

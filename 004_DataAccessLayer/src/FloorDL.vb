@@ -15,7 +15,7 @@ Public Class FloorDL
     Public Function DeleteFloor(ByVal intId As Integer) As Object 'DELETE
         Const SP_NAME As String = "SP_Floor_Delete"
         Dim arParams As New Dictionary(Of String, Object)
-        arParams.Add("@FID ", intId)
+        arParams.Add("@FID", intId)
         Return objSqlHelper.ExecuteStoredProcedure(SP_NAME, arParams)
 
     End Function

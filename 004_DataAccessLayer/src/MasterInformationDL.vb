@@ -102,7 +102,7 @@ Public Class MasterInformationDL
         Dim sProcedureName As String
         sProcedureName = "SP_Floor_Delete"
         Dim objParams As New Dictionary(Of String, Object)
-        objParams.Add("@FID ", intId)
+        objParams.Add("@FID", intId)
 
         Return objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
     End Function
@@ -134,7 +134,7 @@ Public Class MasterInformationDL
         Dim sProcedureName As String
         sProcedureName = "SP_Position_Delete"
         Dim objParams As New Dictionary(Of String, Object)
-        objParams.Add("@Position_Id ", intId)
+        objParams.Add("@Position_Id", intId)
 
         Return objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
     End Function

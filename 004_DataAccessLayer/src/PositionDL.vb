@@ -27,7 +27,7 @@ Public Class PositionDL
         Dim strSPName As String = "SP_Position_Delete"
         Dim dicParam As New Dictionary(Of String, Object)
         ' Unlike insert and update, delete sends no @GUID.
-        dicParam.Add("@Position_Id ", intId)
+        dicParam.Add("@Position_Id", intId)
         Return objSqlhelper.ExecuteStoredProcedure(strSPName, dicParam)
     End Function
     ''' <summary>
