@@ -9,7 +9,7 @@ Public Class SaleUnitDefinationDL
     Dim objDataAccessLayer As New SqlHelper()
     ''' <summary>
     ''' Only DeleteRemark reads this field. It takes its reference id from here, not from an
-    ''' argument.
+    ''' argument: the unit whose remarks were last saved or read.
     ''' </summary>
     Dim SaleUnitDefinationEntity As New EntityFramework.SaleUnitDefination()
 
@@ -176,6 +176,7 @@ Public Class SaleUnitDefinationDL
         dictParam.Add("@REMARK_ID", objSalesUnit.RemarkId)
         dictParam.Add("@REF_ID", objSalesUnit.RefrenceID)
         dictParam.Add("@REMARK", objSalesUnit.Remark)
+        SaleUnitDefinationEntity = objSalesUnit
         Dim strStoredProcName As String = "SP_RemarkDetails_InsertUpdate"
         Return objDataAccessLayer.ExecuteStoredProcedure(strStoredProcName, dictParam, Nothing)
     End Function
@@ -188,6 +189,7 @@ Public Class SaleUnitDefinationDL
         Dim dictParam As New Dictionary(Of String, Object)
         dictParam.Add("@Remark_Type", objSalesUnit.RemarkType)
         dictParam.Add("@Ref_Id", objSalesUnit.RefrenceID)
+        SaleUnitDefinationEntity = objSalesUnit
         Dim strStoredProcName As String = "Sp_GetRemarkDetails"
         Return objDataAccessLayer.GetMultipleResultSets(strStoredProcName, dictParam).Tables(0)
     End Function
@@ -202,8 +204,8 @@ Public Class SaleUnitDefinationDL
     End Function
 
     ''' <summary>
-    ''' Takes no argument. The reference id always comes from the SaleUnitDefinationEntity field, so
-    ''' callers cannot choose which remarks are deleted.
+    ''' Takes no argument. The reference id comes from the SaleUnitDefinationEntity field, so this
+    ''' deletes the remarks of the unit whose remarks were last saved or read.
     ''' </summary>
     Public Function DeleteRemark() As Integer
         Dim dictParam As New Dictionary(Of String, Object)

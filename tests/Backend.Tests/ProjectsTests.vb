@@ -118,6 +118,8 @@ Public Class ProjectsTests
         Assert.Equal(3, units.GetMasterData(tower).Tables.Count)
         units.SaveRemarkDetail(New SaleUnitDefination With {.RefrenceID = category, .Remark = "Corner flats"})
         Assert.Equal({"Corner flats"}, Column(units.GetRemarkDetail(New SaleUnitDefination With {.RefrenceID = category}), "Remark"))
+        units.DeleteRemark()
+        Assert.Empty(units.GetRemarkDetail(New SaleUnitDefination With {.RefrenceID = category}).Rows)
 
         units.DeleteUnit(unit)
         units.DeleteUnitCategory(category)
