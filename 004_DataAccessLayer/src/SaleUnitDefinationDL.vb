@@ -45,7 +45,7 @@ Public Class SaleUnitDefinationDL
         objUnit.CarpetArea = CDbl(eachRow("Carpet_Area"))
         objUnit.WingNo = CInt(eachRow("wingno"))
         objUnit.DisplaysEqNo = CInt(eachRow("DISPLAYSEQNO"))
-        ' A null category maps to 0 here. CreateUnitWingwise does not do this.
+        ' A null category maps to 0 here, as in CreateUnitWingwise.
         If Not IsDBNull(eachRow("UnitCat_Id")) Then
             objUnit.UnitCategoryID = CInt(eachRow("UnitCat_Id"))
         Else
@@ -65,8 +65,7 @@ Public Class SaleUnitDefinationDL
     End Function
 
     ''' <summary>
-    ''' Same mapping as CreateUnit except for UnitCat_Id. Here it goes straight through CInt, so a
-    ''' null category raises InvalidCastException instead of becoming 0.
+    ''' Same mapping as CreateUnit; a null category becomes 0 here too.
     ''' </summary>
     Private Function CreateUnitWingwise(ByVal eachRow As DataRow) As EntityFramework.Unit
         Dim objUnit As New EntityFramework.Unit()
@@ -94,7 +93,7 @@ Public Class SaleUnitDefinationDL
         objUnit.CarpetArea = CDbl(eachRow("Carpet_Area"))
         objUnit.WingNo = CInt(eachRow("wingno"))
         objUnit.DisplaysEqNo = CInt(eachRow("DISPLAYSEQNO"))
-        objUnit.UnitCategoryID = CInt(eachRow("UnitCat_Id"))
+        objUnit.UnitCategoryID = IIf(IsDBNull(eachRow("UnitCat_Id")), 0, eachRow("UnitCat_Id"))
         objUnit.UnitStatus = CInt(eachRow("Unit_Status"))
         objUnit.SanctionStatus = CInt(eachRow("Sanction_Status"))
         objUnit.UnitSaleStatus = IIf(IsDBNull(eachRow("saleStatus")), 0, eachRow("saleStatus"))
@@ -258,7 +257,7 @@ Public Class SaleUnitDefinationDL
     End Function
 
     ''' <summary>
-    ''' Rows go through CreateUnitWingwise, so every row must carry a non-null UnitCat_Id. With no
+    ''' Rows go through CreateUnitWingwise, so a null UnitCat_Id becomes 0. With no
     ''' rows the list is empty.
     ''' </summary>
     Public Function GetUnitWingWise(ByVal intWingNumber As Integer, ByVal intprojectno As Integer) As List(Of EntityFramework.Unit)
