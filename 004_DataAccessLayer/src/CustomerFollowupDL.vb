@@ -73,7 +73,7 @@ Public Class CustomerFollowupDL
         arr.Add("@KindOfCust", objFollowup.KindOfCust)
         arr.Add("@Booked", objFollowup.Booked)
         arr.Add("@Booking_Date", objFollowup.Booking_Date)
-        objDataAccessLayer.ExecuteStoredProcedure(spname, arr, Nothing)
+        Return objDataAccessLayer.ExecuteStoredProcedure(spname, arr, Nothing)
     End Function
 
     Public Function GetFollowup_EnquiryWise(ByVal EnquiryId As Integer, ByVal intGUID As Integer) As DataSet
