@@ -907,7 +907,8 @@ Public Class EnquiryDL
 
 
         Catch Ex As Exception
-
+            ' Nothing was saved, so no recording is named.
+            FileName = ""
         Finally
 
         End Try
