@@ -225,7 +225,8 @@ Public Class SQLHelper
                     Next
                 End If
             End If
-            Dim reader As XmlReader = command.ExecuteXmlReader
+            ' Like the overload above: the rows affected, and the output values once the call has ended.
+            value = command.ExecuteNonQuery
 
             'put output paramters back into object
             If outParams IsNot Nothing Then

@@ -1,9 +1,6 @@
 ' Stand-in for System.Data.SqlClient.SqlCommand: runs the stored procedure or text through
 ' MySqlConnector on the local MariaDB server. A parameter that the procedure declares and the call
 ' leaves out is sent as NULL, as SQL Server does for a parameter with a default.
-Imports System.IO
-Imports System.Text
-Imports System.Xml
 Imports MySqlConnector
 
 Namespace Global.System.Data.SqlClient
@@ -56,19 +53,6 @@ Namespace Global.System.Data.SqlClient
                                               AddLeftOutParameters()
                                               Return Inner.ExecuteReader()
                                           End Function)
-        End Function
-
-        ''' <summary>
-        ''' The procedure returns its XML as text in the first column; rows are joined in order.
-        ''' </summary>
-        Public Function ExecuteXmlReader() As XmlReader
-            Dim xml As New StringBuilder
-            Using reader As IDataReader = ExecuteReader()
-                While reader.Read()
-                    xml.Append(reader.GetValue(0))
-                End While
-            End Using
-            Return XmlReader.Create(New StringReader(xml.ToString()), New XmlReaderSettings With {.ConformanceLevel = ConformanceLevel.Fragment})
         End Function
 
         ''' <summary>

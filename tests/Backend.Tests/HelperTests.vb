@@ -53,3 +53,14 @@ Public Class HTMLEmailBodyComposerTests
                      composer.PrepareEmailBody("Dear Ann," & vbCrLf & "Your site visit is on Monday."))
     End Sub
 End Class
+
+Public Class SQLHelperTests
+    <Fact>
+    Public Sub XmlCallWithSizesReturnsRowsAffectedAndOutputValues()
+        Dim params As New Dictionary(Of String, Object) From {{"@ErrorMessageID", 0}, {"@ErrorMessageDescription", "<Tray Id=""7"" />"}}
+        Dim rows As Integer = New SQLHelper(TestDatabase.ConnectionString).ExecuteXMLStoredProcedure("SP_InsertUpdate_ErrorMessage", params, New List(Of String) From {"@ErrorMessageID"}, New List(Of Integer))
+        Assert.Equal(1, rows)
+        Dim saved As DataTable = TestDatabase.Query("SELECT ErrorMessageDescription FROM ErrorMessage WHERE ErrorMessageID = @p0", params("@ErrorMessageID"))
+        Assert.Equal("<Tray Id=""7"" />", CStr(saved.Rows(0)(0)))
+    End Sub
+End Class
