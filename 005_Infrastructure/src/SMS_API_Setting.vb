@@ -81,8 +81,9 @@ Public Class SMSConstraint
         CurrentHour = CurrentTime.Hour
         CurrentMinutes = CurrentTime.Minute
         ' Only hours strictly between the bounds are blocked. With From 21 and To 23, hour 22
-        ' is blocked while 21 and 23 are allowed.
-        If CurrentHour > SMSBlockFromTime And CurrentHour < SMSBlockToTime Then
+        ' is blocked while 21 and 23 are allowed; with From 22 and To 6, across midnight, 23 to 5.
+        If (CurrentHour > SMSBlockFromTime And CurrentHour < SMSBlockToTime) Or
+           (CInt(SMSBlockFromTime) > CInt(SMSBlockToTime) And (CurrentHour > SMSBlockFromTime Or CurrentHour < SMSBlockToTime)) Then
             Return False
         Else
             Return True

@@ -42,6 +42,9 @@ Public Class SMSConstraintTests
         Assert.True(New SMSConstraint().IsSMSAllowed())
         SetBlockedHours(hour - 2, hour)
         Assert.True(New SMSConstraint().IsSMSAllowed())
+        ' A window across midnight blocks the hours after its start and those before its end.
+        If hour >= 12 Then SetBlockedHours(hour - 1, 0) Else SetBlockedHours(23, hour + 1)
+        Assert.False(New SMSConstraint().IsSMSAllowed())
     End Sub
 End Class
 
