@@ -45,15 +45,15 @@ Public Class SendEmailAlertServiceProxy
 
         Scheduler.Id = 0
         Scheduler.StartedOn = Now()
-        Scheduler.ScheduleFor = 2
+        Scheduler.ScheduleFor = Infrastructure.ScheduleType.Email
         Scheduler.CompletedOn = Now()
-        Scheduler.Status = 1
+        Scheduler.Status = Infrastructure.SchedulerStatus.Busy
         Scheduler.TotalAlerts = 0
         Scheduler.SuccessfullAlerts = 0
     End Sub
 
     Public Function CancelAlerts()
-        Return SendAlertService.CancelAlerts(2)
+        Return SendAlertService.CancelAlerts(Infrastructure.AlertType.Email)
     End Function
 
     Public Sub SendAlerts()
