@@ -76,10 +76,8 @@ Public Class SMSConstraint
     End Property
     Public Function IsSMSAllowed() As Boolean
         Dim CurrentHour As Integer
-        Dim CurrentMinutes As Integer
         Dim CurrentTime As DateTime = Date.Now
         CurrentHour = CurrentTime.Hour
-        CurrentMinutes = CurrentTime.Minute
         ' Only hours strictly between the bounds are blocked. With From 21 and To 23, hour 22
         ' is blocked while 21 and 23 are allowed; with From 22 and To 6, across midnight, 23 to 5.
         If (CurrentHour > SMSBlockFromTime And CurrentHour < SMSBlockToTime) Or
@@ -102,7 +100,6 @@ Public Class WebRequest
     ''' HttpWebRequest.GetResponse throws a WebException on a 4xx or 5xx status.
     ''' </summary>
     Public Shared Function MakeWebRequest(ByVal strURL As String) As String
-        Dim strGetResponse As String = ""
         Dim strPostData As String = ""
         Dim myWriter As System.IO.StreamWriter
 
