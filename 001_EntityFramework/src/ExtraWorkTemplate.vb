@@ -9,7 +9,7 @@ Public Class ExtraWorkTemplate
     ''' <summary>
     ''' Declared Integer, so ProjectId holds whole numbers only.
     ''' </summary>
-    Private strProjectId As Integer
+    Private intProjectId As Integer
     Private intBuildingno As Integer
     Private intEWDetailid As Integer
     Private intPaymenttype As Integer
@@ -51,10 +51,10 @@ Public Class ExtraWorkTemplate
     End Property
     Public Property ProjectId() As Integer
         Get
-            Return strProjectId
+            Return intProjectId
         End Get
         Set(ByVal value As Integer)
-            strProjectId = value
+            intProjectId = value
         End Set
     End Property
     Public Property Buildingno() As Integer

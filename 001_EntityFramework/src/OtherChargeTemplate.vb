@@ -11,7 +11,7 @@ Public Class OtherChargeTemplate
     ''' Declared Integer, so ProjectId holds whole numbers only; assigning non-numeric text fails at
     ''' run time.
     ''' </summary>
-    Private strProjectId As Integer
+    Private intProjectId As Integer
     Private intBuildingno As Integer
     Private intOCDetailId As Integer
     ''' <summary>
@@ -49,10 +49,10 @@ Public Class OtherChargeTemplate
     End Property
     Public Property ProjectId() As Integer
         Get
-            Return strProjectId
+            Return intProjectId
         End Get
         Set(ByVal value As Integer)
-            strProjectId = value
+            intProjectId = value
         End Set
     End Property
     Public Property Buildingno() As Integer

@@ -6,7 +6,7 @@ Imports Microsoft.VisualBasic
 ''' </summary>
 Public Class ParkingUnitDef
     Private intP_Id As Integer
-    Private chrP_No As String
+    Private strP_No As String
     Private intProj_no As Integer
     Private intBldg_no As Integer
     Private intSale_Id As Integer
@@ -14,7 +14,7 @@ Public Class ParkingUnitDef
     Private intParkingLevel_id As Integer
     Private intParkingType_id As Integer
     Private intStatus As Integer
-    Private decArea As Double
+    Private dblArea As Double
     Private strRemark As String
     Private intCustomerId As Integer
     Private strCustomerName As String
@@ -83,10 +83,10 @@ Public Class ParkingUnitDef
     ''' </summary>
     Public Property P_No() As String
         Get
-            Return chrP_No
+            Return strP_No
         End Get
         Set(ByVal value As String)
-            chrP_No = value
+            strP_No = value
         End Set
     End Property
     ''' <summary>
@@ -103,10 +103,10 @@ Public Class ParkingUnitDef
     End Property
     Public Property Area() As Double
         Get
-            Return decArea
+            Return dblArea
         End Get
         Set(ByVal value As Double)
-            decArea = value
+            dblArea = value
         End Set
     End Property
     Public Property Remark() As String
