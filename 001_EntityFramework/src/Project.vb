@@ -54,11 +54,7 @@ Public Class Project
     ''' Defaults to False, so a new Project reads as not approved until this is set.
     ''' </summary>
     Private mblnIsApproved As Boolean
-    ''' <summary>
-    ''' Despite its prefix this field is a String, so Username holds text of any length, not a
-    ''' single character.
-    ''' </summary>
-    Private mchrUsername As String
+    Private mstrUsername As String
     Private mintLevelcount As Integer
     Private mintnewprojno As Integer
     ''' <summary>
@@ -83,10 +79,10 @@ Public Class Project
 
     Public Property Username() As String
         Get
-            Return Me.mchrUsername
+            Return Me.mstrUsername
         End Get
         Set(ByVal value As String)
-            Me.mchrUsername = value
+            Me.mstrUsername = value
         End Set
     End Property
     Public Property CompanyName() As String
