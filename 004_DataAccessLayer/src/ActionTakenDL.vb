@@ -1,4 +1,3 @@
-Imports BusinessLogicLayer
 Imports System.Data
 Imports System.Data.SqlClient
 

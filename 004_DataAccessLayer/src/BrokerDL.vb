@@ -2,7 +2,6 @@ Imports System.Collections.Generic
 Imports Microsoft.VisualBasic
 Imports System
 Imports System.Data
-Imports BusinessLogicLayer
 
 Public Class BrokerDL
     '' used in master page

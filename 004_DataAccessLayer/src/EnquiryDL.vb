@@ -1,8 +1,6 @@
 Imports System.Data
 Imports System.Data.SqlClient
-Imports BusinessLogicLayer
 Imports System.IO.File
-Imports Infrastructure.Crypto
 Public Class EnquiryDL
 
 

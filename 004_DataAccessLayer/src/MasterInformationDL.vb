@@ -2,7 +2,6 @@ Imports Infrastructure
 Imports System.Data.SqlClient
 Imports System.Data
 Imports System.Xml
-Imports BusinessLogicLayer
 
 ''' <summary>
 ''' Data access for the master lists. It maps a list name to its stored procedure and passes

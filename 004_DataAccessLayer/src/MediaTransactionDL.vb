@@ -1,4 +1,3 @@
-Imports BusinessLogicLayer
 
 ''' <summary>
 ''' Wrappers over stored procedures for the advertising module. Each method creates its own

@@ -1,4 +1,3 @@
-Imports BusinessLogicLayer
 Imports System.Data.SqlClient
 Imports EntityFramework
 Imports System.Collections.Generic
