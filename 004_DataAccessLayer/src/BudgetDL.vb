@@ -18,13 +18,13 @@ Public Class BudgetDL
     ''' </summary>
     Public Function InsertUpdateBudget(ByVal intId As Integer, ByVal strBudget As String, ByVal intGUID As Integer)
         Dim strSP As String = "Sp_Budget_InsertUpdate"
-        Dim mrdbm As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
-        mrdbm.Add("@Id", intId)
-        mrdbm.Add("@Name", strBudget)
-        mrdbm.Add("@GUID", intGUID)
+        Dim dicParams As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
+        dicParams.Add("@Id", intId)
+        dicParams.Add("@Name", strBudget)
+        dicParams.Add("@GUID", intGUID)
 
         'return Opearation is Sucess or error on DB side
-        Return objSqlHelper.ExecuteStoredProcedure(strSP, mrdbm, Nothing)
+        Return objSqlHelper.ExecuteStoredProcedure(strSP, dicParams, Nothing)
 
     End Function
 

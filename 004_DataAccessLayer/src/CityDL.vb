@@ -18,20 +18,20 @@ Public Class CityDL
     Public Function InsertUpdateCity(ByVal intId As Integer, ByVal strCity As String, ByVal intGUID As Integer)
 
         Dim strSPName As String = "Sp_Web_City_InsertUpdate"
-        Dim mrdbm As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
-        mrdbm.Add("@city_id", intId)
-        mrdbm.Add("@city", strCity)
-        mrdbm.Add("@GUID", intGUID)
-        Return objSqlHelper.ExecuteStoredProcedure(strSPName, mrdbm, Nothing)
+        Dim dicParams As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
+        dicParams.Add("@city_id", intId)
+        dicParams.Add("@city", strCity)
+        dicParams.Add("@GUID", intGUID)
+        Return objSqlHelper.ExecuteStoredProcedure(strSPName, dicParams, Nothing)
 
     End Function
 
     Public Function DeleteCity(ByVal intId As Integer) As Integer
 
         Dim strSPName As String = "SP_City_Delete"
-        Dim mrdbm As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
-        mrdbm.Add("@id", intId)
-        Return objSqlHelper.ExecuteStoredProcedure(strSPName, mrdbm, Nothing)
+        Dim dicParams As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
+        dicParams.Add("@id", intId)
+        Return objSqlHelper.ExecuteStoredProcedure(strSPName, dicParams, Nothing)
     End Function
 
     Public Function GetAllRecord(ByVal intPageIndex As Integer, ByVal intPageSize As Integer, ByVal intGUID As Integer) As DataSet
