@@ -164,11 +164,11 @@ Public Class BrokerDL
         dicSearch.Add("@Broker_Category", Broker_Category)
         dicSearch.Add("@Broker_Category_Id", Broker_Category_Id)
         dicSearch.Add("@GUID", intGUID)
-        Dim d As DataSet
-        d = objSqlhelper.GetMultipleResultSets("SP_Web_Broker_Category_Count", dicSearch)
+        Dim ds As DataSet
+        ds = objSqlhelper.GetMultipleResultSets("SP_Web_Broker_Category_Count", dicSearch)
         ' Returns the first column of the first row. An empty table throws
         ' IndexOutOfRangeException, and a DBNull value fails the implicit conversion to Integer.
-        Return d.Tables(0).Rows(0).Item(0)
+        Return ds.Tables(0).Rows(0).Item(0)
 
     End Function
 

@@ -66,11 +66,11 @@ Public Class BudgetDL
         dicSearch.Add("@budget", budget)
         dicSearch.Add("@budget_id", budget_id)
         dicSearch.Add("@GUID", intGUID)
-        Dim d As DataSet
-        d = objSqlhelper.GetMultipleResultSets("SP_Web_Budget_Count", dicSearch)
+        Dim ds As DataSet
+        ds = objSqlhelper.GetMultipleResultSets("SP_Web_Budget_Count", dicSearch)
         ' An empty table throws IndexOutOfRangeException, and a DBNull count fails the implicit
         ' Integer conversion.
-        Return d.Tables(0).Rows(0).Item(0)
+        Return ds.Tables(0).Rows(0).Item(0)
     End Function
 
 End Class

@@ -64,11 +64,11 @@ Public Class CityDL
         dicSearch.Add("@city", city)
         dicSearch.Add("@city_id", city_id)
         dicSearch.Add("@GUID", intGUID)
-        Dim d As DataSet
-        d = objSqlhelper.GetMultipleResultSets("SP_Web_City_Count", dicSearch)
+        Dim ds As DataSet
+        ds = objSqlhelper.GetMultipleResultSets("SP_Web_City_Count", dicSearch)
         ' An empty table throws IndexOutOfRangeException, and a DBNull count fails the implicit
         ' Integer conversion.
-        Return d.Tables(0).Rows(0).Item(0)
+        Return ds.Tables(0).Rows(0).Item(0)
     End Function
 
 End Class
