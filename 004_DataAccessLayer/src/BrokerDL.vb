@@ -10,9 +10,7 @@ Public Class BrokerDL
         Dim Dicparam As New Dictionary(Of String, Object)
         Dicparam.Add("@Broker_Category_id", BrokerCategoryid)
         Dicparam.Add("@GUID", intGUID)
-        Dim Key As DataSet
-        Key = objSqlHelper.GetMultipleResultSets("SP_web_GetMastersForBroker", Dicparam)
-        Return Key
+        Return objSqlHelper.GetMultipleResultSets("SP_web_GetMastersForBroker", Dicparam)
     End Function
 
     '' used in master page 
