@@ -77,10 +77,10 @@ Public Class BrokerDL
         Dicparam.Add("@GUID", arrlist.Item(28))
         ' @Id is named as an output parameter, so the id returned is read from Dicparam after the
         ' call, not taken from the helper's return value.
-        Dim lstLable As New List(Of String)
-        lstLable.Add("@Id")
+        Dim lstOutParams As New List(Of String)
+        lstOutParams.Add("@Id")
 
-        objSqlHelper.ExecuteStoredProcedure("SP_Broker_InsertUpdate", Dicparam, lstLable)
+        objSqlHelper.ExecuteStoredProcedure("SP_Broker_InsertUpdate", Dicparam, lstOutParams)
         ' If @Id comes back as DBNull this cast throws, while Nothing converts to 0.
         Return CType(Dicparam("@Id"), Integer)
     End Function

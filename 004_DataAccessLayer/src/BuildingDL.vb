@@ -96,9 +96,9 @@ Public Class BuildingDL
         ' Seeded with 0 and named as an output parameter, so the saved building's id is read back
         ' from dictmaster after the call.
         dictmaster.Add("@BuildingId", 0)
-        Dim lstLable As New List(Of String)
-        lstLable.Add("@BuildingId")
-        objSqlHelper.ExecuteStoredProcedure("Sp_Building_InsertUpdateWeb", dictmaster, lstLable)
+        Dim lstOutParams As New List(Of String)
+        lstOutParams.Add("@BuildingId")
+        objSqlHelper.ExecuteStoredProcedure("Sp_Building_InsertUpdateWeb", dictmaster, lstOutParams)
         Return CType(dictmaster("@BuildingId"), Integer)
 
     End Function
