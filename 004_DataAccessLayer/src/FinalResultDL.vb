@@ -66,8 +66,6 @@ Public Class FinalResultDL
         Params.Add("@Result", Result)
         Params.Add("@Result_id", Result_id)
         Params.Add("@GUID", intGUID)
-        Dim LeadSourceCount As Integer
-        LeadSourceCount = objsqlhelper.GetMultipleResultSets("SP_Web_Final_Result_Count", Params).Tables(0).Rows(0).Item(0)
-        Return LeadSourceCount
+        Return objsqlhelper.GetMultipleResultSets("SP_Web_Final_Result_Count", Params).Tables(0).Rows(0).Item(0)
     End Function
 End Class

@@ -55,8 +55,6 @@ Public Class FirstQuestionDL
         Params.Add("@FirstQuestion", FirstQuestion)
         Params.Add("@FirstQuestion_Id", FirstQuestion_Id)
         Params.Add("@GUID", intGUID)
-        Dim LeadSourceCount As Integer
-        LeadSourceCount = objSqlHelper.GetMultipleResultSets("SP_Web_First_Question_Count", Params).Tables(0).Rows(0).Item(0)
-        Return LeadSourceCount
+        Return objSqlHelper.GetMultipleResultSets("SP_Web_First_Question_Count", Params).Tables(0).Rows(0).Item(0)
     End Function
 End Class

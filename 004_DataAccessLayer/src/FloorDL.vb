@@ -52,8 +52,6 @@ Public Class FloorDL
         Params.Add("@Floor", Floor)
         Params.Add("@Floor_Id", Floor_Id)
         Params.Add("@GUID", intGUID)
-        Dim LeadSourceCount As Integer
-        LeadSourceCount = objSqlHelper.GetMultipleResultSets("SP_Web_Floor_Count", Params).Tables(0).Rows(0).Item(0)
-        Return LeadSourceCount
+        Return objSqlHelper.GetMultipleResultSets("SP_Web_Floor_Count", Params).Tables(0).Rows(0).Item(0)
     End Function
 End Class
