@@ -43,9 +43,8 @@ Public Class ActionTakenDL
         objParam.Add("@PageIndex", intPageIndex)
         objParam.Add("@PageSize", intPageSize)
         objParam.Add("@GUID", intGUID)
-        Dim ds As DataSet = objSqlHelper.GetMultipleResultSets(strSProc, objParam)
 
-        Return ds
+        Return objSqlHelper.GetMultipleResultSets(strSProc, objParam)
     End Function
 
     ''' <summary>
@@ -72,8 +71,7 @@ Public Class ActionTakenDL
         Dim ds As DataSet = objclsSqlHelper.GetMultipleResultSets(strSProc, params)
         ' The result is the first column of the first row. An empty result throws, and a
         ' DBNull value makes CInt throw InvalidCastException.
-        Dim out_param As Integer = CInt(ds.Tables(0).Rows(0)(0))
-        Return out_param
+        Return CInt(ds.Tables(0).Rows(0)(0))
     End Function
 
 End Class

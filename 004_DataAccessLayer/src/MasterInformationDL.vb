@@ -466,8 +466,7 @@ Public Class MasterInformationDL
     ''' </summary>
     Public Function InsertRecord(ByVal params As Dictionary(Of String, Object)) As Integer
         Dim procname As String = "Sp_EnquiryType_Insert"
-        Dim Result As Integer = objSqlHelper.ExecuteStoredProcedure(procname, params, Nothing)
-        Return Result
+        Return objSqlHelper.ExecuteStoredProcedure(procname, params, Nothing)
     End Function
     ''' <summary>
     ''' Returns the first result set of the matching "IsUsed" procedure, for the caller to inspect

@@ -170,8 +170,7 @@ Public Class MediaTransactionDL
         Dim dict As New Dictionary(Of String, Object)
         dict.Add("@Date", BillDate)
         dict.Add("@GUID", GUID)
-        Dim dt As DataTable = objSqlDB.GetMultipleResultSets(strSPName, dict).Tables(0)
-        Return dt
+        Return objSqlDB.GetMultipleResultSets(strSPName, dict).Tables(0)
     End Function
     Public Function GetBillList(ByVal SourceId As Integer) As DataTable
         Dim objdatabase As New SqlHelper()

@@ -11,8 +11,7 @@ Public Class MenuDL
             paramss.Add("@ValidForType", strvalidFor)
             ' Only the first result set is kept; any further tables the procedure returns are
             ' dropped.
-            Dim dtable As DataTable = objSqlHelper.GetMultipleResultSets("Sp_Web_GetMenu", paramss).Tables(0)
-            Return dtable
+            Return objSqlHelper.GetMultipleResultSets("Sp_Web_GetMenu", paramss).Tables(0)
         Catch ex As Exception
             Throw ex
         End Try
