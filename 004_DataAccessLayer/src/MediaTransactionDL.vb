@@ -451,7 +451,6 @@ Public Class MediaTransactionDL
     ''' </summary>
     Public Function AdvertisementAgencyMediaInsertUpdate(ByVal ParamList As ArrayList) As Integer
         Dim objDatabase As New SqlHelper()
-        Dim lstVarOutParams As List(Of String)
         Dim dict As Dictionary(Of String, Object)
         Dim strProcName As String = "SP_Advertisement_Agency_Media_InsertUpdate"
         dict = New Dictionary(Of String, Object)
@@ -459,7 +458,7 @@ Public Class MediaTransactionDL
         dict.Add("@Agency_Id", ParamList(0))
         dict.Add("@Media_Id", ParamList(1))
 
-        Return objDatabase.ExecuteStoredProcedure(strProcName, dict, lstVarOutParams)
+        Return objDatabase.ExecuteStoredProcedure(strProcName, dict, Nothing)
 
     End Function
     ''' <summary>
@@ -467,7 +466,6 @@ Public Class MediaTransactionDL
     ''' </summary>
     Public Function AdvertisementAgencyMediaDelete(ByVal ParamList As ArrayList) As Integer
         Dim objDatabase As New SqlHelper()
-        Dim lstVarOutParams As List(Of String)
         Dim dict As Dictionary(Of String, Object)
         Dim strProcName As String = "SP_Advertisement_Agency_Media_Delete"
         dict = New Dictionary(Of String, Object)
@@ -475,7 +473,7 @@ Public Class MediaTransactionDL
         dict.Add("@Agency_Id", ParamList(0))
         dict.Add("@Media_Id", ParamList(1))
 
-        Return objDatabase.ExecuteStoredProcedure(strProcName, dict, lstVarOutParams)
+        Return objDatabase.ExecuteStoredProcedure(strProcName, dict, Nothing)
 
     End Function
     Public Function GetADVERTISEMENT_AGENCY_MEDIA(ByVal intAgencyId As Integer) As DataTable
