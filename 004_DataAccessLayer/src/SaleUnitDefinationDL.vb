@@ -308,9 +308,7 @@ Public Class SaleUnitDefinationDL
     ''' Returns exactly what GetUnitBuildingWise returns for the same building.
     ''' </summary>
     Public Function GetBuildingUnitList(ByVal intBuildingID As Integer) As List(Of EntityFramework.Unit)
-        Dim listUnitBuildingWise As New List(Of EntityFramework.Unit)
-        listUnitBuildingWise = GetUnitBuildingWise(intBuildingID)
-        Return listUnitBuildingWise
+        Return GetUnitBuildingWise(intBuildingID)
     End Function
 
 #End Region
@@ -354,9 +352,7 @@ Public Class SaleUnitDefinationDL
     End Function
 
     Public Function GetWingUnitList(ByVal intWingNumber As Integer, ByVal intprojectno As Integer) As List(Of EntityFramework.Unit)
-        Dim listUnitWingWise As New List(Of EntityFramework.Unit)
-        listUnitWingWise = GetUnitWingWise(intWingNumber, intprojectno)
-        Return listUnitWingWise
+        Return GetUnitWingWise(intWingNumber, intprojectno)
     End Function
     ''' <summary>
     ''' The four flags are passed through as strings without checks. Their meaning is set by

@@ -161,10 +161,8 @@ Public Class WingDL
     End Function
 
     Public Function GetUnitList(ByVal Wingno As Integer, ByVal intProjectno As Integer) As List(Of EntityFramework.Unit)
-        Dim objUnitList As New List(Of EntityFramework.Unit)
         Dim objSaleUnitDefinationDL As New SaleUnitDefinationDL
-        objUnitList = objSaleUnitDefinationDL.GetUnitWingWise(Wingno, intProjectno)
-        Return objUnitList
+        Return objSaleUnitDefinationDL.GetUnitWingWise(Wingno, intProjectno)
     End Function
 
     Public Function GetWingList(ByVal intBldgId As Integer) As List(Of EntityFramework.Wing)
