@@ -11,7 +11,7 @@ Public Class FinanceDL
     Public Function InsertUpdateRecord(ByVal intFinanceId As Integer, ByVal strFinance As String, ByVal strAddress As String, ByVal intCityId As Integer, ByVal strContactPerson As String, ByVal strPhone As String, ByVal strFax As String, ByVal strEmail As String) As Integer
         Const SP_NAME As String = "SP_Web_Finance_InsertUpadate"
         Dim arParams As New Dictionary(Of String, Object)
-        Dim intAssignDoctor As Integer
+        Dim intRowsAffected As Integer
 
         arParams.Add("@Finance_id", intFinanceId)
         arParams.Add("@Finance", strFinance)
@@ -21,9 +21,9 @@ Public Class FinanceDL
         arParams.Add("@phone", strPhone)
         arParams.Add("@fax", strFax)
         arParams.Add("@email", strEmail)
-        intAssignDoctor = objSqlhelper.ExecuteStoredProcedure(SP_NAME, arParams)
+        intRowsAffected = objSqlhelper.ExecuteStoredProcedure(SP_NAME, arParams)
 
-        Return intAssignDoctor
+        Return intRowsAffected
 
     End Function
 
