@@ -27,7 +27,7 @@ Public Class MasterotherinfoDL
     ''' each depends on the tag and the procedure, not on this method.
     ''' </summary>
     Public Function InsertUpdateRecord(ByVal intId As Integer, ByVal intId2 As Integer, ByVal strDec1 As String, ByVal strDec2 As String, ByVal strDec3 As String, ByVal strDec4 As String, ByVal strDec5 As String, ByVal strDec6 As String, ByVal strCreatedBy As String, ByVal dtCreatedDate As Date, ByVal inttag As Integer, ByVal intCityId As Integer, ByVal intGUID As Integer) As Integer
-        Dim strResult As Integer
+        Dim intResult As Integer
         Dim strProcName As String = "Sp_Master_InsertUpdate"
         Dim strParam As New Dictionary(Of String, Object)()
 
@@ -44,11 +44,10 @@ Public Class MasterotherinfoDL
         strParam.Add("@tag", inttag)
         strParam.Add("@City_ID", intCityId)
         strParam.Add("@GUID", intGUID)
-        ' The Integer returned by ExecuteStoredProcedure is handed back unchanged, although the
-        ' local is named like a string.
-        strResult = objsqlhelper.ExecuteStoredProcedure(strProcName, strParam, Nothing)
+        ' The Integer returned by ExecuteStoredProcedure is handed back unchanged.
+        intResult = objsqlhelper.ExecuteStoredProcedure(strProcName, strParam, Nothing)
 
-        Return strResult
+        Return intResult
     End Function
     Public Function DeleteRecord(ByVal intId As Integer, ByVal inttag As Integer) As Integer
         Dim strProcName As String = "Sp_Master_Delete"
