@@ -75,7 +75,7 @@ Public Class MasterotherinfoDL
     Public Function GetAllMaster(ByVal intPageIndex As Integer, ByVal intPageSize As Integer, ByVal strType As String, ByVal intGUID As Integer) As DataSet
         ' Every matched Case replaces this empty DataSet. It is only the result if a helper call
         ' itself returns one.
-        Dim dt As New DataSet
+        Dim ds As New DataSet
         Dim strParam As Dictionary(Of String, Object)
         Select Case strType
             Case "Area_Requirement"
@@ -85,61 +85,61 @@ Public Class MasterotherinfoDL
                 strParam.Add("@PageIndex", intPageIndex)
                 strParam.Add("@PageSize", intPageSize)
                 strParam.Add("@GUID", intGUID)
-                dt = objsqlhelper.GetMultipleResultSets("SP_Web_GetAreaRequirement", strParam)
+                ds = objsqlhelper.GetMultipleResultSets("SP_Web_GetAreaRequirement", strParam)
             Case "Funding_Source"
                 strParam = New Dictionary(Of String, Object)
                 strParam.Add("@PageIndex", intPageIndex)
                 strParam.Add("@PageSize", intPageSize)
                 strParam.Add("@GUID", intGUID)
-                dt = objsqlhelper.GetMultipleResultSets("SP_Web_GetSOFunding", strParam)
+                ds = objsqlhelper.GetMultipleResultSets("SP_Web_GetSOFunding", strParam)
             Case "Enquiry_Source"
                 strParam = New Dictionary(Of String, Object)
                 strParam.Add("@PageIndex", intPageIndex)
                 strParam.Add("@PageSize", intPageSize)
                 strParam.Add("@GUID", intGUID)
-                dt = objsqlhelper.GetMultipleResultSets("SP_Web_GetSOEnquiry", strParam)
+                ds = objsqlhelper.GetMultipleResultSets("SP_Web_GetSOEnquiry", strParam)
             Case "Enquiry_Stage"
                 strParam = New Dictionary(Of String, Object)
                 strParam.Add("@PageIndex", intPageIndex)
                 strParam.Add("@PageSize", intPageSize)
                 strParam.Add("@GUID", intGUID)
-                dt = objsqlhelper.GetMultipleResultSets("SP_Web_GetEnquiryStage", strParam)
+                ds = objsqlhelper.GetMultipleResultSets("SP_Web_GetEnquiryStage", strParam)
             Case "Community"
                 strParam = New Dictionary(Of String, Object)
                 strParam.Add("@PageIndex", intPageIndex)
                 strParam.Add("@PageSize", intPageSize)
                 strParam.Add("@GUID", intGUID)
-                dt = objsqlhelper.GetMultipleResultSets("SP_Web_GetCommunity", strParam)
+                ds = objsqlhelper.GetMultipleResultSets("SP_Web_GetCommunity", strParam)
             Case "Parking_Type"
                 strParam = New Dictionary(Of String, Object)
                 strParam.Add("@PageIndex", intPageIndex)
                 strParam.Add("@PageSize", intPageSize)
                 strParam.Add("@GUID", intGUID)
-                dt = objsqlhelper.GetMultipleResultSets("SP_Web_GetParkingTypeData", strParam)
+                ds = objsqlhelper.GetMultipleResultSets("SP_Web_GetParkingTypeData", strParam)
             Case "Prospect_Location"
                 strParam = New Dictionary(Of String, Object)
                 strParam.Add("@PageIndex", intPageIndex)
                 strParam.Add("@PageSize", intPageSize)
                 strParam.Add("@GUID", intGUID)
-                dt = objsqlhelper.GetMultipleResultSets("SP_Web_GetProspectLocation", strParam)
+                ds = objsqlhelper.GetMultipleResultSets("SP_Web_GetProspectLocation", strParam)
             Case "Prospect_Grade"
                 strParam = New Dictionary(Of String, Object)
                 strParam.Add("@PageIndex", intPageIndex)
                 strParam.Add("@PageSize", intPageSize)
                 strParam.Add("@GUID", intGUID)
-                dt = objsqlhelper.GetMultipleResultSets("SP_Web_GetProspectGrade", strParam)
+                ds = objsqlhelper.GetMultipleResultSets("SP_Web_GetProspectGrade", strParam)
             Case "Parking"
                 strParam = New Dictionary(Of String, Object)
                 strParam.Add("@PageIndex", intPageIndex)
                 strParam.Add("@PageSize", intPageSize)
                 strParam.Add("@GUID", intGUID)
-                dt = objsqlhelper.GetMultipleResultSets("SP_Web_GetParking", strParam)
+                ds = objsqlhelper.GetMultipleResultSets("SP_Web_GetParking", strParam)
             Case "Followup_Mode"
                 strParam = New Dictionary(Of String, Object)
                 strParam.Add("@PageIndex", intPageIndex)
                 strParam.Add("@PageSize", intPageSize)
                 strParam.Add("@GUID", intGUID)
-                dt = objsqlhelper.GetMultipleResultSets("SP_Web_GetFollowupMode", strParam)
+                ds = objsqlhelper.GetMultipleResultSets("SP_Web_GetFollowupMode", strParam)
             ' An unknown type returns Nothing, not an empty DataSet, so callers must check for
             ' Nothing.
             Case Else
@@ -147,7 +147,7 @@ Public Class MasterotherinfoDL
         End Select
 
 
-        Return dt
+        Return ds
     End Function
 
 
