@@ -270,10 +270,9 @@ Public Class MasterInformationDL
     ''' </summary>
     Public Function UpdateData(ByVal ds As DataSet) As Integer
         Dim intFlagAndId As Integer
-        Dim intResult As Integer = 0
         ' Tables are sent in the order they sit in the DataSet, one procedure call per table.
         ' Tables with zero rows and tables whose name matches no case are skipped without error.
-        For intCounter As Integer = intResult To ds.Tables.Count - 1
+        For intCounter As Integer = 0 To ds.Tables.Count - 1
             ' Table names are matched exactly and case-sensitively. They must be the same strings
             ' that GetAllRecord and CheckBeforeDelete use, e.g. "SalesPoint", not "SalesPoints".
             Select Case ds.Tables(intCounter).TableName
