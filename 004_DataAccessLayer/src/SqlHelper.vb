@@ -278,11 +278,11 @@ Public Class SqlHelper
 
         Else
 
-            Dim dtblMenu As DataTable = New DataTable
+            Dim dtCopy As DataTable = New DataTable
 
-            dtblMenu = dt.Copy()
+            dtCopy = dt.Copy()
 
-            dsPaginate.Tables.Add(dtblMenu)
+            dsPaginate.Tables.Add(dtCopy)
 
             dtCount.Columns.Add("RecordCount", GetType(Integer))
             dtCount.Rows.Add(dt.Rows.Count)
