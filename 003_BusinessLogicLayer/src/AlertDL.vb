@@ -18,10 +18,8 @@ Public Class AlertDL
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
         sp = "SP_Web_Alerts_Insert"
         parameterlist = New Dictionary(Of String, Object)
-        paralist = New List(Of String)
         parameterlist.Add("@From_email", Alert.From_email.ToString)
         parameterlist.Add("@To_email", Alert.To_email)
         parameterlist.Add("@From_Mobile", Alert.From_Mobile)
@@ -65,8 +63,6 @@ Public Class AlertDL
     Public Function ClearDatabase() As Integer Implements IAlertRepository.ClearDatabase
         Dim sqlHelp As New SQLHelper
         Dim sp As String
-        Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
 
         sp = "SP_Web_MarketingAlertDelete"
 
@@ -82,7 +78,6 @@ Public Class AlertDL
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
         sp = "SP_Web_AlertUpdate"
         parameterlist = New Dictionary(Of String, Object)
         parameterlist.Add("@SE_id", Alert.SE_id)
@@ -97,7 +92,6 @@ Public Class AlertDL
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
         sp = "SP_Web_AlertUpdate_SmsStatus"
         parameterlist = New Dictionary(Of String, Object)
         parameterlist.Add("@SE_id", Alert.SE_id)
@@ -133,7 +127,6 @@ Public Class AlertDL
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
         sp = "SP_Web_EmailUnsubscriber_Insert"
         parameterlist = New Dictionary(Of String, Object)
         ' 0 is always sent for the id; the caller's Contact has no say in it.
@@ -148,7 +141,6 @@ Public Class AlertDL
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
         sp = "SP_Web_DNDPhoneNumbers_Insert"
         parameterlist = New Dictionary(Of String, Object)
         ' 0 is always sent for the id, and the remark is always an empty string regardless of the
@@ -180,12 +172,10 @@ Public Class AlertDL
         End Select
 
         Dim ds As New DataSet
-        Dim Alerts As New List(Of Alert)
         Dim list As New List(Of Object)
         Dim sp As String = "sp_Web_GetAlerts"
         Dim oSQlHelper As New SQLHelper
         Dim paraDic As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
-        Dim totalrecord As Integer = 0
 
         paraDic.Add("@Is_SMS", IS_SMS)
         paraDic.Add("@Is_Mail", IS_EMAIL)
@@ -257,12 +247,9 @@ Public Class AlertDL
                 IS_EMAIL = 1
         End Select
         Dim ds As New DataSet
-        Dim Alerts As New List(Of Alert)
         Dim sp As String = "sp_Web_GetAlertsCount"
         Dim oSQlHelper As New SQLHelper
         Dim paraDic As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
-        Dim totalrecord As Integer = 0
-        Dim Count As Integer
 
         paraDic.Add("@Is_SMS", IS_SMS)
         paraDic.Add("@Is_Mail", IS_EMAIL)
@@ -300,7 +287,6 @@ Public Class AlertDL
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
         sp = "sp_web_CreateTempAlerts"
         parameterlist = New Dictionary(Of String, Object)
         parameterlist.Add("@AlertType", AlertQueue.AlertType)
@@ -315,7 +301,6 @@ Public Class AlertDL
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
         sp = "sp_web_UpdateAlertBatch"
         parameterlist = New Dictionary(Of String, Object)
         parameterlist.Add("@AlertType", AlertQueue.AlertType)
@@ -330,7 +315,6 @@ Public Class AlertDL
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
         sp = "SP_Web_GetAlertsFailure"
         parameterlist = New Dictionary(Of String, Object)
         parameterlist.Add("@TrayId", TrayID)
@@ -341,7 +325,6 @@ Public Class AlertDL
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
         sp = "SP_Web_GetAlertsInQueue"
         parameterlist = New Dictionary(Of String, Object)
         parameterlist.Add("@TrayId", TrayID)
@@ -352,7 +335,6 @@ Public Class AlertDL
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
         sp = "SP_Web_GetAlertsSuccess"
         parameterlist = New Dictionary(Of String, Object)
         parameterlist.Add("@TrayId", TrayID)
@@ -367,7 +349,6 @@ Public Class AlertDL
         Dim sqlHelp As New SQLHelper
         Dim sp As String
         Dim parameterlist As Dictionary(Of String, Object)
-        Dim paralist As List(Of String)
         sp = "SP_Web_CancelAlerts"
         parameterlist = New Dictionary(Of String, Object)
         parameterlist.Add("@Alerttype", AlertType)
