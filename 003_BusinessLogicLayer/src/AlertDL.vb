@@ -68,9 +68,7 @@ Public Class AlertDL
 
         ' No parameters are sent, so the procedure acts on whatever it targets without any filter
         ' from the caller.
-        Dim flag As Integer = sqlHelp.ExecuteStoredProcedure(sp, Nothing, Nothing)
-
-        Return flag
+        Return sqlHelp.ExecuteStoredProcedure(sp, Nothing, Nothing)
 
     End Function
 
@@ -275,8 +273,7 @@ Public Class AlertDL
         Dim parameterlist As Dictionary(Of String, Object)
         parameterlist = New Dictionary(Of String, Object)
         parameterlist.Add("@GUID", GUID)
-        Dim dt As DataTable = objsql.GetSingleTableResultSet(sp, parameterlist, Nothing)
-        Return dt
+        Return objsql.GetSingleTableResultSet(sp, parameterlist, Nothing)
     End Function
 
     ''' <summary>
