@@ -1,5 +1,3 @@
-Imports System.Data.Entity
-
 ''' <summary>
 ''' Holds the input for one alert: sender, recipient address and name, body, subject, two
 ''' attachments and the account to send from.
