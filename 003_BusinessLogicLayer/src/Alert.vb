@@ -60,7 +60,7 @@ Public Class Alert
     ''' any other type through SMSAlert.
     ''' </summary>
     Public Sub InvokeAlert()
-        If Alert_Type = 2 Or Alert_Type = 3 Or Alert_Type = 4 Then
+        If Alert_Type = AlertType.Email Or Alert_Type = AlertType.HTMLEmail Or Alert_Type = AlertType.EmbeddedEmail Then
             EmailAlert.AddReciverName()
             EmailAlert.AddUnsubscriber()
             EmailAlert.PrepareAlternativeView()
@@ -75,7 +75,7 @@ Public Class Alert
 
     Public Sub PostAlertAction(ByVal AlertRepository As IAlertRepository)
         Sent_Date = Date.Now
-        If Alert_Type = 2 Or Alert_Type = 3 Or Alert_Type = 4 Then
+        If Alert_Type = AlertType.Email Or Alert_Type = AlertType.HTMLEmail Or Alert_Type = AlertType.EmbeddedEmail Then
             EmailStatus = IIf(EmailSent, Utility.BitYesNo.Yes, Utility.BitYesNo.No)
         Else
             SmsStatus = smsAlert.SMSResponseStatus

@@ -105,7 +105,7 @@ Public Class EmailAlert
 
       ' Type 3 result: the caller's text in its own html wrapper, followed by the whole file read
       ' from HTMLRootFilePath.
-      If EmailType = 3 Then 'HTML 
+      If EmailType = Infrastructure.AlertType.HTMLEmail Then 'HTML 
 
         'Set the message delivered body required to loaded with HTML page  
         Dim myReader As StreamReader = New StreamReader(HTMLRootFilePath)
@@ -117,11 +117,11 @@ Public Class EmailAlert
         Message = Message & " </br>" & MessageText
 
         myReader.Dispose()
-      ElseIf EmailType = 2 Then ' Text mail formating
+      ElseIf EmailType = Infrastructure.AlertType.Email Then ' Text mail formating
 
         Message = "<html><body><br> <p> " & Trim(Message) & System.Environment.NewLine & " </p></body></html>"
 
-      ElseIf EmailType = 4 Then
+      ElseIf EmailType = Infrastructure.AlertType.EmbeddedEmail Then
         Dim MessageText As String
         ' With a blank image path every hotspot is fixed and has an empty link. Otherwise the
         ' first hotspot takes X1, Y1, X2, Y2 and URL from EmbeddeImage.
@@ -197,7 +197,7 @@ Public Class EmailAlert
     ' Only types 2, 3 and 4 set a body or views. Any other type, including 5, sends no body text.
     Select Case EmailType
 
-      Case 2
+      Case Infrastructure.AlertType.Email
 
         objMailMessage.IsBodyHtml = True
 
@@ -222,11 +222,11 @@ Public Class EmailAlert
         objMailMessage.AlternateViews.Add(plainTextView)
         objMailMessage.AlternateViews.Add(htmlView)
 
-      Case 3 'HTML 
+      Case Infrastructure.AlertType.HTMLEmail 'HTML 
         objMailMessage.Body = MessageBody
         objMailMessage.IsBodyHtml = True
 
-      Case 4
+      Case Infrastructure.AlertType.EmbeddedEmail
         ' This method has no Try, so a missing image file throws to the caller. The ContentId must
         ' stay "msgimage" to match the img src.
         objLinkedResource = New System.Net.Mail.LinkedResource(Me.EmbeddeImage.Path, "image/jpeg")
@@ -246,7 +246,7 @@ Public Class EmailAlert
         objMailMessage.AlternateViews.Add(haveView)
         objMailMessage.AlternateViews.Add(haveViewImage)
 
-      Case 5
+      Case Infrastructure.AlertType.AppPopup
     End Select
 
   End Sub
