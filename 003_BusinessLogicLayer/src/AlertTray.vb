@@ -17,7 +17,7 @@ Public Class AlertTray
         ' 01/01/1900 marks a tray that is not yet completed. Day and month are both 01, so the
         ' culture's date order gives the same date.
         CompletedOn = CDate("01/01/1900")
-        TrayStatus = 1
+        TrayStatus = AlertTrayStatus.Busy
         SuccessInNos = 0
         FailureInNos = 0
         Remark = "In Progress"
@@ -114,7 +114,7 @@ Public Class AlertTray
         'Insert Or Update Tray Information in tblAlertTray 
         Me.TrayId = IAlertTray.InsertUpdate(Me)
         'If tray type is Email then only check for embedded image
-        If Type = 4 Then
+        If Type = AlertType.EmbeddedEmail Then
             EmbeddedImage.TrayID = TrayId
             EmbeddedImage.EmbeddeImageID = IAlertTray.AddEmbededImageToTray(EmbeddedImage)
         End If
@@ -128,7 +128,7 @@ Public Class AlertTray
             Case 1
                 'if the call is answered and saved with some disposition 
                 Me.SuccessInNos += 1
-            Case 2
+            Case CallStatus.Fail
                 'If the call is Failed i.e. cannot dial call was Busy or No answered
                 Me.FailureInNos += 1
         End Select
@@ -155,7 +155,7 @@ Public Class AlertTray
         'This function will be called in case if Server is restarted 
 
         'CompleteOn is date on which tray is finished up
-        Me.TrayStatus = 4
+        Me.TrayStatus = AlertTrayStatus.Flushed
         ' Shares status 4 with TrayDiscarded, so only Remark tells the two apart.
         Me.Remark = "Server Restarted"
         Me.CompletedOn = Date.Now
@@ -164,7 +164,7 @@ Public Class AlertTray
 
     Public Sub TrayDiscarded()
         'CompleteOn is date on which tray is finished up
-        Me.TrayStatus = 4
+        Me.TrayStatus = AlertTrayStatus.Canceled
         Me.Remark = "Process Canceled"
         Me.CompletedOn = Date.Now
 
@@ -174,7 +174,7 @@ Public Class AlertTray
         'Tray has been excuted ie. status= 2
         'Remak the process is excuted successfully
         'CompleteOn is date on which tray is finished up
-        Me.TrayStatus = 2
+        Me.TrayStatus = AlertTrayStatus.Success
         Me.Remark = "Processed Successfully"
         Me.CompletedOn = Date.Now
 
@@ -183,7 +183,7 @@ Public Class AlertTray
     Public Sub TerminateAlertTray()
         'Tray has been excuted and canceled ie. Status = 3
         'CompleteOn is date on which tray is finished up
-        Me.TrayStatus = 3
+        Me.TrayStatus = AlertTrayStatus.Failed
         ' Remark is left as it was.
         Me.CompletedOn = Date.Now
     End Sub
