@@ -110,13 +110,13 @@ Public Class AlertTray
     ''' image is tied to it. For Type 4, EmbeddedImage must be set beforehand or this throws
     ''' NullReferenceException.
     ''' </summary>
-    Public Sub BookAlertTray(ByVal IAlertTray As AlertTrayDL)
+    Public Sub BookAlertTray(ByVal AlertTrayDL As AlertTrayDL)
         'Insert Or Update Tray Information in tblAlertTray 
-        Me.TrayId = IAlertTray.InsertUpdate(Me)
+        Me.TrayId = AlertTrayDL.InsertUpdate(Me)
         'If tray type is Email then only check for embedded image
         If Type = AlertType.EmbeddedEmail Then
             EmbeddedImage.TrayID = TrayId
-            EmbeddedImage.EmbeddeImageID = IAlertTray.AddEmbededImageToTray(EmbeddedImage)
+            EmbeddedImage.EmbeddeImageID = AlertTrayDL.AddEmbededImageToTray(EmbeddedImage)
         End If
     End Sub
 
