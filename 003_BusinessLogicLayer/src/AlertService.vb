@@ -189,15 +189,15 @@ Public Class AlertService
         Dim AlertTrayFailedCount As Integer = 0
         Dim AlertTrayTotalRecords As Integer = 0
 
-        Dim IBatch As AlertTray = Me.AlertTray
+        Dim alertTrayBatch As AlertTray = Me.AlertTray
 
         Me.Exceptioncount = 0
 
         ''---------Prepare the ALERTTRAY-------------
         Try
-            IBatch.CalculateBatchSize()
+            alertTrayBatch.CalculateBatchSize()
 
-            For BatchCount As Integer = 0 To IBatch.TotalBatchesInTray - 1
+            For BatchCount As Integer = 0 To alertTrayBatch.TotalBatchesInTray - 1
                 Dim AlertCount As Integer = 0
                 Try
 
@@ -219,28 +219,28 @@ Public Class AlertService
 
             Next
 
-            IBatch.ReleaseAlertTray()
-            AlertTrayDL.InsertUpdate(IBatch)
+            alertTrayBatch.ReleaseAlertTray()
+            AlertTrayDL.InsertUpdate(alertTrayBatch)
 
 
 
         Catch ex As SqlClient.SqlException
             Dim errorLog As New ErrorLogger
-            IBatch.Remark = "Process Terminated for Database Error"
+            alertTrayBatch.Remark = "Process Terminated for Database Error"
             errorLog.ErrorMessageDescription = "Process Terminated for Database Error | Error:" & ex.Message.ToString.Trim() & "]; " & DebugInfo() & "]; [STACK_TRACE: " & ex.StackTrace.ToString.Trim() & "]"
-            IBatch.CreateAlertTrayErrorLog(errorLog.ErrorMessageDescription)
-            IBatch.TerminateAlertTray()
-            AlertTrayDL.InsertUpdate(IBatch)
+            alertTrayBatch.CreateAlertTrayErrorLog(errorLog.ErrorMessageDescription)
+            alertTrayBatch.TerminateAlertTray()
+            AlertTrayDL.InsertUpdate(alertTrayBatch)
             AlertTrayDL.SaveTrayException(errorLog)
             Exit Sub
         Catch ex As Exception
             Dim errorLog As New ErrorLogger
-            IBatch.Remark = "Process Cancelled for Unknown error,check Error Handler or Error Handler file "
+            alertTrayBatch.Remark = "Process Cancelled for Unknown error,check Error Handler or Error Handler file "
             errorLog.ErrorMessageDescription = "[Alert Tray MSG:" & ex.Message.ToString.Trim() & "]; " & DebugInfo() & "]; [STACK_TRACE: " & ex.StackTrace.ToString.Trim() & "]"
 
-            IBatch.CreateAlertTrayErrorLog(errorLog.ErrorMessageDescription)
-            IBatch.TerminateAlertTray()
-            AlertTrayDL.InsertUpdate(IBatch)
+            alertTrayBatch.CreateAlertTrayErrorLog(errorLog.ErrorMessageDescription)
+            alertTrayBatch.TerminateAlertTray()
+            AlertTrayDL.InsertUpdate(alertTrayBatch)
             AlertTrayDL.SaveTrayException(errorLog)
 
             Exit Sub
