@@ -70,9 +70,6 @@ Public Class AlertService
         End If
     End Function
     Sub SendAlert(ByVal IsAlertToAll As Boolean, IsDatabase As Integer)
-        Dim AlertTraySentCount As Integer = 0
-        Dim AlertTrayFailedCount As Integer = 0
-        Dim AlertTrayTotalRecords As Integer = 0
         ' Starts the shared retry budget fresh for this run.
         Me.Exceptioncount = 0
 
@@ -184,10 +181,6 @@ Public Class AlertService
     End Sub
 
     Sub SendAlertNew(ByVal DraftId As Integer)
-
-        Dim AlertTraySentCount As Integer = 0
-        Dim AlertTrayFailedCount As Integer = 0
-        Dim AlertTrayTotalRecords As Integer = 0
 
         Dim alertTrayBatch As AlertTray = Me.AlertTray
 
