@@ -74,12 +74,12 @@ Public Class AlertTrayDL
     ''' no rows the object comes back unchanged.
     ''' </summary>
     Public Function GetAlertTrayReport(ByVal AlertTray) As BusinessLogicLayer.AlertTray Implements IAlertTrayRepository.GetAlertTrayReport
-        Dim obi As New SQLHelper()
+        Dim objhelper As New SQLHelper()
         Dim spname As String = "sp_webGetAlertTrayReport"
         Dim parameter As New Dictionary(Of String, Object)()
         Dim dt As New DataTable()
         parameter.Add("@TrayId", AlertTray.TrayId)
-        dt = obi.GetMultipleResultSets(spname, parameter, Nothing).Tables(0)
+        dt = objhelper.GetMultipleResultSets(spname, parameter, Nothing).Tables(0)
         If dt.Rows.Count > 0 Then
             AlertTray.TrayId = dt.Rows(0)("TrayId")
             AlertTray.TrayStatus = dt.Rows(0)("TrayStatus")
