@@ -167,10 +167,8 @@ Public Class AlertTrayDL
         Dim objhelper As New SQLHelper()
         Dim spname As String = "SP_Web_GetHTMLFilePath"
         Dim paramCust As New Dictionary(Of String, Object)()
-        Dim isCustAdded As New Object
         paramCust.Add("@TrayId", TrayId)
-        isCustAdded = objhelper.GetSingleResult(spname, paramCust, Nothing)
-        Return isCustAdded
+        Return objhelper.GetSingleResult(spname, paramCust, Nothing)
     End Function
 
 
@@ -181,8 +179,7 @@ Public Class AlertTrayDL
         paramCust.Add("@TrayId", TrayId)
         paramCust.Add("@UpdateFor", UpdateFor)
         paramCust.Add("@AlertType", AlertType)
-        Dim isAdded = objhelper.ExecuteStoredProcedure(spname, paramCust, Nothing)
-        Return (isAdded)
+        Return objhelper.ExecuteStoredProcedure(spname, paramCust, Nothing)
     End Function
 
     ''' <summary>
@@ -194,8 +191,7 @@ Public Class AlertTrayDL
         Dim paramCust As New Dictionary(Of String, Object)()
         paramCust.Add("@TrayId", TrayId)
         paramCust.Add("@Pending", Pending)
-        Dim isAdded = objhelper.ExecuteStoredProcedure(spname, paramCust, Nothing)
-        Return (isAdded)
+        Return objhelper.ExecuteStoredProcedure(spname, paramCust, Nothing)
     End Function
 
     Public Function DiscardAlertTray(ByVal TrayId As Integer) Implements IAlertTrayRepository.DiscardAlertTray
@@ -203,8 +199,7 @@ Public Class AlertTrayDL
         Dim spname As String = "SP_Web_DiscardAlertTray"
         Dim paramCust As New Dictionary(Of String, Object)()
         paramCust.Add("@TrayId", TrayId)
-        Dim isAdded = objhelper.ExecuteStoredProcedure(spname, paramCust, Nothing)
-        Return (isAdded)
+        Return objhelper.ExecuteStoredProcedure(spname, paramCust, Nothing)
     End Function
 
     Public Function AddEmbededImageToTray(ByVal Image) As Integer Implements IAlertTrayRepository.AddEmbededImageToTray
@@ -235,7 +230,6 @@ Public Class AlertTrayDL
         Dim paramCusts As New Dictionary(Of String, Object)()
         Dim dt As New DataTable()
         Dim Image As New BusinessLogicLayer.EmbeddeImage()
-        Dim Images As Object = New Object
         paramCusts.Add("@TrayId", TrayID)
         dt = objhelper.GetMultipleResultSets(spname, paramCusts, Nothing).Tables(0)
         If dt.Rows.Count > 0 Then
@@ -249,8 +243,7 @@ Public Class AlertTrayDL
             Image.Y2Coordinate = dt.Rows(0)("Y2Coordinate")
             Image.Type = dt.Rows(0)("ContentType")
         End If
-        Images = Image
-        Return Images
+        Return Image
 
     End Function
 
