@@ -10,26 +10,26 @@ Public Class Broker1DL
     ''' </summary>
     Public Function GetBrokerList() As List(Of Object)
         Dim Dt As New DataTable
-        Dim SobjacList As New List(Of BusinessLogicLayer.Broker)
-        Dim Sobjac As BusinessLogicLayer.Broker
-        Dim conList As New List(Of Object)
+        Dim objBrokerList As New List(Of BusinessLogicLayer.Broker)
+        Dim objBroker As BusinessLogicLayer.Broker
+        Dim listObject As New List(Of Object)
         Dim strSQL_Select_SP As String = "SP_Web_GetBrokerList"
-        Dim objsql_del As New Infrastructure.SQLHelper
-        Sobjac = New BusinessLogicLayer.Broker()
+        Dim objsql As New Infrastructure.SQLHelper
+        objBroker = New BusinessLogicLayer.Broker()
         'no parameters required.
-        Dt = objsql_del.GetMultipleResultSets(strSQL_Select_SP, Nothing, Nothing).Tables(0)
+        Dt = objsql.GetMultipleResultSets(strSQL_Select_SP, Nothing, Nothing).Tables(0)
         For Each dr As DataRow In Dt.Rows
-            Sobjac = New BusinessLogicLayer.Broker()
+            objBroker = New BusinessLogicLayer.Broker()
             ' Columns Broker_id and Broker_Name must exist in the first result set, or the lookup
             ' throws.
-            Sobjac.Id = dr("Broker_id")
-            Sobjac.Name = dr("Broker_Name")
-            SobjacList.Add(Sobjac)
+            objBroker.Id = dr("Broker_id")
+            objBroker.Name = dr("Broker_Name")
+            objBrokerList.Add(objBroker)
         Next
 
-        conList.Add(SobjacList)
+        listObject.Add(objBrokerList)
 
-        Return conList
+        Return listObject
     End Function
 
 End Class
