@@ -116,16 +116,12 @@ Public Class ContactDL
 
     End Function
     Public Function AlertsSelectInsertForDatabase(Contactchecklist As Infrastructure.Contactchecklist, pageIndex As Integer, pageSize As Integer, alert As Object) As Integer
-        Dim ds As New DataSet
         Dim rowsAffected As Integer
-        Dim contactList As New List(Of Contact)
-        Dim listObject As New List(Of Object)()
 
         Dim parameter As Dictionary(Of String, Object)
         Dim outputParam As List(Of String)
         Dim spName As String = "SP_Web_AlertsSelectInsertFromContacts"
         Dim helper As New SQLHelper()
-        Dim contactItem As New Contact
         parameter = New Dictionary(Of String, Object)()
         rowsAffected = 0
         parameter.Add("@event_ID", Contactchecklist.EventId)
@@ -186,16 +182,12 @@ Public Class ContactDL
         Return rowsAffected
     End Function
     Public Function AlertSelectInsert(Contactchecklist As Infrastructure.Contactchecklist, pageIndex As Integer, pageSize As Integer, contactType As Integer, alert As Object) As Integer
-        Dim ds As New DataSet
         Dim rowsAffected As Integer
-        Dim contactList As New List(Of Contact)
-        Dim listObject As New List(Of Object)()
 
         Dim parameter As Dictionary(Of String, Object)
         Dim outputParam As List(Of String)
         Dim spName As String = "SP_Web_AlertSelectInsert"
         Dim helper As New SQLHelper()
-        Dim contactItem As New Contact
         parameter = New Dictionary(Of String, Object)()
         rowsAffected = 0
 
