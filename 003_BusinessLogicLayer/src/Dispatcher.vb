@@ -100,8 +100,7 @@ Public Class Dispatcher
     ''' inside catch blocks, that exception would leave DispatchAlert.
     ''' </summary>
     Public Function DebugInfo(ByVal Alert As BusinessLogicLayer.Alert) As String
-        Dim strDebugInfo As String = "[DEBUG_INFO:Error  Contact:" & Alert.Name.Trim() & ";Mobile= " & Alert.To_Mobile.Trim() & ";Email=" & Alert.To_email.Trim()
-        Return strDebugInfo
+        Return "[DEBUG_INFO:Error  Contact:" & Alert.Name.Trim() & ";Mobile= " & Alert.To_Mobile.Trim() & ";Email=" & Alert.To_email.Trim()
     End Function
 
 End Class
