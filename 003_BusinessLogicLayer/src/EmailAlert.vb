@@ -176,7 +176,6 @@ Public Class EmailAlert
     If Not Convert.ToString(Trim(AttachmentFile1)) = "" And (demand = "Yes") Then
 
       Dim filepicture1 As String = Trim(AttachmentFile1)
-      Dim myfileName As String = Chr(34)
 
       If File.Exists(AttachmentFile1) Then
 
