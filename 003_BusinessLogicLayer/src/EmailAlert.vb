@@ -110,8 +110,7 @@ Public Class EmailAlert
         'Set the message delivered body required to loaded with HTML page  
         Dim myReader As StreamReader = New StreamReader(HTMLRootFilePath)
 
-        Dim MessageHtml As String = myReader.ReadToEnd()
-        Dim MessageText As String = MessageHtml
+        Dim MessageText As String = myReader.ReadToEnd()
         Message = "<Html><body></br><p>" & Message & "</P></body></Html>"
 
         Message = Message & " </br>" & MessageText
