@@ -230,19 +230,19 @@ Public Class EmailAlert
         objLinkedResource = New System.Net.Mail.LinkedResource(Me.EmbeddeImage.Path, "image/jpeg")
         objLinkedResource.ContentId = "msgimage"
 
-        Dim haveView As System.Net.Mail.AlternateView
-        haveView = System.Net.Mail.AlternateView.CreateAlternateViewFromString( _
+        Dim plainTextView As System.Net.Mail.AlternateView
+        plainTextView = System.Net.Mail.AlternateView.CreateAlternateViewFromString( _
         MessageBody _
          , Nothing _
         , "text/plain")
 
         'Create the HTML view with embedded image
 
-        Dim haveViewImage As System.Net.Mail.AlternateView = System.Net.Mail.AlternateView.CreateAlternateViewFromString(MessageBody, Nothing, "text/html")
+        Dim htmlView As System.Net.Mail.AlternateView = System.Net.Mail.AlternateView.CreateAlternateViewFromString(MessageBody, Nothing, "text/html")
         ' The image goes with the HTML view as the resource its cid:msgimage names.
-        haveViewImage.LinkedResources.Add(objLinkedResource)
-        objMailMessage.AlternateViews.Add(haveView)
-        objMailMessage.AlternateViews.Add(haveViewImage)
+        htmlView.LinkedResources.Add(objLinkedResource)
+        objMailMessage.AlternateViews.Add(plainTextView)
+        objMailMessage.AlternateViews.Add(htmlView)
 
       Case Infrastructure.AlertType.AppPopup
     End Select
