@@ -43,8 +43,6 @@ Public Class EmployeeBL
 #Region "Insert"
 
     Public Function InsertUpdateEmployee(ByVal objEmployee As Employee) As Integer
-        Dim mintRowsAffected As Integer
-
         Dim mDictParameters As New Dictionary(Of String, Object)
         mDictParameters.Add("@Emp_id", objEmployee.Employee_id)
         mDictParameters.Add("@EmpNm", objEmployee.Employee_Name)
@@ -60,8 +58,7 @@ Public Class EmployeeBL
         mDictParameters.Add("@Group_Id", objEmployee.Group_Id)
         mDictParameters.Add("@Tree_Id", objEmployee.Tree_Id)
         mDictParameters.Add("@GUID", objEmployee.GUID)
-        mintRowsAffected = mobjEmployeeDL.InsertUpadateRecord(mDictParameters)
-        Return mintRowsAffected
+        Return mobjEmployeeDL.InsertUpadateRecord(mDictParameters)
     End Function
 
 #End Region
@@ -69,15 +66,13 @@ Public Class EmployeeBL
 #Region "Delete"
 
     Public Function DeleteEmployee(ByVal intEmployeeID As Integer) As Integer
-        Dim mintRowsAffected As Integer
         Dim mDictParameters As New Dictionary(Of String, Object)
         '****************************Delete************************************
         mDictParameters.Add("@id", intEmployeeID)
 
         '****************************Delete************************************
 
-        mintRowsAffected = mobjEmployeeDL.DeleteRecord(mDictParameters)
-        Return mintRowsAffected
+        Return mobjEmployeeDL.DeleteRecord(mDictParameters)
     End Function
 
 #End Region
@@ -93,24 +88,20 @@ Public Class EmployeeBL
 #Region "GetAllEmployee"
 
     Public Function GetAllEmployee(ByRef objEmployee As Employee) As DataTable
-        Dim objDataTable As DataTable
         Dim mDictParameters As New Dictionary(Of String, Object)
         mDictParameters.Add("@Login_Id", objEmployee.Login_Id)
         mDictParameters.Add("@Employee_id", objEmployee.Employee_id)
         mDictParameters.Add("@GUID", objEmployee.GUID)
 
-        objDataTable = mobjEmployeeDL.GetAllEmployee(mDictParameters)
-        Return objDataTable
+        Return mobjEmployeeDL.GetAllEmployee(mDictParameters)
     End Function
 
     Public Function GetEmployeeForEdit(ByVal intEmployeeId As Integer, ByVal intGUID As Integer) As DataTable
-        Dim objDataTable As DataTable
         Dim mDictParameters As New Dictionary(Of String, Object)
         mDictParameters.Add("@EmployeeID", intEmployeeId)
         mDictParameters.Add("@GUID", intGUID)
 
-        objDataTable = mobjEmployeeDL.GetEmployeeForEdit(mDictParameters)
-        Return objDataTable
+        Return mobjEmployeeDL.GetEmployeeForEdit(mDictParameters)
 
     End Function
 #End Region
@@ -175,13 +166,11 @@ Public Class EmployeeBL
 #Region "---- Check Before Delete----"
 
     Public Function CheckBeforeDelete(ByVal intEmployeeId As Integer, ByVal intGUID As Integer) As DataTable
-        Dim objDataTable As DataTable
         Dim mDictParameters As New Dictionary(Of String, Object)
         mDictParameters.Add("@EmployeeId", intEmployeeId)
         mDictParameters.Add("@GUID", intGUID)
 
-        objDataTable = mobjEmployeeDL.CheckBeforeDelete(mDictParameters)
-        Return objDataTable
+        Return mobjEmployeeDL.CheckBeforeDelete(mDictParameters)
 
     End Function
 
