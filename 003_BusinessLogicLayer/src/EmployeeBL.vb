@@ -139,7 +139,6 @@ Public Class EmployeeBL
 
         Dim mEmployee As New Employee
         mEmployee.Employee_id = CType(objEachRow("Employee_id"), Integer)
-        mEmployee.Employee_id = CType(objEachRow("Employee_id"), Integer)
         mEmployee.Employee_Name = CType(objEachRow("Employee_Name"), String)
         mEmployee.Employee_Ph = IIf(IsDBNull(objEachRow("Employee_Ph")), "", objEachRow("Employee_Ph"))
         mEmployee.Employee_Address = IIf(IsDBNull(objEachRow("Employee_Address")), "", objEachRow("Employee_Address"))
