@@ -17,7 +17,6 @@ Public Class EncryptionBLL
     Public Function Decryptdata(ByVal encryptID As String) As String
 
         Dim UTF8 As New System.Text.UTF8Encoding()
-        Dim dataBack As String = String.Empty
 
 
         Dim decoder As System.Text.Decoder = UTF8.GetDecoder()
@@ -30,9 +29,7 @@ Public Class EncryptionBLL
         Dim dataB(charCount - 1) As Char
         decoder.GetChars(enc, 0, enc.Length, dataB, 0)
 
-        dataBack = dataB
-
-        Return dataBack
+        Return dataB
     End Function
 
 #End Region
@@ -41,14 +38,11 @@ Public Class EncryptionBLL
 
     Public Function Encryptdata(ByVal ID As String) As String
 
-        Dim dataBack As String = String.Empty
-
         Dim data() As Byte = New Byte(ID.Length - 1) {}
 
 
         data = System.Text.Encoding.UTF8.GetBytes(ID)
-        dataBack = Convert.ToBase64String(data)
-        Return dataBack
+        Return Convert.ToBase64String(data)
 
     End Function
 
