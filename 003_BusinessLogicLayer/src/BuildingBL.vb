@@ -54,18 +54,14 @@ Public Class BuildingBL
 
     'Units of a building
     Public Function GetUnitList(ByVal BldgId As Integer) As List(Of Unit)
-        Dim mobjListBuilding As New List(Of Unit)
         Dim mobjSaleUnitDefinationDL As New SaleUnitDefinationDL
-        mobjListBuilding = mobjSaleUnitDefinationDL.GetUnitBuildingWise(BldgId)
-        Return mobjListBuilding
+        Return mobjSaleUnitDefinationDL.GetUnitBuildingWise(BldgId)
     End Function
 
     'Wings of a building
     Public Function GetWingList(ByVal intBldgID As Integer) As List(Of Wing)
-        Dim mobjListWing As New List(Of Wing)
         Dim mobjWingDL As New WingDL
-        mobjListWing = mobjWingDL.GetWingList(intBldgID)
-        Return mobjListWing
+        Return mobjWingDL.GetWingList(intBldgID)
     End Function
 
     ''' <summary>
