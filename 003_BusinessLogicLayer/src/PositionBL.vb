@@ -1,7 +1,6 @@
 Imports System.Data
 Imports System.Data.SqlClient
 Imports Infrastructure
-Imports Infrastructure.GlobalConstants
 Public Class PositionBL
     ''' <summary>
     ''' One PositionDL is created per PositionBL instance and shared by all of its calls.

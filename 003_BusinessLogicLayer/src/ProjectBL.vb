@@ -2,7 +2,6 @@ Imports System.Data
 Imports System.Data.SqlClient
 Imports DataAccessLayer
 Imports Infrastructure
-Imports Infrastructure.GlobalConstants
 Public Class Project
     Public Property Id() As Integer
 

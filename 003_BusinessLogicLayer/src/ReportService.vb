@@ -1,5 +1,3 @@
-Imports EntityFramework.Report
-Imports InfraStructure.Validations
 Imports DataAccessLayer
 Public Class ReportService
     ''' <summary>

@@ -1,11 +1,7 @@
 Imports DataAccessLayer
 Imports EntityFramework
 Imports System.Data
-Imports Microsoft.Practices.EnterpriseLibrary.Data
-Imports Microsoft.Practices.EnterpriseLibrary.Data.Sql
 Imports System.Data.SqlClient
-Imports InfraStructure.Validations
-Imports InfraStructure.LogManager
 
 ''' <summary>
 ''' Mostly forwards to one ReportsDL held for the life of this object; only the call-centre note is

@@ -1,4 +1,3 @@
-Imports Infrastructure.BaseBusinessLogic
 Public Class Scheduler
     Public Property Id As Integer
     Public Property ScheduleFor As Integer
