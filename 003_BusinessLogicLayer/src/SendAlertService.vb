@@ -133,12 +133,10 @@ Public Class SendAlertService
         Return alert
     End Function
     Public Sub SendAlerts()
-        Dim Alerts As New List(Of Alert)
         Dim jk As Integer = 0
         Dim Id As Integer
         Dim Path As String
-        Dim AlertType As Integer
-        Dim result, result1 As Integer
+        Dim result As Integer
         Dim clearEmailPool As Integer = 0
         'Create Alert Temporary Tables on Database
         objAlertDL.CreateAlertsTempTables(AlertQueue)
@@ -158,8 +156,6 @@ Public Class SendAlertService
                         ' Drops the previous tray's agent first, so that no item of this tray can
                         ' take it, even when this tray's agent cannot be made.
                         objPool.Clear()
-                        'Set the AlertType
-                        AlertType = Item.Alert_Type
                         ' Types 2, 3 and 4 are email and anything else is SMS. Type 3 also needs
                         ' the tray's HTML path, and type 4 needs an embedded image.
                         If Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4 Then
@@ -301,12 +297,9 @@ Public Class SendAlertService
     End Sub
 
     Public Sub SendAlertsAsync()
-        Dim Alerts As New List(Of Alert)
-        Dim jk As Integer = 0
         Dim Id As Integer
         Dim Path As String
-        Dim AlertType As Integer
-        Dim result, result1 As Integer
+        Dim result As Integer
         Dim clearEmailPool As Integer = 0
         'Create Alert Temporary Tables on Database
         objAlertDL.CreateAlertsTempTables(AlertQueue)
