@@ -133,7 +133,7 @@ Public Class SendAlertService
         Return alert
     End Function
     Public Sub SendAlerts()
-        Dim jk As Integer = 0
+        Dim intCurrentTray As Integer = 0
         Dim Id As Integer
         Dim Path As String
         Dim result As Integer
@@ -151,8 +151,8 @@ Public Class SendAlertService
                 Try
                     'Check if Any Alert is Generated under different Alert Tray
                     'then update the AlertQueue accordingly; Implies Single and Multiple Alert Tray detection
-                    If jk <> Item.TrayUsed Then
-                        jk = Item.TrayUsed
+                    If intCurrentTray <> Item.TrayUsed Then
+                        intCurrentTray = Item.TrayUsed
                         ' Drops the previous tray's agent first, so that no item of this tray can
                         ' take it, even when this tray's agent cannot be made.
                         objPool.Clear()
