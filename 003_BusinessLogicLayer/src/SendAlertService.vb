@@ -103,7 +103,7 @@ Public Class SendAlertService
         objEmailAlert.Subject = Alert.emailsubject
         objEmailAlert.HTMLRootFilePath = Alert.HtmlRootFilePath
         objEmailAlert.AddNewLineCharacter()
-        If Alert.Alert_Type = 4 Then
+        If Alert.Alert_Type = AlertType.EmbeddedEmail Then
             ' Set before ComposeMessage, which runs only after every field is filled.
             objEmailAlert.EmbeddeImage = AlertTrayDL.GetEmbededImageForTray(Alert.TrayUsed)
         End If
@@ -115,7 +115,7 @@ Public Class SendAlertService
     ''' Changes alert in place. Callers ignore the returned value.
     ''' </summary>
     Private Function CreateRecipant(ByRef alert As Alert)
-        If alert.Alert_Type = 2 Or alert.Alert_Type = 3 Or alert.Alert_Type = 4 Then
+        If alert.Alert_Type = AlertType.Email Or alert.Alert_Type = AlertType.HTMLEmail Or alert.Alert_Type = AlertType.EmbeddedEmail Then
             alert.EmailAlert.RecipientEmailID = alert.To_email
             alert.EmailAlert.RecipientName = alert.Name
             alert.EmailAlert.CreateEmailMessage()
@@ -158,14 +158,14 @@ Public Class SendAlertService
                         objPool.Clear()
                         ' Types 2, 3 and 4 are email and anything else is SMS. Type 3 also needs
                         ' the tray's HTML path, and type 4 needs an embedded image.
-                        If Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4 Then
+                        If Item.Alert_Type = AlertType.Email Or Item.Alert_Type = AlertType.HTMLEmail Or Item.Alert_Type = AlertType.EmbeddedEmail Then
                             'Create EmailAgent for each AlertTray
                             Id = EmailAccountDL.GetEmailAccountID(Item.TrayUsed)
                             objEmailAccount = EmailAccountDL.GetEmailAccountDetail(Id)
                             Item.EmailAccount = objEmailAccount
                             Item.EmailAccount.Subject = Item.emailsubject
                             'HTML file path fetch for this tray if type =3; 
-                            If Item.Alert_Type = 3 Then
+                            If Item.Alert_Type = AlertType.HTMLEmail Then
                                 Path = AlertTrayDL.GetHtmlFilePath1(Item.TrayUsed)
                                 Item.HtmlRootFilePath = Path
                             End If
@@ -180,7 +180,7 @@ Public Class SendAlertService
                     Else
                         'SET the AlertTracker to same AlertTray as the Pool AlertTray is same
                         'Allocate the same Emailagent from the pool
-                        If Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4 Then
+                        If Item.Alert_Type = AlertType.Email Or Item.Alert_Type = AlertType.HTMLEmail Or Item.Alert_Type = AlertType.EmbeddedEmail Then
                             'Return the Same Email Account from the Pool
                             Item.EmailAlert = objPool.Dequeue()
 
@@ -193,8 +193,8 @@ Public Class SendAlertService
                     CreateRecipant(Item)
 
                     If clearEmailPool = 4 Then
-                        Item.EmailStatus = 3
-                        Item.SmsStatus = 99
+                        Item.EmailStatus = EmailStatus.Cancelled
+                        Item.SmsStatus = CurrentSmsStatus.Cancelled
                     Else
                         Item.InvokeAlert()
                     End If
@@ -209,14 +209,14 @@ Public Class SendAlertService
 
                     'Against Item Enqueue again for Utilizing it again
                     ' By the same types that took it: 2, 3 and 4 the e-mail agent, any other the SMS one.
-                    If Not (Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4) Then
+                    If Not (Item.Alert_Type = AlertType.Email Or Item.Alert_Type = AlertType.HTMLEmail Or Item.Alert_Type = AlertType.EmbeddedEmail) Then
                         objPool.Enqueue(Item.smsAlert)
                     Else
                         objPool.Enqueue(Item.EmailAlert)
 
                     End If
                 Catch wex As WebException
-                    If Not (Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4) Then
+                    If Not (Item.Alert_Type = AlertType.Email Or Item.Alert_Type = AlertType.HTMLEmail Or Item.Alert_Type = AlertType.EmbeddedEmail) Then
                         objPool.Enqueue(Item.smsAlert)
                     Else
                         objPool.Enqueue(Item.EmailAlert)
@@ -227,25 +227,25 @@ Public Class SendAlertService
                     AlertTrayDL.SaveTrayException(errorLog)
                     ' Web failures set status 0 on both channels. They are the only errors also
                     ' saved as a tray exception.
-                    Item.EmailStatus = 0
-                    Item.SmsStatus = 0
+                    Item.EmailStatus = EmailStatus.Pending
+                    Item.SmsStatus = CurrentSmsStatus.Pending
                     Item.Remark = "Web Exception"
                     Item.SmsRemark = "Web Exception"
                     result = objAlertDL.UpdateAlertStatus(Item)
                 Catch rex As SmtpFailedRecipientException
-                    If Not (Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4) Then
+                    If Not (Item.Alert_Type = AlertType.Email Or Item.Alert_Type = AlertType.HTMLEmail Or Item.Alert_Type = AlertType.EmbeddedEmail) Then
                         objPool.Enqueue(Item.smsAlert)
                     Else
                         objPool.Enqueue(Item.EmailAlert)
                     End If
-                    Item.EmailStatus = 4
+                    Item.EmailStatus = EmailStatus.InvalidRecipent
                     Item.Remark = "Invalid Reciepent"
                     result = objAlertDL.UpdateAlertStatus(Item)
                     Dim errorLog As New Infrastructure.ErrorLogger
                     errorLog.ErrorMessageDescription = "[Invoking Alert  Other Exception MSG:" & rex.Message.ToString().Trim() & "]; " & DebugInfo(Item) & "]; [STACK_TRACE: " & rex.StackTrace.ToString().Trim & "]"
                     AlertQueue.CreateAlertTrayErrorLog(errorLog.ErrorMessageDescription)
                 Catch ef As SmtpException
-                    If Not (Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4) Then
+                    If Not (Item.Alert_Type = AlertType.Email Or Item.Alert_Type = AlertType.HTMLEmail Or Item.Alert_Type = AlertType.EmbeddedEmail) Then
                         objPool.Enqueue(Item.smsAlert)
                     Else
                         objPool.Enqueue(Item.EmailAlert)
@@ -256,15 +256,15 @@ Public Class SendAlertService
                     ' Matches on the server's reply text. A syntax-error reply gets the same
                     ' status 4 as an invalid recipient, while other SMTP failures get 0.
                     If ef.Message.Contains("Syntax error in parameters or arguments") Then
-                        Item.EmailStatus = 4
+                        Item.EmailStatus = EmailStatus.InvalidRecipent
                     Else
-                        Item.EmailStatus = 0
+                        Item.EmailStatus = EmailStatus.Pending
 
                     End If
                     Item.Remark = "Smtp Exception"
                     result = objAlertDL.UpdateAlertStatus(Item)
                 Catch ex As Exception
-                    If Not (Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4) Then
+                    If Not (Item.Alert_Type = AlertType.Email Or Item.Alert_Type = AlertType.HTMLEmail Or Item.Alert_Type = AlertType.EmbeddedEmail) Then
                         objPool.Enqueue(Item.smsAlert)
                     Else
                         objPool.Enqueue(Item.EmailAlert)
@@ -283,7 +283,7 @@ Public Class SendAlertService
         End If
         ' Runs even when no alerts were loaded. A failure here is only logged, not rethrown.
         Try
-            Me.Scheduler.Status = 0
+            Me.Scheduler.Status = SchedulerStatus.Ideal
             Me.SchedulerDL.InsertUpdate(Me.Scheduler)
 
             objAlertDL.UpdateAlertsBatch(AlertQueue)
@@ -327,14 +327,14 @@ Public Class SendAlertService
                     ' Checked before each item, ahead of starting its thread.
                     DispatchPool.CheckDispatchPool()
 
-                    If Item.Alert_Type = 2 Or Item.Alert_Type = 3 Or Item.Alert_Type = 4 Then
+                    If Item.Alert_Type = AlertType.Email Or Item.Alert_Type = AlertType.HTMLEmail Or Item.Alert_Type = AlertType.EmbeddedEmail Then
                         'Create EmailAgent for each AlertTray
                         Id = EmailAccountDL.GetEmailAccountID(Item.TrayUsed)
                         objEmailAccount = EmailAccountDL.GetEmailAccountDetail(Id)
                         Item.EmailAccount = objEmailAccount
                         Item.EmailAccount.Subject = Item.emailsubject
                         'HTML file path fetch for this tray if type =3; 
-                        If Item.Alert_Type = 3 Then
+                        If Item.Alert_Type = AlertType.HTMLEmail Then
                             Path = AlertTrayDL.GetHtmlFilePath1(Item.TrayUsed)
                             Item.HtmlRootFilePath = Path
                         End If
@@ -349,8 +349,8 @@ Public Class SendAlertService
                     CreateRecipant(Item)
 
                     If clearEmailPool = 4 Then
-                        Item.EmailStatus = 3
-                        Item.SmsStatus = 99
+                        Item.EmailStatus = EmailStatus.Cancelled
+                        Item.SmsStatus = CurrentSmsStatus.Cancelled
                     Else
                         ' Each alert is sent on its own thread. The thread is registered with
                         ' DispatchPool after it starts.
@@ -364,14 +364,14 @@ Public Class SendAlertService
                     errorLog.ErrorMessageDescription = "[Invoking Alert Web Exception MSG:" & wex.Message.ToString().Trim() & "]; " & DebugInfo(Item) & "]; [STACK_TRACE: " & wex.StackTrace.ToString().Trim & "]"
                     AlertQueue.CreateAlertTrayErrorLog(errorLog.ErrorMessageDescription)
                     AlertTrayDL.SaveTrayException(errorLog)
-                    Item.EmailStatus = 0
-                    Item.SmsStatus = 0
+                    Item.EmailStatus = EmailStatus.Pending
+                    Item.SmsStatus = CurrentSmsStatus.Pending
                     Item.Remark = "Web Exception"
                     Item.SmsRemark = "Web Exception"
                     result = objAlertDL.UpdateAlertStatus(Item)
                 Catch rex As SmtpFailedRecipientException
                     DispatchPool.TotalDispatchesProcessed += 1
-                    Item.EmailStatus = 4
+                    Item.EmailStatus = EmailStatus.InvalidRecipent
                     Item.Remark = "Invalid Reciepent"
                     result = objAlertDL.UpdateAlertStatus(Item)
                     Dim errorLog As New Infrastructure.ErrorLogger
@@ -383,9 +383,9 @@ Public Class SendAlertService
                     errorLog.ErrorMessageDescription = "[Invoking Alert  SmtpException MSG:" & ef.Message.ToString().Trim() & "]; " & DebugInfo(Item) & "]; [STACK_TRACE: " & ef.StackTrace.ToString().Trim & "]"
                     AlertQueue.CreateAlertTrayErrorLog(errorLog.ErrorMessageDescription)
                     If ef.Message.Contains("Syntax error in parameters or arguments") Then
-                        Item.EmailStatus = 4
+                        Item.EmailStatus = EmailStatus.InvalidRecipent
                     Else
-                        Item.EmailStatus = 0
+                        Item.EmailStatus = EmailStatus.Pending
 
                     End If
                     Item.Remark = "Smtp Exception"
@@ -408,7 +408,7 @@ Public Class SendAlertService
 
         End If
         Try
-            Me.Scheduler.Status = 0
+            Me.Scheduler.Status = SchedulerStatus.Ideal
             Me.SchedulerDL.InsertUpdate(Me.Scheduler)
 
             objAlertDL.UpdateAlertsBatch(AlertQueue)
@@ -421,8 +421,8 @@ Public Class SendAlertService
 
     End Sub
     Private Sub PrepareErrorDetails(ByRef Item As Alert)
-        Item.EmailStatus = 2
-        Item.SmsStatus = 6
+        Item.EmailStatus = EmailStatus.Failed
+        Item.SmsStatus = CurrentSmsStatus.Failed
         Item.Remark = "Internet Exception"
         Item.SmsRemark = "Internet Exception"
     End Sub
