@@ -449,9 +449,6 @@ Public Class SendAlertService
     ''' Catch handlers.
     ''' </summary>
     Public Function DebugInfo(ByVal Alert As Alert) As String
-        Dim Debug As String
-        Debug = "[DEBUG_INFO:Error  Contact:" & Alert.Name.Trim() & ";Mobile= " & Alert.To_Mobile.Trim() & ";Email=" & Alert.To_email.Trim()
-
-        Return Debug
+        Return "[DEBUG_INFO:Error  Contact:" & Alert.Name.Trim() & ";Mobile= " & Alert.To_Mobile.Trim() & ";Email=" & Alert.To_email.Trim()
     End Function
 End Class
