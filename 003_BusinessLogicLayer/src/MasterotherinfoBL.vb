@@ -49,8 +49,6 @@ Public Class MasterotherinfoBL
     ''' </summary>
     Public Function GetAllMaster(ByVal intPageIndex As Integer, _
                             ByVal intPageSize As Integer, ByVal strType As String, ByVal intGUID As Integer) As DataSet
-        Dim prospect As New DataSet
-
         Return objMasterinfoDL.GetAllMaster(intPageIndex, intPageSize, strType, intGUID)
 
     End Function

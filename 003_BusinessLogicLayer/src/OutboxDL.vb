@@ -236,9 +236,6 @@ Public Class OutboxDL
 
         Dim dic As New Dictionary(Of String, Object)
         Dim dr As DataRow
-        Dim lst As New List(Of Alert)
-        Dim lst1 As New List(Of Object)
-        Dim count As Integer = 0
         Dim dt As New DataTable
 
         dic.Add("@ScheduleFromDate", filterList(0))

@@ -66,7 +66,6 @@ Public Class ProjectBL
         Return objBuildingDL.GetBuildingList(intProjectNumber, intGUID)
     End Function
     Public Function GetUnitInformation(ByVal ProjNo As Integer, ByVal Bldg_Id As Integer) As DataTable
-        Dim projectEntityList As New List(Of EntityFramework.Project)
         Dim dt As New DataTable
         dt = objProjectDl.GetUnitInformation(ProjNo, Bldg_Id)
         Return dt
@@ -90,25 +89,21 @@ Public Class ProjectBL
         Return projectEntityList
     End Function
     Public Function GetTypeListByProject(ByVal ProjNo As Integer) As DataTable
-        Dim projectEntityList As New List(Of EntityFramework.Project)
         Dim dt As New DataTable
         dt = objProjectDl.GetTypeListByProject(ProjNo)
         Return dt
     End Function
     Public Function GetTowerList(ByVal ProjNo As Integer) As DataTable
-        Dim projectEntityList As New List(Of EntityFramework.Project)
         Dim dt As New DataTable
         dt = objProjectDl.GetTowerList(ProjNo)
         Return dt
     End Function
     Public Function GetSMSTemplate() As DataTable
-        Dim projectEntityList As New List(Of EntityFramework.Project)
         Dim dt As New DataTable
         dt = objProjectDl.GetSMSTemplate()
         Return dt
     End Function
     Public Function GetFloorListByProject(ByVal ProjNo As Integer) As DataTable
-        Dim projectEntityList As New List(Of EntityFramework.Project)
         Dim dt As New DataTable
         dt = objProjectDl.GetFloorListByProject(ProjNo)
         Return dt

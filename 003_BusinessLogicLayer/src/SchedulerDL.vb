@@ -19,7 +19,6 @@ Public Class SchedulerDL
         Dim objSqlHelper As New SQLHelper()
         Dim strSPName As String = "SP_Web_InsertUpdateSchedulerLog"
         Dim dictParam As New Dictionary(Of String, Object)()
-        Dim listOutParam As New List(Of String)()
         dictParam.Add("@ScheduleId", Scheduler.Id())
         dictParam.Add("@ScheduleTypeId", Scheduler.ScheduleFor)
         dictParam.Add("@StatusId", Scheduler.Status)
