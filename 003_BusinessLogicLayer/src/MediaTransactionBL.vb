@@ -34,12 +34,11 @@ Public Class MediaTransactionBL
         Return objMediaTransactionDL.GetAllEvents(intGUID)
     End Function
     ''' <summary>
-    ''' Despite its name, ObjProjectDl is a MediaTransactionDL. The manager list comes from the
-    ''' media transaction data layer, not from ProjectDL.
+    ''' The manager list comes from the media transaction data layer, not from ProjectDL.
     ''' </summary>
     Public Function GetManagerList(ByVal intGUID As Integer) As DataTable
-        Dim ObjProjectDl As New DataAccessLayer.MediaTransactionDL
-        Return ObjProjectDl.GetManagerList(intGUID)
+        Dim objMediaTransactionDL As New DataAccessLayer.MediaTransactionDL
+        Return objMediaTransactionDL.GetManagerList(intGUID)
     End Function
     ''' <summary>
     ''' The advertisement name is passed on as given, so Nothing or text with extra spaces reaches
@@ -47,8 +46,8 @@ Public Class MediaTransactionBL
     ''' </summary>
     Public Function Get_Advertisement_Event_Update(ByVal AdvertisementName As String, ByVal eventID As Integer, ByVal intGUID As Integer) As Integer
 
-        Dim objAdvertisementDL As New DataAccessLayer.MediaTransactionDL
-        Return objAdvertisementDL.Get_Advertisement_Event_Update(AdvertisementName, eventID, intGUID)
+        Dim objMediaTransactionDL As New DataAccessLayer.MediaTransactionDL
+        Return objMediaTransactionDL.Get_Advertisement_Event_Update(AdvertisementName, eventID, intGUID)
 
     End Function
     ''' <summary>
@@ -271,9 +270,8 @@ Public Class MediaTransactionBL
     End Function
     'GET MEDIA TRANSACTION 
     Public Function GetMediaTransactionList(ByVal intGUID As Integer) As DataTable
-        ' Despite its name, objObjAdvertisementDL is a MediaTransactionDL.
-        Dim objObjAdvertisementDL As New DataAccessLayer.MediaTransactionDL
-        Return objObjAdvertisementDL.GetMediaTransactionList(intGUID)
+        Dim objMediaTransactionDL As New DataAccessLayer.MediaTransactionDL
+        Return objMediaTransactionDL.GetMediaTransactionList(intGUID)
     End Function
     Public Function GetMediaChannelDetails_GroupWise(ByVal Media_Group_Id As Integer) As DataTable
         Dim objMediaTransactionDL As New DataAccessLayer.MediaTransactionDL
