@@ -5,10 +5,10 @@ Public Class MenuBL
     ''' <summary>
     ''' One MenuDL is created with each MenuBL and reused for all of its calls.
     ''' </summary>
-    Dim objMenuEntity As New DataAccessLayer.MenuDL()
+    Dim objMenuDL As New DataAccessLayer.MenuDL()
     Public Function GetMenu(ByVal strvalidFor As String) As DataTable
         Try
-            Return objMenuEntity.GetMenu(strvalidFor)
+            Return objMenuDL.GetMenu(strvalidFor)
         Catch ex As Exception
             Throw ex
         End Try
