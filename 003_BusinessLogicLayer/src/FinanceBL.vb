@@ -25,9 +25,9 @@ Public Class FinanceBL
     ''' above is replaced before it is used.
     ''' </summary>
     Public Function FillDropdown(ByVal intGUID As Integer) As DataTable
-        Dim datasetdoor As New DataSet
-        datasetdoor = objFinanceDl.FillDropdown(intGUID)
-        Return datasetdoor.Tables(0)
+        Dim objDataSet As New DataSet
+        objDataSet = objFinanceDl.FillDropdown(intGUID)
+        Return objDataSet.Tables(0)
     End Function
 
     Public Function GetAllFinanceForEdit(ByVal intFinanceId As Integer) As DataTable
