@@ -123,20 +123,20 @@ Public Class EnquiryBL
         bolUserHasPermission = objEnquiryDL.GetEnquirySearchByTreeID(intGUID)
 
         ''Get Logged in User's LoginID
-        Dim blngLoginID As Integer = 0
+        Dim intLoginID As Integer = 0
         If bolUserHasPermission = True Then
             Dim objLoginDL As DataAccessLayer.LoginDL = New DataAccessLayer.LoginDL()
             objDataTable = objLoginDL.GetLoginIDFromLoginName(strLoginName)
             If objDataTable IsNot Nothing Then
                 If objDataTable.Rows.Count > 0 Then
-                    blngLoginID = objDataTable.Rows(0)("Login_Id")
+                    intLoginID = objDataTable.Rows(0)("Login_Id")
                 End If
             End If
         End If
 
 
         ''Fetch Enquiry search results
-        Return objEnquiryDL.GetEnquirySearchResults(objEnquiry, bolUserHasPermission, boolFetchBookedEnquiries, boolFetchOpenEnquiries, blngLoginID, intPageIndex, intPageSize, strBooked, intGUID)
+        Return objEnquiryDL.GetEnquirySearchResults(objEnquiry, bolUserHasPermission, boolFetchBookedEnquiries, boolFetchOpenEnquiries, intLoginID, intPageIndex, intPageSize, strBooked, intGUID)
     End Function
 
 #End Region
