@@ -108,7 +108,7 @@ Public Class OutboxDL
         Dim obj As New Alert
         Dim lst As New List(Of Alert)
         Dim count As Integer
-        Dim lst1 As New List(Of Object)
+        Dim lstAlertBrowse As New List(Of Object)
 
         Dim strSPName As String = "SP_Web_GetAlertBrowseDetails"
         Dim objSql As New SQLHelper
@@ -225,9 +225,9 @@ Public Class OutboxDL
         ' check above found, so a missing table or row throws. A null cell becomes an empty string
         ' and ToInt32 throws FormatException.
         count = System.Convert.ToInt32(ds.Tables(1).Rows(0)(0).ToString)
-        lst1.Add(lst)
-        lst1.Add(count)
-        Return lst1
+        lstAlertBrowse.Add(lst)
+        lstAlertBrowse.Add(count)
+        Return lstAlertBrowse
     End Function
     Public Function GetAlertBrowseDetailsforExport(ByVal filterList As List(Of String), ByVal pageIndex As Integer, ByVal pageSize As Integer) As DataTable
         Dim ds As New DataSet

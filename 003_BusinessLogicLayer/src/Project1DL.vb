@@ -10,7 +10,7 @@ Public Class Project1DL
     Public Function GetProjectList(ByVal userName As String, ByVal GUID As Integer) As List(Of Object)
         Dim dt As New DataTable
         Dim lst As New List(Of Project)
-        Dim lst1 As New List(Of Object)
+        Dim lstProject As New List(Of Object)
         Dim obj = New Project
 
         Dim strSPName As String = "SP_Web_GetProjectListUserwise"
@@ -28,8 +28,8 @@ Public Class Project1DL
             obj.Name = row("ProjNm")
             lst.Add(obj)
         Next
-        lst1.Add(lst)
+        lstProject.Add(lst)
 
-        Return lst1
+        Return lstProject
     End Function
 End Class
