@@ -43,7 +43,7 @@ Public Class SchedulerDL
     Public Function GetSchedulerReport(ByVal Scheduler As Scheduler, ByVal FromDate As Date, ByVal ToDate As Date, ByVal pageIndex As Integer, ByVal pageSize As Integer, ByVal GUID As Integer) As List(Of Object) Implements ISchesulerRepository.GetSchedulerReport
         Dim ds As New DataSet()
         Dim scheduleList As New List(Of Scheduler)
-        Dim dictObj As New List(Of Object)()
+        Dim lstSchedulerReport As New List(Of Object)()
         Dim strSPName As String = "SP_Web_GetSchedulerListWithPaging"
         Dim objSql As New SQLHelper()
         Dim objScheduler As New Scheduler()
@@ -77,10 +77,10 @@ Public Class SchedulerDL
         ' The first result set must hold at least one row. Its first cell is taken as the total
         ' count.
         total = Convert.ToInt32(ds.Tables(0).Rows(0)(0).ToString())
-        dictObj.Add(scheduleList)
-        dictObj.Add(total)
+        lstSchedulerReport.Add(scheduleList)
+        lstSchedulerReport.Add(total)
 
-        Return dictObj
+        Return lstSchedulerReport
 
     End Function
 End Class
