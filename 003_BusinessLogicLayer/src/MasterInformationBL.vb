@@ -83,8 +83,7 @@ Public Class MasterInformationBL
     ''' The Type string picks which table's dependants are checked before a delete.
     ''' </summary>
     Public Function CheckBeforeDelete(ByVal Id As Integer, ByVal Type As String) As DataTable
-        Dim dt As DataTable = objMasterInformationDL.CheckBeforeDelete(Id, Type)
-        Return dt
+        Return objMasterInformationDL.CheckBeforeDelete(Id, Type)
     End Function
 
 End Class

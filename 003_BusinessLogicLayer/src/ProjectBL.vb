@@ -48,8 +48,7 @@ Public Class ProjectBL
         Return projectEntityList
     End Function
     Public Function getProjectForTreeview(ByVal intProjectNo As Integer) As System.Data.DataSet
-        Dim ds As DataSet = objProjectDl.getProjectForTreeview(intProjectNo)
-        Return ds
+        Return objProjectDl.getProjectForTreeview(intProjectNo)
 
     End Function
     ''' <summary>

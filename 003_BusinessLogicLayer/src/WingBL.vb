@@ -37,13 +37,11 @@ Public Class WingBL
     End Function
 
     Public Function GetUnitList(ByVal intWingno As Integer, ByVal intProjectno As Integer) As List(Of EntityFramework.Unit)
-        Dim objUnitList As List(Of EntityFramework.Unit) = mobjWingDL.GetUnitList(intWingno, intProjectno)
-        Return objUnitList
+        Return mobjWingDL.GetUnitList(intWingno, intProjectno)
     End Function
 
     Public Function GetWingListProjectWise(ByVal intProjno As Integer) As List(Of EntityFramework.Wing)
-        Dim objWingList As List(Of EntityFramework.Wing) = mobjWingDL.GetWingListProjectWise(intProjno)
-        Return objWingList
+        Return mobjWingDL.GetWingListProjectWise(intProjno)
     End Function
 
     Public Function GetWingList(ByVal intBldgID As Integer) As List(Of EntityFramework.Wing)
