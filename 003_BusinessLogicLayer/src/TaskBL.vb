@@ -85,7 +85,7 @@ Public Class TaskBL
                     End If
                     ' Parent is taken from the argument rather than from a column, so every
                     ' returned task carries the requested parent number.
-                    mobjTask.Parent = Convert.ToInt32(intParentTaskNo)
+                    mobjTask.Parent = intParentTaskNo
                     lstTasks.Add(mobjTask)
                 Next
             End If
