@@ -40,11 +40,9 @@ Public Class EnquiryBL
     ''' <remarks></remarks>
     Public Function GetCustomerForTempBooking(ByVal intProjno As Integer, ByVal intUnitno As Integer, ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL
-        Dim objDataTable As DataTable
 
         objEnquiryDL = New EnquiryDL
-        objDataTable = objEnquiryDL.GetCustomerForTempBooking(intProjno, intUnitno, intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetCustomerForTempBooking(intProjno, intUnitno, intGUID)
     End Function
 
 #End Region
@@ -57,12 +55,10 @@ Public Class EnquiryBL
     ''' </summary>
     Public Function Insert(ByVal objEnquiry As [Enquiry], ByVal strSpouseOrganization As String, ByVal intStayingStatus As Integer, ByVal intEducationID As Integer, ByVal intSpouseWorking As Integer, ByVal intGUID As Integer) As Integer
         Dim objEnquiryDL As DataAccessLayer.EnquiryDL
-        Dim intEnquiryID As Integer
 
         objEnquiryDL = New DataAccessLayer.EnquiryDL
 
-        intEnquiryID = objEnquiryDL.Insert(objEnquiry, strSpouseOrganization, intStayingStatus, intEducationID, intSpouseWorking, intGUID)
-        Return intEnquiryID
+        Return objEnquiryDL.Insert(objEnquiry, strSpouseOrganization, intStayingStatus, intEducationID, intSpouseWorking, intGUID)
 
     End Function
 
@@ -85,15 +81,10 @@ Public Class EnquiryBL
 #Region "Get Dataset for Enquiry Analysis Results "
 
     Public Function GetEnquiryAnalysis_Details(ByVal objEnquiry As [Enquiry], ByVal intPageIndex As Integer, ByVal intPageSize As Integer, ByVal intEnquiryStage_Id As Integer, ByVal intProspectGrade_Id As Integer, ByVal dtStageFrom As String, ByVal dtStageTo As String, ByVal intCreatedBy As Integer, ByVal intGUID As Integer, ByVal Employee_Id As Integer) As DataSet
-        Dim objDataSet As DataSet
-
-
         Dim objEnquiryDL As DataAccessLayer.EnquiryDL = New DataAccessLayer.EnquiryDL()
 
         ''Fetch Enquiry analysis results
-        objDataSet = objEnquiryDL.GetEnquiryAnalysis_Details(objEnquiry, intPageIndex, intPageSize, intEnquiryStage_Id, intProspectGrade_Id, dtStageFrom, dtStageTo, intCreatedBy, intGUID, Employee_Id)
-
-        Return objDataSet
+        Return objEnquiryDL.GetEnquiryAnalysis_Details(objEnquiry, intPageIndex, intPageSize, intEnquiryStage_Id, intProspectGrade_Id, dtStageFrom, dtStageTo, intCreatedBy, intGUID, Employee_Id)
 
     End Function
 
@@ -188,10 +179,8 @@ Public Class EnquiryBL
 
     Public Function CheckUserRights(ByVal strUserName As String, ByVal intRightId As Integer, ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.CheckUserRights(strUserName, intRightId, intGUID)
-        Return objDataTable
+        Return objEnquiryDL.CheckUserRights(strUserName, intRightId, intGUID)
     End Function
 
 #End Region
@@ -200,10 +189,8 @@ Public Class EnquiryBL
 
     Public Function GetProspectLocationList(ByVal intGUID As Integer, ByVal CityId As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetProspectLocationList(intGUID, CityId)
-        Return objDataTable
+        Return objEnquiryDL.GetProspectLocationList(intGUID, CityId)
     End Function
 
 #End Region
@@ -212,10 +199,8 @@ Public Class EnquiryBL
 
     Public Function GetCityList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetCityList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetCityList(intGUID)
     End Function
 
 #End Region
@@ -224,10 +209,8 @@ Public Class EnquiryBL
 
     Public Function GetCommunityList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetCommunityList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetCommunityList(intGUID)
     End Function
 
 #End Region
@@ -236,10 +219,8 @@ Public Class EnquiryBL
 
     Public Function GetNationalityList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetNationalityList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetNationalityList(intGUID)
     End Function
 
 #End Region
@@ -248,10 +229,8 @@ Public Class EnquiryBL
 
     Public Function GetOccupationList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetOccupationList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetOccupationList(intGUID)
     End Function
 
 #End Region
@@ -260,10 +239,8 @@ Public Class EnquiryBL
 
     Public Function GetOrganizationList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetOrganizationList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetOrganizationList(intGUID)
     End Function
 
 #End Region
@@ -272,10 +249,8 @@ Public Class EnquiryBL
 
     Public Function GetUNITTYPEList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetUNITTYPEList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetUNITTYPEList(intGUID)
     End Function
 
 #End Region
@@ -284,10 +259,8 @@ Public Class EnquiryBL
 
     Public Function GetRoomsList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetRoomsList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetRoomsList(intGUID)
     End Function
 
 #End Region
@@ -296,10 +269,8 @@ Public Class EnquiryBL
 
     Public Function GetAreaRequirementList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetAreaRequirementList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetAreaRequirementList(intGUID)
     End Function
 
 #End Region
@@ -308,10 +279,8 @@ Public Class EnquiryBL
 
     Public Function GetParkingList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetParkingList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetParkingList(intGUID)
     End Function
 
 #End Region
@@ -320,10 +289,8 @@ Public Class EnquiryBL
 
     Public Function GetLocationList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetLocationList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetLocationList(intGUID)
     End Function
 
 #End Region
@@ -332,9 +299,7 @@ Public Class EnquiryBL
 
     Public Function GetFloorList(ByVal BuildNo As Integer, ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
-        objDataTable = objEnquiryDL.GetFloorList(BuildNo, intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetFloorList(BuildNo, intGUID)
     End Function
 
 #End Region
@@ -343,9 +308,7 @@ Public Class EnquiryBL
 
     Public Function GetBudgetList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
-        objDataTable = objEnquiryDL.GetBudgetList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetBudgetList(intGUID)
     End Function
 
 #End Region
@@ -354,9 +317,7 @@ Public Class EnquiryBL
 
     Public Function GetSourceFundingList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
-        objDataTable = objEnquiryDL.GetSourceFundingList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetSourceFundingList(intGUID)
     End Function
 
 #End Region
@@ -365,9 +326,7 @@ Public Class EnquiryBL
 
     Public Function GetFinanceList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
-        objDataTable = objEnquiryDL.GetFinanceList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetFinanceList(intGUID)
     End Function
 
 #End Region
@@ -376,9 +335,7 @@ Public Class EnquiryBL
 
     Public Function GetEnquirytypeList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
-        objDataTable = objEnquiryDL.GetEnquirytypeList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetEnquirytypeList(intGUID)
     End Function
 
 #End Region
@@ -387,9 +344,7 @@ Public Class EnquiryBL
 
     Public Function GetBrokerList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
-        objDataTable = objEnquiryDL.GetBrokerList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetBrokerList(intGUID)
     End Function
 
 #End Region
@@ -398,9 +353,7 @@ Public Class EnquiryBL
 
     Public Function GetSourceList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
-        objDataTable = objEnquiryDL.GetSourceList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetSourceList(intGUID)
     End Function
 
 #End Region
@@ -409,10 +362,8 @@ Public Class EnquiryBL
 
     Public Function GetFirstQuestionList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetFirstQuestionList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetFirstQuestionList(intGUID)
 
     End Function
 
@@ -422,10 +373,8 @@ Public Class EnquiryBL
 
     Public Function GetActionTakenList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetActionTakenList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetActionTakenList(intGUID)
     End Function
 
 #End Region
@@ -434,10 +383,8 @@ Public Class EnquiryBL
     Public Function GetProjectsList(ByVal strUserName As String, ByVal intGUID As Integer) As DataTable
 
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetProjectsList(strUserName, intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetProjectsList(strUserName, intGUID)
 
     End Function
 #End Region
@@ -446,10 +393,8 @@ Public Class EnquiryBL
     Public Function GetSalesPointsList(ByVal intGUID As Integer) As DataTable
 
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetSalesPointsList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetSalesPointsList(intGUID)
 
     End Function
 #End Region
@@ -458,10 +403,8 @@ Public Class EnquiryBL
 
     Public Function GetTitleList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetTitleList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetTitleList(intGUID)
     End Function
 
 #End Region
@@ -470,10 +413,8 @@ Public Class EnquiryBL
 
     Public Function GetsourceEnquiryList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetsourceEnquiryList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetsourceEnquiryList(intGUID)
     End Function
 
 #End Region
@@ -482,10 +423,8 @@ Public Class EnquiryBL
 
     Public Function GetBuildingsList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetBuildingsList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetBuildingsList(intGUID)
     End Function
 
 #End Region
@@ -494,10 +433,8 @@ Public Class EnquiryBL
 
     Public Function GetEducationList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetEducationList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetEducationList(intGUID)
     End Function
 
 #End Region
@@ -569,10 +506,8 @@ Public Class EnquiryBL
 
     Public Function GetEnquiryStageList(ByVal intGUID As Integer) As DataTable
         Dim objEnquiryDL As EnquiryDL = New EnquiryDL()
-        Dim objDataTable As DataTable
 
-        objDataTable = objEnquiryDL.GetEnquiryStageList(intGUID)
-        Return objDataTable
+        Return objEnquiryDL.GetEnquiryStageList(intGUID)
     End Function
 
 #End Region
