@@ -20,11 +20,7 @@ Public Class MasterotherinfoBL
     ''' inttag picks the table to delete from. The result of the data layer is returned unchanged.
     ''' </summary>
     Public Function DeleteRecord(ByVal intId As Integer, ByVal inttag As Integer) As Integer
-        Dim intRetval As Integer
-
-
-        intRetval = objMasterinfoDL.DeleteRecord(intId, inttag)
-        Return intRetval
+        Return objMasterinfoDL.DeleteRecord(intId, inttag)
 
 
     End Function
@@ -58,11 +54,7 @@ Public Class MasterotherinfoBL
     ''' Unlike the other methods, the ID is taken here as a String. Type picks the table to check.
     ''' </summary>
     Public Function CheckDelete(ByVal id As String, ByVal Type As String, ByVal intGUID As Integer) As DataTable
-        Dim dtb As DataTable
-
-        dtb = objMasterinfoDL.CheckDeleteRecord(id, Type, intGUID)
-
-        Return dtb
+        Return objMasterinfoDL.CheckDeleteRecord(id, Type, intGUID)
 
     End Function
 

@@ -55,19 +55,15 @@ Public Class ProjectBL
     ''' This method is Shared, so it builds its own ProjectDL instead of using the instance field.
     ''' </summary>
     Public Shared Function GetProjectList(ByVal intGUID As Integer) As DataTable
-        Dim ProjectList As DataTable
         Dim objProjectDl As New DataAccessLayer.ProjectDL
-        ProjectList = objProjectDl.GetProjectList(intGUID)
-        Return ProjectList
+        Return objProjectDl.GetProjectList(intGUID)
     End Function
     Public Function GetBuildingList(ByVal intProjectNumber As Integer, ByVal intGUID As Integer) As List(Of EntityFramework.Building)
         Dim objBuildingDL As New BuildingDL
         Return objBuildingDL.GetBuildingList(intProjectNumber, intGUID)
     End Function
     Public Function GetUnitInformation(ByVal ProjNo As Integer, ByVal Bldg_Id As Integer) As DataTable
-        Dim dt As New DataTable
-        dt = objProjectDl.GetUnitInformation(ProjNo, Bldg_Id)
-        Return dt
+        Return objProjectDl.GetUnitInformation(ProjNo, Bldg_Id)
     End Function
     ''' <summary>
     ''' This uses the same row mapping and null rules as GetProjectListNew, but it reads the
@@ -88,24 +84,16 @@ Public Class ProjectBL
         Return projectEntityList
     End Function
     Public Function GetTypeListByProject(ByVal ProjNo As Integer) As DataTable
-        Dim dt As New DataTable
-        dt = objProjectDl.GetTypeListByProject(ProjNo)
-        Return dt
+        Return objProjectDl.GetTypeListByProject(ProjNo)
     End Function
     Public Function GetTowerList(ByVal ProjNo As Integer) As DataTable
-        Dim dt As New DataTable
-        dt = objProjectDl.GetTowerList(ProjNo)
-        Return dt
+        Return objProjectDl.GetTowerList(ProjNo)
     End Function
     Public Function GetSMSTemplate() As DataTable
-        Dim dt As New DataTable
-        dt = objProjectDl.GetSMSTemplate()
-        Return dt
+        Return objProjectDl.GetSMSTemplate()
     End Function
     Public Function GetFloorListByProject(ByVal ProjNo As Integer) As DataTable
-        Dim dt As New DataTable
-        dt = objProjectDl.GetFloorListByProject(ProjNo)
-        Return dt
+        Return objProjectDl.GetFloorListByProject(ProjNo)
     End Function
 
 End Class

@@ -45,9 +45,7 @@ Public Class WingBL
     End Function
 
     Public Function GetWingList(ByVal intBldgID As Integer) As List(Of EntityFramework.Wing)
-        Dim lstWingList As New List(Of EntityFramework.Wing)
-        lstWingList = mobjWingDL.GetWingList(intBldgID)
-        Return lstWingList
+        Return mobjWingDL.GetWingList(intBldgID)
     End Function
 
 End Class

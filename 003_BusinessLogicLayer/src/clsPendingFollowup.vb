@@ -92,10 +92,7 @@ Public Class clsPendingFollowup
 
     Public Shared Function GetMissedCalls() As DataSet
         Dim objCF As New CustomerFollowupDL
-        Dim ds As New DataSet
-        ds = objCF.GetMissedCalls()
-
-        Return ds
+        Return objCF.GetMissedCalls()
 
 
     End Function
