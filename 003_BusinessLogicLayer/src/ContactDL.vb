@@ -410,31 +410,31 @@ Public Class ContactDL
     Public Function DeleteDuplicateMobileNo(GUID As Integer) As Integer
         Dim parameter As Dictionary(Of String, Object)
         Dim spName As String
-        Dim sqlEntity As New SQLHelper()
+        Dim helper As New SQLHelper()
         spName = "SP_Web_Delete_DuplicateMobileNo"
         parameter = New Dictionary(Of String, Object)()
         ' Removal is scoped by GUID. Which copy of a duplicate number remains is decided entirely
         ' by the procedure.
         parameter.Add("@GUID", GUID)
 
-        Return sqlEntity.ExecuteStoredProcedure(spName, parameter)
+        Return helper.ExecuteStoredProcedure(spName, parameter)
     End Function
     Public Function ImportExcel(xmlImportExcel As Xml.XmlDocument) As Integer
         Dim parameter As Dictionary(Of String, Object)
         Dim spName As String
-        Dim sqlEntity As New SQLHelper()
+        Dim helper As New SQLHelper()
         spName = "SP_Web_ImportExcel"
         parameter = New Dictionary(Of String, Object)()
         ' The whole document goes as a single string built from OuterXml, through the helper's
         ' XML-specific call.
         parameter.Add("@xmlImportExcel", xmlImportExcel.OuterXml)
 
-        Return sqlEntity.ExecuteXMLStoredProcedure(spName, parameter)
+        Return helper.ExecuteXMLStoredProcedure(spName, parameter)
     End Function
     Public Function ImportExcelRowWise(contact As Object, GUID As Integer) As Integer
         Dim parameter As Dictionary(Of String, Object)
         Dim spName As String
-        Dim sqlEntity As New SQLHelper()
+        Dim helper As New SQLHelper()
         spName = "SP_Web_ImportExcel_RowWise"
         parameter = New Dictionary(Of String, Object)()
         parameter.Add("@Title", contact.Title)
@@ -476,7 +476,7 @@ Public Class ContactDL
         parameter.Add("@Category4", contact.Category4)
         parameter.Add("@Category5", contact.Category5)
         parameter.Add("@Remark", contact.Remark)
-        Return sqlEntity.ExecuteStoredProcedure(spName, parameter)
+        Return helper.ExecuteStoredProcedure(spName, parameter)
     End Function
     Public Function GetcontactTypeFromCategory(CatId As Integer) As List(Of Object)
         Dim parameter As Dictionary(Of String, Object)
