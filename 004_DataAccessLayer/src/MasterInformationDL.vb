@@ -269,7 +269,7 @@ Public Class MasterInformationDL
     ''' together.
     ''' </summary>
     Public Function UpdateData(ByVal ds As DataSet) As Integer
-        Dim intFlagAndId As Integer
+        Dim intRowsAffected As Integer
         ' Tables are sent in the order they sit in the DataSet, one procedure call per table.
         ' Tables with zero rows and tables whose name matches no case are skipped without error.
         For intCounter As Integer = 0 To ds.Tables.Count - 1
@@ -289,7 +289,7 @@ Public Class MasterInformationDL
                         ' name, so the procedure sees <Masters><EnquiryType .../></Masters>;
                         ' renaming the DataTable changes the element names it has to read.
                         objParams.Add("@vXML", CreateXML(ds.Tables("EnquiryType")).OuterXml)
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "CustomerType"
                     ds.DataSetName = "CustomerTypes"
@@ -298,7 +298,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_CustomerType_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("CustomerType")).OuterXml)
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
 
                 Case "City"
@@ -309,7 +309,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_City_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("City")).OuterXml)
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Budget"
                     If ds.Tables("Budget").Rows.Count > 0 Then
@@ -317,7 +317,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_Budget_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("Budget")).OuterXml)
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Floor"
                     If ds.Tables("Floor").Rows.Count > 0 Then
@@ -325,7 +325,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_Floor_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("Floor")).OuterXml)
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Nationality"
                     If ds.Tables("Nationality").Rows.Count > 0 Then
@@ -333,7 +333,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_Nationality_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("Nationality")).OuterXml)
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "ActionTaken"
                     If ds.Tables("ActionTaken").Rows.Count > 0 Then
@@ -341,7 +341,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_ActionTaken_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("ActionTaken")).OuterXml)
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "FirstQuestion"
                     If ds.Tables("FirstQuestion").Rows.Count > 0 Then
@@ -349,7 +349,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_FirstQuestion_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("FirstQuestion")).OuterXml)
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 ' The table is named "SalesPoint" but its procedure is
                 ' Sp_SalesPoints_InsertUpdateDelete.
@@ -360,7 +360,7 @@ Public Class MasterInformationDL
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("SalesPoint")).OuterXml)
 
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Publication"
                     If ds.Tables("Publication").Rows.Count > 0 Then
@@ -368,7 +368,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_Publication_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("Publication")).OuterXml)
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Position"
                     If ds.Tables("Position").Rows.Count > 0 Then
@@ -376,7 +376,7 @@ Public Class MasterInformationDL
                         sProcedureName = "Sp_Position_InsertUpdateDelete"
                         Dim objParams As New Dictionary(Of String, Object)
                         objParams.Add("@vXML", CreateXML(ds.Tables("Position")).OuterXml)
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
                 Case "Rooms"
                     If ds.Tables("Rooms").Rows.Count > 0 Then
@@ -386,11 +386,11 @@ Public Class MasterInformationDL
                         ' Rooms is the only table built with CreateXMLExtraCol, so its rows must
                         ' carry an ExtraCol column as well as Name, ID and Flag.
                         objParams.Add("@vXML", CreateXMLExtraCol(ds.Tables("Rooms")).OuterXml)
-                        intFlagAndId += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
+                        intRowsAffected += objSqlHelper.ExecuteStoredProcedure(sProcedureName, objParams, Nothing)
                     End If
             End Select
         Next
-        Return intFlagAndId
+        Return intRowsAffected
     End Function
     ''' <summary>
     ''' Turns every row of dt into one element under a "Masters" root, with attributes Name, ID and
